@@ -1,0 +1,57 @@
+Partial Class FDA01001
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents mnuFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSend As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRecieve As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSendCancel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTerm As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTool As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuUserSetting As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuBackup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRestore As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator16 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuPgDownLoad As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuVersion As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSupport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlbMenu As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnRecieve As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnSave As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnPrint As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator_P As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnTrash As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents sstInfo As System.Windows.Forms.TreeView
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents cmbJigyosyo As System.Windows.Forms.ComboBox
+    Friend WithEvents Panel5 As System.Windows.Forms.Panel
+    Friend WithEvents SplitContainer2 As System.Windows.Forms.SplitContainer
+    Friend WithEvents Panel6 As System.Windows.Forms.Panel
+    Friend WithEvents lsvInfo As System.Windows.Forms.ListView
+    Friend WithEvents Panel7 As System.Windows.Forms.Panel
+    Friend WithEvents StatusBar As System.Windows.Forms.StatusStrip
+    Friend WithEvents sbStatusBar_Panel1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents sbStatusBar_Panel2 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents sbStatusBar_Panel3 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents sbStatusBar_Panel4 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Friend WithEvents ImageList2 As System.Windows.Forms.ImageList
+    Friend WithEvents mpResultContextMenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mErrtextCont As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mMakeDeleteCont As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mResultDeleteCont As System.Windows.Forms.ToolStripMenuItem
+End Class
