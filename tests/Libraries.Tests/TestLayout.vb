@@ -1,0 +1,56 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Xunit
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The libraries read their settings relative to the running program: Common\ two folders above it
+''' and Kaigo_D.ini beside it. Under the test runner that program is the test host, so each test lays
+''' the files out there and takes them away again.
+''' </summary>
+Public Class TestLayout
+    Implements IDisposable
+
+    Public ReadOnly CommonFolder As String = Path.GetFullPath(Path.Combine(Application.StartupPath, "..", "..", "Common"))
+    Public ReadOnly WorkFolder As String = Path.Combine(Path.GetTempPath(), "kaigo_test_" & Guid.NewGuid().ToString("N"))
+    Public ReadOnly LogFolder As String = Path.GetFullPath(Path.Combine(Application.StartupPath, "..", "Log"))
+    Private ReadOnly logsBefore As New HashSet(Of String)
+    Private ReadOnly created As New List(Of String)
+    Private ReadOnly commonCreated As Boolean
+
+    Public Sub New()
+        commonCreated = Not Directory.Exists(CommonFolder)
+        Directory.CreateDirectory(CommonFolder)
+        Directory.CreateDirectory(WorkFolder)
+        logsBefore.UnionWith(NewLogs())
+        '介護伝送ソフトとして動く（エラーはメッセージでなくログに出る）
+        WriteFile(Path.Combine(Application.StartupPath, "Kaigo_D.ini"), "[OPTION]" & vbCrLf)
+    End Sub
+
+    Public Function Common(ByVal sFileName As String) As String
+        Return Path.Combine(CommonFolder, sFileName)
+    End Function
+
+    Public Sub WriteFile(ByVal sPath As String, ByVal sText As String)
+        If Not File.Exists(sPath) Then created.Add(sPath)
+        File.WriteAllText(sPath, sText, KDS_DL_COMMON.CommonManager.IniEncoding)
+    End Sub
+
+    ' The error logs written since this layout was made.
+    Public Function NewLogs() As List(Of String)
+        If Not Directory.Exists(LogFolder) Then Return New List(Of String)
+        Return Directory.GetFiles(LogFolder, "Error*.log").Where(Function(f) Not logsBefore.Contains(f)).ToList()
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each s In NewLogs()
+            File.Delete(s)
+        Next
+        For Each s In created
+            File.Delete(s)
+        Next
+        If commonCreated AndAlso Directory.GetFileSystemEntries(CommonFolder).Length = 0 Then Directory.Delete(CommonFolder)
+        Directory.Delete(WorkFolder, True)
+    End Sub
+End Class
