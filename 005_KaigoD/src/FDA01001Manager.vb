@@ -3,11 +3,11 @@ Option Strict On
 Imports System.Windows.Forms
 Imports System.IO
 
-Imports Kaigo_D.CommonGlobalObject
+Imports KDS_DL_COMMON.CommonGlobalObject
 Imports GARTEDOR_BL_SEND
-Imports GARTEDOR_DL_COMMON
-Imports GARTEDOR_DL_SUPPORT
-Imports GARTEDOR_DL_USERINFO
+Imports KDS_DL_COMMON
+Imports KDS_DL_SUPPORT
+Imports KDS_DL_USERINFO
 
 '**********************************************************************
 ''' <summary>

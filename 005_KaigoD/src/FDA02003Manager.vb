@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
-Imports GARTEDOR_DL_MANUAL
-Imports GARTEDOR_DL_RESULTINFO
+Imports KDS_DL_MANUAL
+Imports KDS_DL_RESULTINFO
 Imports System.Xml
 
 '**********************************************************************

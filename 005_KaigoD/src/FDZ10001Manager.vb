@@ -1,8 +1,8 @@
 Option Strict On
 
 Imports System.Text.RegularExpressions
-Imports GARTEDOR_DL_RESULTINFO
-Imports GARTEDOR_DL_SUPPORT
+Imports KDS_DL_RESULTINFO
+Imports KDS_DL_SUPPORT
 Imports System.Windows.Forms
 
 '**********************************************************************

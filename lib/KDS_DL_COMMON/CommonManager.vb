@@ -8,6 +8,40 @@ Imports System.Windows.Forms
 Public Class CommonManager
 
     ''' <summary>
+    ''' 利用者種別。利用者IDの先頭文字で決まる（CommonGlobalObject.UserKindと同じ値）。
+    ''' 呼出元ごとの別名は同じ種別を指す。
+    ''' </summary>
+    Public Enum UserKind
+        ''' <summary>未設定・判定不可</summary>
+        NONE = CommonGlobalObject.UserKind.NONE
+        ''' <summary>ISDN事業所利用者（J）：データは.dknファイル</summary>
+        ISDNJIGYOSYOUSER = CommonGlobalObject.UserKind.ISDNJIGYOSYOUSER
+        W = ISDNJIGYOSYOUSER
+        Admin = ISDNJIGYOSYOUSER
+        Riyosya = ISDNJIGYOSYOUSER
+        ''' <summary>インターネット事業所利用者（KJ）：メールボックスは利用者ID</summary>
+        IJIGYOSYOUSER = CommonGlobalObject.UserKind.IJIGYOSYOUSER
+        I = IJIGYOSYOUSER
+        User = IJIGYOSYOUSER
+        UserTsusho = IJIGYOSYOUSER
+        Daily = IJIGYOSYOUSER
+        Daijiko_D = IJIGYOSYOUSER
+        Ichiban = IJIGYOSYOUSER
+        Jigyosha = IJIGYOSYOUSER
+        USERKIND_B = IJIGYOSYOUSER
+        ''' <summary>介護支援専門員利用者・代理人（HD）：メールボックスは事業所番号ごと</summary>
+        DAIRININUSER = CommonGlobalObject.UserKind.DAIRININUSER
+        I_Group = DAIRININUSER
+        Passer = DAIRININUSER
+        UserHoumon = DAIRININUSER
+        Agent = DAIRININUSER
+        Agent_D = DAIRININUSER
+        Jigyosyo = DAIRININUSER
+        Kanrisya = DAIRININUSER
+        USERKIND_C = DAIRININUSER
+    End Enum
+
+    ''' <summary>
     ''' iniファイルの文字コード（Shift_JIS）。kernel32の代替(stubs/kernel32)も同じ文字コードで読み書きする。
     ''' </summary>
     Public Shared ReadOnly IniEncoding As Encoding = Encoding.GetEncoding(932)
@@ -96,6 +130,160 @@ Public Class CommonManager
             Return 2
         End If
         Return 0
+    End Function
+
+    ''' <summary>
+    ''' 利用者種別の判定（KJ:インターネット事業所、HD:代理人、J:ISDN事業所）
+    ''' </summary>
+    ''' <param name="sUserId">利用者ID（入力途中の文字列でもよい）</param>
+    Public Function UserKindGet(ByVal sUserId As String) As UserKind
+        If String.IsNullOrEmpty(sUserId) Then Return UserKind.NONE
+        If sUserId.StartsWith(CommonGlobalObject.INTERNET_JIGYOSYO_USER, StringComparison.Ordinal) Then Return UserKind.IJIGYOSYOUSER
+        If sUserId.StartsWith(CommonGlobalObject.INTERNET_DAIRININ_USER, StringComparison.Ordinal) Then Return UserKind.DAIRININUSER
+        If sUserId.StartsWith(CommonGlobalObject.ISDN_JIGYOSYO_USER, StringComparison.Ordinal) Then Return UserKind.ISDNJIGYOSYOUSER
+        Return UserKind.NONE
+    End Function
+
+    ''' <summary>
+    ''' 保存されたパスワードを戻す。保存値は、Shift_JISのバイトをキーの各バイトと順に排他的論理和した値の16進文字列。
+    ''' </summary>
+    ''' <param name="sXorHex">保存値</param>
+    ''' <param name="sKey">キー</param>
+    Public Function XorBack(ByVal sXorHex As String, ByVal sKey As String) As String
+        Dim key As Byte() = IniEncoding.GetBytes(sKey)
+        Dim data(sXorHex.Length \ 2 - 1) As Byte
+        For i As Integer = 0 To data.Length - 1
+            data(i) = CByte(Convert.ToInt32(sXorHex.Substring(i * 2, 2), 16) Xor key(i Mod key.Length))
+        Next
+        Return IniEncoding.GetString(data)
+    End Function
+
+    ''' <summary>
+    ''' 保存用の現在日時（yyyyMMddHHmmss）
+    ''' </summary>
+    Public Function SystemDateEdit() As String
+        Return DateTime.Now.ToString("yyyyMMddHHmmss")
+    End Function
+
+    ''' <summary>
+    ''' 保存日時の表示編集（yyyyMMddHHmmss → yyyy/MM/dd HH:mm:ss、yyyyMMdd → yyyy/MM/dd、"0"・空 → 空）
+    ''' </summary>
+    Public Function FormatDate(ByVal sDate As String) As String
+        Dim d As DateTime
+        If String.IsNullOrEmpty(sDate) OrElse sDate = "0" Then Return ""
+        If DateTime.TryParseExact(sDate, "yyyyMMddHHmmss", Nothing, Globalization.DateTimeStyles.None, d) Then Return d.ToString("yyyy/MM/dd HH:mm:ss")
+        If DateTime.TryParseExact(sDate, "yyyyMMdd", Nothing, Globalization.DateTimeStyles.None, d) Then Return d.ToString("yyyy/MM/dd")
+        Return sDate
+    End Function
+
+    ''' <summary>
+    ''' 年月の表示編集（yyyyMM → yyyy/MM、"0"・空 → 空）
+    ''' </summary>
+    Public Function FormatYM(ByVal sYM As String) As String
+        Dim d As DateTime
+        If String.IsNullOrEmpty(sYM) OrElse sYM = "0" Then Return ""
+        If DateTime.TryParseExact(sYM, "yyyyMM", Nothing, Globalization.DateTimeStyles.None, d) Then Return d.ToString("yyyy/MM")
+        Return sYM
+    End Function
+
+    ''' <summary>
+    ''' 保存されたドライブ付きのパスを、現在のインストール先のドライブに読み替える
+    ''' </summary>
+    Public Function ConvertDrivePath(ByVal sPath As String) As String
+        If String.IsNullOrEmpty(sPath) OrElse Not System.Text.RegularExpressions.Regex.IsMatch(sPath, "^[A-Za-z]:[\\/]") Then Return sPath
+        Return CommonGlobalObject.PATH_ROOT_KAIGO_D & sPath.Substring(3)
+    End Function
+
+    ''' <summary>
+    ''' パスをフォルダ（末尾の区切りなし）とファイル名に分ける
+    ''' </summary>
+    Public Sub FilePathNameGet(ByVal sFullPath As String, ByRef sFolder As String, ByRef sFileName As String)
+        sFolder = FilePathGet(sFullPath)
+        sFileName = FileNameGet(sFullPath)
+    End Sub
+
+    ''' <summary>パスのファイル名部分</summary>
+    Public Function FileNameGet(ByVal sFullPath As String) As String
+        Return sFullPath.Substring(LastSeparator(sFullPath) + 1)
+    End Function
+
+    ''' <summary>パスのフォルダ部分（末尾の区切りなし）</summary>
+    Public Function FilePathGet(ByVal sFullPath As String) As String
+        Return sFullPath.Substring(0, Math.Max(LastSeparator(sFullPath), 0))
+    End Function
+
+    ''' <summary>フォルダパスの末尾に区切り（\）を付ける</summary>
+    Public Function FilePathEdit(ByVal sFolder As String) As String
+        If sFolder.EndsWith("\") OrElse sFolder.EndsWith("/") Then Return sFolder
+        Return sFolder & "\"
+    End Function
+
+    ''' <summary>ファイル名を引用符で囲む</summary>
+    Public Function AddQuotesToFN(ByVal sFileName As String) As String
+        Return """" & sFileName & """"
+    End Function
+
+    ''' <summary>
+    ''' ファイルコピー（上書き）
+    ''' </summary>
+    ''' <returns>0:正常、1:失敗</returns>
+    Public Function FileCopy(ByVal sSrcFile As String, ByVal sDestFile As String) As Integer
+        Try
+            File.Copy(sSrcFile, sDestFile, True)
+            Return 0
+        Catch ex As Exception
+            Return 1
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' ファイル移動（移動先フォルダが無ければ作成し、同名ファイルは置き換える）
+    ''' </summary>
+    ''' <param name="sSrcFolder">移動元フォルダ（末尾\付き）</param>
+    ''' <param name="sDestFolder">移動先フォルダ（末尾\付き）</param>
+    ''' <param name="sFileName">ファイル名</param>
+    ''' <returns>正常ならTrue</returns>
+    Public Function FileMove(ByVal sSrcFolder As String, ByVal sDestFolder As String, ByVal sFileName As String) As Boolean
+        Try
+            Directory.CreateDirectory(sDestFolder)
+            Dim sDest As String = Path.Combine(sDestFolder, sFileName)
+            If File.Exists(sDest) Then File.Delete(sDest)
+            File.Move(Path.Combine(sSrcFolder, sFileName), sDest)
+            Return True
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' フォルダ削除（配下も含めて削除する）
+    ''' </summary>
+    ''' <returns>0:正常、1:失敗</returns>
+    Public Function FolderDelete(ByVal sFolder As String) As Integer
+        Try
+            If Directory.Exists(sFolder) Then Directory.Delete(sFolder, True)
+            Return 0
+        Catch ex As Exception
+            Return 1
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' フォルダが存在し、空であればTrue
+    ''' </summary>
+    Public Function FolderEmptyCheck(ByVal sFolder As String) As Boolean
+        Return Directory.Exists(sFolder) AndAlso Directory.GetFileSystemEntries(sFolder).Length = 0
+    End Function
+
+    ''' <summary>
+    ''' テキストファイル出力（Shift_JIS、上書き）
+    ''' </summary>
+    Public Sub OutputTextFile(ByVal sFilePath As String, ByVal sText As String)
+        File.WriteAllText(sFilePath, sText, IniEncoding)
+    End Sub
+
+    Private Shared Function LastSeparator(ByVal sPath As String) As Integer
+        Return sPath.LastIndexOfAny(New Char() {"\"c, "/"c})
     End Function
 
 #Region "iniファイル操作"

@@ -16,6 +16,8 @@ Public Class TestLayout
     Public ReadOnly WorkFolder As String = Path.Combine(Path.GetTempPath(), "kaigo_test_" & Guid.NewGuid().ToString("N"))
     Public ReadOnly LogFolder As String = Path.GetFullPath(Path.Combine(Application.StartupPath, "..", "Log"))
     Private ReadOnly logsBefore As New HashSet(Of String)
+    ' A mailbox folder of this test's own (MailBox\<folder>\ above the program).
+    Public ReadOnly MailBoxFolder As String = "T" & Guid.NewGuid().ToString("N").Substring(0, 12)
     Private ReadOnly created As New List(Of String)
     Private ReadOnly commonCreated As Boolean
 
@@ -28,13 +30,22 @@ Public Class TestLayout
         WriteFile(Path.Combine(Application.StartupPath, "Kaigo_D.ini"), "[OPTION]" & vbCrLf)
     End Sub
 
+    ' Puts a data file the program ships (005_KaigoD/src/config) into the program's config folder.
+    Public Sub ShipConfig(ByVal sFileName As String)
+        Directory.CreateDirectory(KDS_DL_COMMON.CommonGlobalObject.PATH_CONFIG)
+        Dim sPath As String = Path.Combine(KDS_DL_COMMON.CommonGlobalObject.PATH_CONFIG, sFileName)
+        If Not File.Exists(sPath) Then created.Add(sPath)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "shipped", "config", sFileName), sPath, True)
+    End Sub
+
     Public Function Common(ByVal sFileName As String) As String
         Return Path.Combine(CommonFolder, sFileName)
     End Function
 
-    Public Sub WriteFile(ByVal sPath As String, ByVal sText As String)
+    ' Ini files are Shift_JIS; other files name their encoding.
+    Public Sub WriteFile(ByVal sPath As String, ByVal sText As String, Optional ByVal encoding As Text.Encoding = Nothing)
         If Not File.Exists(sPath) Then created.Add(sPath)
-        File.WriteAllText(sPath, sText, KDS_DL_COMMON.CommonManager.IniEncoding)
+        File.WriteAllText(sPath, sText, If(encoding, KDS_DL_COMMON.CommonManager.IniEncoding))
     End Sub
 
     ' The error logs written since this layout was made.
@@ -52,5 +63,7 @@ Public Class TestLayout
         Next
         If commonCreated AndAlso Directory.GetFileSystemEntries(CommonFolder).Length = 0 Then Directory.Delete(CommonFolder)
         Directory.Delete(WorkFolder, True)
+        Dim sMailBox As String = Path.Combine(KDS_DL_COMMON.CommonGlobalObject.PATH_MAILBOX, MailBoxFolder)
+        If Directory.Exists(sMailBox) Then Directory.Delete(sMailBox, True)
     End Sub
 End Class
