@@ -9,8 +9,8 @@ Public Module MDZ88888
 
 #Region "既定ブラウザ取得関数で使用するパラメータ"
     Public Const FILE_COMMON As String = "Common"
-    Public Const FILE_BROWSER_INI_NAME As String = "GARTEDOR_Browser.ini"
-    Public Const FILE_BROWSERCONFIG_INI_NAME As String = "GARTEDOR_BrowserConfig.ini"
+    Public Const FILE_BROWSER_INI_NAME As String = "KDS_Browser.ini"
+    Public Const FILE_BROWSERCONFIG_INI_NAME As String = "KDS_BrowserConfig.ini"
     Public Const SCTION_BROWSERSET As String = "Browser"
     Public Const SCTION_CODENAME As String = "CodeName"
     Public Const KEY_BROWSER As String = "Browser"
@@ -271,9 +271,9 @@ Public Module MDZ88888
             If stbrowser.Contains("既定ブラウザ") Then
                 GFnc_Message("ED9931", "既定ブラウザ" & "が起動できません。" & vbCrLf & "介護伝送ソフトヘルプデスクにご連絡ください。", MessageBoxDefaultButton.Button1)
             ElseIf stbrowser.Contains("0005") Then
-                GFnc_Message("ED9932", "GARTEDOR_Browser.iniファイルが見つかりません。" & vbCrLf & "介護伝送ソフトヘルプデスクにご連絡ください。", MessageBoxDefaultButton.Button1)
+                GFnc_Message("ED9932", "KDS_Browser.iniファイルが見つかりません。" & vbCrLf & "介護伝送ソフトヘルプデスクにご連絡ください。", MessageBoxDefaultButton.Button1)
             ElseIf stbrowser.Contains("0006") Then
-                GFnc_Message("ED9933", "GARTEDOR_BrowserConfig.iniファイルが見つかりません。" & vbCrLf & "介護伝送ソフトヘルプデスクにご連絡ください。", MessageBoxDefaultButton.Button1)
+                GFnc_Message("ED9933", "KDS_BrowserConfig.iniファイルが見つかりません。" & vbCrLf & "介護伝送ソフトヘルプデスクにご連絡ください。", MessageBoxDefaultButton.Button1)
             Else
                 GFnc_Message("ED9931", stbrowser.Split(","c)(1) & "が起動できません。" & vbCrLf & "介護伝送ソフトヘルプデスクにご連絡ください。", MessageBoxDefaultButton.Button1)
             End If
