@@ -32,6 +32,27 @@ Public Class NotificationDaoTests
     End Sub
 
     <Fact>
+    Public Sub NotificationOpen_opens_KaigoHelpURL_IDX()
+        Using layout As New TestLayout
+            layout.Ship("KDS_Constant.ini", "KDS_Browser.ini", "KDS_BrowserConfig.ini")
+
+            Dim result = New NORVERO.NotificationDao().NotificationOpen()
+
+            Assert.True(result.Result, result.ErrorMessage)
+            Assert.Equal("xdg-open" & vbTab & "http://127.0.0.1:8080/help/notice.html", layout.Opened())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GFnc_Browser_SUPPORT_gives_the_browser_name_and_its_file_version()
+        Using layout As New TestLayout
+            layout.WriteFile(layout.Common("KDS_Browser.ini"), "[Browser]" & vbCrLf & "Browser=STUB" & vbCrLf)
+            layout.WriteFile(layout.Common("KDS_BrowserConfig.ini"), "[CodeName]" & vbCrLf & "STUB=StubBrowser" & vbCrLf)
+            Assert.Equal("StubBrowser(Ver.1.2.3.0)", NORVERO.MDZ88888.GFnc_Browser("SUPPORT"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub HPUpdateDateGet_without_KDS_Constant_ini_gives_EC9901()
         Using layout As New TestLayout
             Dim result = New NORVERO.NotificationDao().HPUpdateDateGet()

@@ -7,7 +7,8 @@ Imports Xunit
 ''' <summary>
 ''' The libraries read their settings relative to the running program: Common\ two folders above it
 ''' and Kaigo_D.ini beside it. Under the test runner that program is the test host, so each test lays
-''' the files out there and takes them away again.
+''' the files out there and takes them away again. The stand-in programs in stubs/ (run stubs/registry.sh
+''' first) record what they were asked to open into a file of the test's own.
 ''' </summary>
 Public Class TestLayout
     Implements IDisposable
@@ -15,6 +16,9 @@ Public Class TestLayout
     Public ReadOnly CommonFolder As String = Path.GetFullPath(Path.Combine(Application.StartupPath, "..", "..", "Common"))
     Public ReadOnly WorkFolder As String = Path.Combine(Path.GetTempPath(), "kaigo_test_" & Guid.NewGuid().ToString("N"))
     Public ReadOnly LogFolder As String = Path.GetFullPath(Path.Combine(Application.StartupPath, "..", "Log"))
+    Public Shared ReadOnly Repository As String = GetType(TestLayout).Assembly.GetCustomAttributes(GetType(Reflection.AssemblyMetadataAttribute), False).
+        Cast(Of Reflection.AssemblyMetadataAttribute)().First(Function(a) a.Key = "Repository").Value
+    Public ReadOnly RecordFile As String = Path.Combine(WorkFolder, "opened.txt")
     Private ReadOnly logsBefore As New HashSet(Of String)
     Private ReadOnly created As New List(Of String)
     Private ReadOnly commonCreated As Boolean
@@ -26,7 +30,33 @@ Public Class TestLayout
         logsBefore.UnionWith(NewLogs())
         '介護伝送ソフトとして動く（エラーはメッセージでなくログに出る）
         WriteFile(Path.Combine(Application.StartupPath, "Kaigo_D.ini"), "[OPTION]" & vbCrLf)
+        'Process.Start of a file or URL runs xdg-open from PATH: the stand-in's comes first
+        Environment.SetEnvironmentVariable("STUBS_RECORD", RecordFile)
+        Dim xdgOpen = Path.Combine(Repository, "stubs", "xdg-open")
+        If Not Environment.GetEnvironmentVariable("PATH").StartsWith(xdgOpen & ":") Then
+            Environment.SetEnvironmentVariable("PATH", xdgOpen & ":" & Environment.GetEnvironmentVariable("PATH"))
+        End If
     End Sub
+
+    ' Copies settings files as they ship in the repository's Common\ folder.
+    Public Sub Ship(ByVal ParamArray names() As String)
+        For Each name In names
+            If Not File.Exists(Common(name)) Then created.Add(Common(name))
+            File.Copy(Path.Combine(Repository, "Common", name), Common(name), True)
+        Next
+    End Sub
+
+    ' What the stand-in programs recorded, one line each; they run in processes of their own, so this waits for a line.
+    Public Function Opened() As String
+        Dim watch = Stopwatch.StartNew()
+        While watch.Elapsed.TotalSeconds < 30
+            If File.Exists(RecordFile) AndAlso File.ReadAllText(RecordFile).EndsWith(vbLf) Then
+                Return File.ReadAllText(RecordFile).TrimEnd(CChar(vbLf))
+            End If
+            Threading.Thread.Sleep(100)
+        End While
+        Return ""
+    End Function
 
     Public Function Common(ByVal sFileName As String) As String
         Return Path.Combine(CommonFolder, sFileName)
