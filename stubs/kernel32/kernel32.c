@@ -14,6 +14,12 @@
  * 戻す文字列は呼出元のバッファの大きさ nSize（バイト）に収まるように切り詰め、NUL で終え、写した数を返す。
  * Windows のパス区切り(\)は / として扱う。
  * win.ini の場所は環境変数 KERNEL32_WIN_INI（既定は ~/.config/win.ini）。
+ *
+ * Mono（6.8）での Declare の文字列の渡り方（確かめた結果）:
+ *   ByVal String は書き戻せる文字列(VBByRefStr)として UTF-8 のバッファで渡り、呼出後に元の文字数と同じバイト数から
+ *   文字列が作り直される（settle を参照。日本語を含む入力を変数で渡すと、その変数には先頭の文字だけが残る）。
+ *   ByRef String（AnsiBStr）は Mono が扱えず、呼ぶ前に MarshalDirectiveException になる（005 PCPP01 の GetProfileStringA）。
+ *   ByVal String に Nothing を渡すと、呼出後に NullReferenceException になる。
  */
 #include <errno.h>
 #include <iconv.h>
