@@ -584,6 +584,9 @@ Public Module PDZ10000
                     ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, _
                     ByVal cy As Integer, ByVal wFlags As Integer) As Integer
 
+    Public Const SWP_NOSIZE As Integer = &H1
+    Public Const SWP_NOMOVE As Integer = &H2
+
     '' IE
     Public Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd_ As Integer) As Integer
     ''' <summary>

@@ -1112,6 +1112,14 @@ Friend Class clsDenso3
     ''' <summary>
     ''' Stored as "1"; setting False writes nothing, so a stored 1 is kept.
     ''' </summary>
+    ''' <summary>
+    ''' 再送のとき True（[REGIST] RETRY = "1"）
+    ''' </summary>
+    Public ReadOnly Property Regist_reTRY() As Boolean
+        Get
+            Return subGetProfile(LS_SEC_REGIST, "RETRY", "", Ls_DknFile) = "1"
+        End Get
+    End Property
     Public Property Regist_CsvErr() As Boolean
         Get
             If subGetProfile(LS_SEC_REGIST, LS_KEY_CSVERR, "", Ls_DknFile) = "1" Then

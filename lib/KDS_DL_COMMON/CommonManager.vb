@@ -159,6 +159,21 @@ Public Class CommonManager
     End Function
 
     ''' <summary>
+    ''' パスワードを保存値にする（XorBackの逆）
+    ''' </summary>
+    ''' <param name="sPlain">パスワード</param>
+    ''' <param name="sKey">キー</param>
+    Public Function XorEncode(ByVal sPlain As String, ByVal sKey As String) As String
+        Dim key As Byte() = IniEncoding.GetBytes(sKey)
+        Dim data As Byte() = IniEncoding.GetBytes(sPlain)
+        Dim sb As New StringBuilder
+        For i As Integer = 0 To data.Length - 1
+            sb.Append((data(i) Xor key(i Mod key.Length)).ToString("X2"))
+        Next
+        Return sb.ToString()
+    End Function
+
+    ''' <summary>
     ''' 保存用の現在日時（yyyyMMddHHmmss）
     ''' </summary>
     Public Function SystemDateEdit() As String

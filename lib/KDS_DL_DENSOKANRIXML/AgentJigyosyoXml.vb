@@ -28,6 +28,21 @@ Public Class AgentJigyosyoXml
                                         a.Elements("事業所番号").Any(Function(e) e.Value = sJigyosyoNo))
     End Function
 
+    ''' <summary>
+    ''' 代理人の事業所番号を保存する（空なら代理人を削除する）
+    ''' </summary>
+    ''' <param name="sUserId">代理人の利用者ID</param>
+    ''' <param name="lstJigyosyoNo">事業所番号</param>
+    Public Sub SubSetAgentJigyosyoNo(ByVal sUserId As String, ByVal lstJigyosyoNo As List(Of String))
+        Dim doc As XDocument = If(File.Exists(sFilePath), XDocument.Load(sFilePath), New XDocument(New XElement("代理人事業所")))
+        doc.Root.Elements("代理人").Where(Function(a) CStr(a.Attribute("ユーザID")) = sUserId).Remove()
+        If lstJigyosyoNo.Count > 0 Then
+            doc.Root.Add(New XElement("代理人", New XAttribute("ユーザID", sUserId), lstJigyosyoNo.Select(Function(no) New XElement("事業所番号", no))))
+        End If
+        Directory.CreateDirectory(Path.GetDirectoryName(sFilePath))
+        doc.Save(sFilePath)
+    End Sub
+
     Private Function Agents() As IEnumerable(Of XElement)
         If Not File.Exists(sFilePath) Then Return Enumerable.Empty(Of XElement)()
         Return XDocument.Load(sFilePath).Root.Elements("代理人")

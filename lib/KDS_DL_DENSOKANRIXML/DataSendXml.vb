@@ -126,6 +126,8 @@ Public Class DataSendXmlCancelDataEntity
     Public CMidokuFlg As New DataXmlItem("未読フラグ")
     Public CDeleteFlag As New DataXmlItem(DataXmlFile.DELETE_FLAG)
     Public CDeleteDate As New DataXmlItem("削除日時")
+    ''' <summary>取消（一覧で伝送の行と同じく参照される。取消データでは空）</summary>
+    Public Cancel As New DataXmlItem("取消")
 
     Public Sub New()
         MyBase.New("取消データ")

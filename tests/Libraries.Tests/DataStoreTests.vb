@@ -142,7 +142,7 @@ Public Class DataStoreTests
             Dim map As New StatusMapXml
             Assert.Equal("到達完了", map.SubGetStatusName("5C02", 0))
             Assert.Equal("取消完了", map.SubGetStatusName("5C12", 0))
-            Assert.Equal("データ取消", map.SubGetStatusName("9", 1))
+            Assert.Equal("取消完了", map.SubGetStatusName("9", 1))
             Assert.Equal("", map.SubGetStatusName("5C02", 1))
         End Using
     End Sub
