@@ -23,6 +23,7 @@ Public Class TestLayout
     ' A mailbox folder of this test's own (MailBox\<folder>\ above the program).
     Public ReadOnly MailBoxFolder As String = "T" & Guid.NewGuid().ToString("N").Substring(0, 12)
     Private ReadOnly created As New List(Of String)
+    Private ReadOnly createdFolders As New List(Of String)
     Private ReadOnly commonCreated As Boolean
 
     Public Sub New()
@@ -47,6 +48,23 @@ Public Class TestLayout
         If Not File.Exists(sPath) Then created.Add(sPath)
         File.Copy(Path.Combine(Repository, "005_KaigoD", "src", "config", sFileName), sPath, True)
     End Sub
+
+    ' Puts a file the program ships beside it (005_KaigoD/src) beside the test host.
+    Public Sub ShipProgram(ByVal sFileName As String)
+        Dim sPath As String = Path.Combine(Application.StartupPath, sFileName)
+        If Not File.Exists(sPath) Then created.Add(sPath)
+        File.Copy(Path.Combine(Repository, "005_KaigoD", "src", sFileName), sPath, True)
+    End Sub
+
+    ' A folder of the program's root (StartupPath\..\<name>); taken away again when this layout made it.
+    Public Function ProgramFolder(ByVal sName As String) As String
+        Dim sPath As String = Path.GetFullPath(Path.Combine(Application.StartupPath, "..", sName))
+        If Not Directory.Exists(sPath) Then
+            Directory.CreateDirectory(sPath)
+            createdFolders.Add(sPath)
+        End If
+        Return sPath
+    End Function
 
     ' Copies settings files as they ship in the repository's Common\ folder.
     Public Sub Ship(ByVal ParamArray names() As String)
@@ -93,7 +111,64 @@ Public Class TestLayout
         Next
         If commonCreated AndAlso Directory.GetFileSystemEntries(CommonFolder).Length = 0 Then Directory.Delete(CommonFolder)
         Directory.Delete(WorkFolder, True)
+        For Each s In createdFolders
+            If Directory.Exists(s) Then Directory.Delete(s, True)
+        Next
         Dim sMailBox As String = Path.Combine(KDS_DL_COMMON.CommonGlobalObject.PATH_MAILBOX, MailBoxFolder)
         If Directory.Exists(sMailBox) Then Directory.Delete(sMailBox, True)
+    End Sub
+End Class
+
+''' <summary>
+''' The download server and the home page are not rebuilt: a test serves the files it needs on 127.0.0.1
+''' (path → content, other paths 404, each answer with Last-Modified when set) and sees what was asked for.
+''' </summary>
+Public Class TestServer
+    Implements IDisposable
+
+    Public ReadOnly Files As New Dictionary(Of String, Byte())
+    Public ReadOnly Requested As New List(Of String)
+    Public LastModified As DateTime
+    Public ReadOnly Url As String = "http://127.0.0.1:" & FreePort() & "/"
+    Private ReadOnly listener As New Net.HttpListener
+
+    Public Sub New()
+        listener.Prefixes.Add(Url)
+        listener.Start()
+        listener.BeginGetContext(AddressOf Answer, Nothing)
+    End Sub
+
+    Private Sub Answer(ByVal ar As IAsyncResult)
+        Dim ctx As Net.HttpListenerContext
+        Try
+            ctx = listener.EndGetContext(ar)
+        Catch ex As Exception
+            Return 'stopped
+        End Try
+        listener.BeginGetContext(AddressOf Answer, Nothing)
+        Dim body As Byte() = Nothing
+        SyncLock Requested
+            Requested.Add(ctx.Request.Url.AbsolutePath)
+        End SyncLock
+        If Files.TryGetValue(ctx.Request.Url.AbsolutePath, body) Then
+            If LastModified <> Nothing Then ctx.Response.Headers.Add("Last-Modified", LastModified.ToString("R"))
+            ctx.Response.OutputStream.Write(body, 0, body.Length)
+        Else
+            ctx.Response.StatusCode = 404
+        End If
+        ctx.Response.Close()
+    End Sub
+
+    ' A port nothing listens on.
+    Public Shared Function FreePort() As Integer
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start()
+        Dim port = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+        l.Stop()
+        Return port
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        listener.Close()
     End Sub
 End Class

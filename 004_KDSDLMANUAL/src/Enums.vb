@@ -1,0 +1,16 @@
+''' <summary>
+''' 列挙体
+''' </summary>
+Public Class Enums
+
+    ''' <summary>
+    ''' ダウンロード種別（プログラム更新・マニュアル更新に渡す）
+    ''' </summary>
+    Public Enum DlKind
+        ''' <summary>
+        ''' 介護伝送ソフト。起動時のプログラム更新チェック（MDZ00000）は同じ値を 8 と書いて渡す。
+        ''' </summary>
+        Kds = 8
+    End Enum
+
+End Class
