@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 Imports System.IO
 
 Imports KDS_DL_COMMON.CommonGlobalObject
-Imports GARTEDOR_BL_SEND
+Imports KDS_BL_SEND
 Imports KDS_DL_COMMON
 Imports KDS_DL_SUPPORT
 Imports KDS_DL_USERINFO

@@ -2075,7 +2075,7 @@ Public Class DataReceiveManager
 
             FileOpen(iFile, infoFilePath, OpenMode.Input)
 
-            While Not EOF(1)
+            While Not EOF(iFile)
                 If ii = 1 Then
                     ' The stylesheet line is inserted after the first input line, so an XML
                     ' declaration on line one stays first. The href climbs five folders from
@@ -2246,7 +2246,7 @@ Public Class DataReceiveManager
     ''' </summary>
     Public Function WaitForAutoReceiveMutex() As Mutex
 
-        Dim syohoMutex As Mutex = New Mutex(False, "KokuhoChuokaiKaigoDensoSoftAutoReceive")
+        Dim syohoMutex As Mutex = New Mutex(False, "TorneLixKaigoDensoSoftAutoReceive")
         Dim getMutex As Boolean = False
 
         While getMutex = False

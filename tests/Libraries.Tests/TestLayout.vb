@@ -24,6 +24,9 @@ Public Class TestLayout
     Public ReadOnly MailBoxFolder As String = "T" & Guid.NewGuid().ToString("N").Substring(0, 12)
     Private ReadOnly created As New List(Of String)
     Private ReadOnly commonCreated As Boolean
+    ' The claims server behind the stand-in of the claim-transmission API (stubs/DensoSeikyuAPI): a folder of this test's own.
+    Public ReadOnly ServerFolder As String = Path.Combine(WorkFolder, "server")
+    Private ReadOnly createdFolders As New List(Of String)
 
     Public Sub New()
         commonCreated = Not Directory.Exists(CommonFolder)
@@ -34,6 +37,7 @@ Public Class TestLayout
         WriteFile(Path.Combine(Application.StartupPath, "Kaigo_D.ini"), "[OPTION]" & vbCrLf)
         'Process.Start of a file or URL runs xdg-open from PATH: the stand-in's comes first
         Environment.SetEnvironmentVariable("STUBS_RECORD", RecordFile)
+        Environment.SetEnvironmentVariable("DENSOSEIKYU_API_SERVER", ServerFolder)
         Dim xdgOpen = Path.Combine(Repository, "stubs", "xdg-open")
         If Not Environment.GetEnvironmentVariable("PATH").StartsWith(xdgOpen & ":") Then
             Environment.SetEnvironmentVariable("PATH", xdgOpen & ":" & Environment.GetEnvironmentVariable("PATH"))
@@ -84,7 +88,30 @@ Public Class TestLayout
         Return Directory.GetFiles(LogFolder, "Error*.log").Where(Function(f) Not logsBefore.Contains(f)).ToList()
     End Function
 
+    ' An office user (KJ + its office number) whose password the claims server holds, with its mailbox laid out as
+    ' the program's user settings make it (FDA02003). The mailbox, and what the send and the receive put beside it
+    ' (Backup\<user>, Datasend\<user>, Datarcv\<office>), go again with the layout.
+    Public Function OfficeUser() As KDS_DL_USERINFO.UserInfoEntity
+        Dim sOffice As String = "13" & (Guid.NewGuid().GetHashCode() And &H7FFFFFFF).ToString("00000000").Substring(0, 8)
+        Dim user As New KDS_DL_USERINFO.UserInfoEntity With {
+            .UserID = "KJ" & sOffice, .JigyosyoNo = sOffice, .TodofukenNo = "13", .Password = "pw" & Guid.NewGuid().ToString("N")}
+        Directory.CreateDirectory(Path.Combine(ServerFolder, "users", user.UserID))
+        File.WriteAllText(Path.Combine(ServerFolder, "users", user.UserID, "password.txt"), user.Password)
+        For Each sSub In {"ContactBody", "ContactpBody", Path.Combine("Attachment", "ResultAttach"), Path.Combine("Attachment", "ContactAttach"),
+                          Path.Combine("Attachment", "ContactpAttach"), Path.Combine("Attachment", "RegistAttach")}
+            Directory.CreateDirectory(Path.Combine(KDS_DL_COMMON.CommonGlobalObject.PATH_MAILBOX, user.UserID, sSub))
+        Next
+        createdFolders.AddRange({Path.Combine(KDS_DL_COMMON.CommonGlobalObject.PATH_MAILBOX, user.UserID),
+                                 Path.Combine(KDS_DL_COMMON.CommonGlobalObject.PATH_BACKUP, user.UserID),
+                                 Path.Combine(KDS_DL_COMMON.CommonGlobalObject.PATH_DATASEND, user.UserID),
+                                 Path.Combine(KDS_DL_COMMON.CommonGlobalObject.PATH_DATARCV, sOffice)})
+        Return user
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        For Each s In createdFolders
+            If Directory.Exists(s) Then Directory.Delete(s, True)
+        Next
         For Each s In NewLogs()
             File.Delete(s)
         Next

@@ -1,0 +1,35 @@
+Imports System.IO
+Imports Xunit
+
+Public Class MDZ66666Tests
+
+    <Fact>
+    Public Sub ZipCheck_lists_the_entries_and_a_pdf_wins_over_an_xcp()
+        Using layout As New TestLayout
+            Dim sZip = Path.Combine(layout.WorkFolder, "attach.zip")
+            DataReceiveManagerTests.MakeZip(sZip, "a.xcp", "x", "b.PDF", "p")
+            Dim names As New List(Of String)
+            Dim sExt As String = Nothing
+
+            Assert.True(OBDARIX.MDZ66666.ZipCheck(sZip, names, sExt))
+
+            Assert.Equal({"a.xcp", "b.PDF"}, names)
+            Assert.Equal(".PDF", sExt)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ZipUnzip_unpacks_beside_the_archive_and_removes_it()
+        Using layout As New TestLayout
+            Dim sZip = Path.Combine(layout.WorkFolder, "attach.zip")
+            DataReceiveManagerTests.MakeZip(sZip, "a.pdf", "p")
+
+            Assert.True(OBDARIX.MDZ66666.ZipUnzip(sZip, Path.Combine(layout.WorkFolder, "elsewhere")))
+
+            Assert.Equal("p", File.ReadAllText(Path.Combine(layout.WorkFolder, "a.pdf")))
+            Assert.False(File.Exists(sZip))
+            Assert.False(Directory.Exists(Path.Combine(layout.WorkFolder, "elsewhere")))
+        End Using
+    End Sub
+
+End Class
