@@ -73,6 +73,46 @@ Friend Module ApiServer
         Return New MemoryStream(File.ReadAllBytes(sFile))
     End Function
 
+    ''' <summary>
+    ''' 結果ファイル（位置0のMemoryStream、結果が無ければNothing）。結果のフォルダの kekka.txt（kindCode、syoriDate、
+    ''' tenkenKekka、errorCode、gaibuErrorCode、yosikiError）から作る interface.xml をルートに置き、
+    ''' フォルダのほかのファイルを同じ階層で入れたzip。
+    ''' </summary>
+    ''' <param name="sFolder">結果のフォルダ</param>
+    ''' <param name="sEntryPrefix">ほかのファイルを入れるzipの中のフォルダ（空ならルート）</param>
+    Friend Function ResultZip(ByVal sFolder As String, ByVal sEntryPrefix As String) As MemoryStream
+        Dim sKekka As String = Path.Combine(sFolder, "kekka.txt")
+        If Not File.Exists(sKekka) Then Return Nothing
+        Dim kekka As Dictionary(Of String, String) = ReadValues(sKekka)
+        Dim files As List(Of String) = Directory.GetFiles(sFolder, "*", SearchOption.AllDirectories).
+            Where(Function(f) f <> sKekka).OrderBy(Function(f) f, StringComparer.Ordinal).ToList()
+        Dim entryNames As List(Of String) = files.Select(Function(f) sEntryPrefix & f.Substring(sFolder.Length + 1).Replace(Path.DirectorySeparatorChar, "/"c)).ToList()
+
+        '受信したファイルの説明（TransmitInfo.txt は伝送ソフトが別に扱うので一覧に入れない）
+        Dim ifXml As New XElement("interface",
+            New XElement("種別コード", Value(kekka, "kindCode")),
+            New XElement("処理日時", Value(kekka, "syoriDate")),
+            New XElement("点検結果", Value(kekka, "tenkenKekka")),
+            New XElement("エラーコード", Value(kekka, "errorCode")),
+            New XElement("外部エラーコード", Value(kekka, "gaibuErrorCode")),
+            New XElement("様式エラー", Value(kekka, "yosikiError")),
+            New XElement("添付ファイル一覧", entryNames.Where(Function(n) Not n.EndsWith("TransmitInfo.txt")).Select(Function(n) New XElement("ファイル名", n))))
+
+        Dim ms As New MemoryStream
+        Using zip As New ZipArchive(ms, ZipArchiveMode.Create, True)
+            Using es As Stream = zip.CreateEntry("interface.xml").Open()
+                Call New XDocument(New XDeclaration("1.0", "utf-8", Nothing), ifXml).Save(es)
+            End Using
+            For i As Integer = 0 To files.Count - 1
+                Using es As Stream = zip.CreateEntry(entryNames(i)).Open(), fs As New FileStream(files(i), FileMode.Open, FileAccess.Read)
+                    fs.CopyTo(es)
+                End Using
+            Next
+        End Using
+        ms.Position = 0
+        Return ms
+    End Function
+
     ''' <summary>フォルダのファイル（名前順、フォルダが無ければ空）</summary>
     Friend Function FilesIn(ByVal sFolder As String) As String()
         If Not Directory.Exists(sFolder) Then Return New String() {}

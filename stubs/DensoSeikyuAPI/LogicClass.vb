@@ -6,7 +6,8 @@ Namespace LogicClass
 
     ''' <summary>
     ''' 署名送信（請求ファイルの送信、取消依頼、状態・点検結果・取消結果の取得）
-    ''' claims\&lt;到達番号&gt;\claim.txt に請求1件、soshin\ に送られたファイル、tenken\ に点検結果、torikeshi\ に取消結果。
+    ''' claims\&lt;到達番号&gt;\claim.txt に請求1件、soshin\ に送られたファイル、tenken\ に点検結果、torikeshi\ に取消結果
+    ''' （どちらも kekka.txt があれば結果あり。ApiServer.ResultZip）。
     ''' </summary>
     Public Class ShomeiLogic
 
@@ -102,7 +103,7 @@ Namespace LogicClass
         End Function
 
         ''' <summary>
-        ''' 署名送信点検結果取得: 請求の点検結果ファイル（tenken\ の最初の1件、無ければNothing）
+        ''' 署名送信点検結果取得: 請求の点検結果ファイル &lt;到達番号&gt;.zip（tenken\ から作る。無ければNothing）
         ''' </summary>
         ''' <param name="totatsuNo">到達番号</param>
         ''' <param name="userId">利用者ID</param>
@@ -111,16 +112,13 @@ Namespace LogicClass
             If rslt IsNot Nothing Then Return rslt
             rslt = New ResultClass.ShomeiTenkenResult
 
-            Dim files As String() = FilesIn(ServerPath("claims", totatsuNo, "tenken"))
-            If files.Length > 0 Then
-                rslt.tenkenKekka = FileStreamOf(files(0))
-                rslt.tenkenKekkaFileName = Path.GetFileName(files(0))
-            End If
+            rslt.tenkenKekka = ResultZip(ServerPath("claims", totatsuNo, "tenken"), "")
+            If rslt.tenkenKekka IsNot Nothing Then rslt.tenkenKekkaFileName = totatsuNo & ".zip"
             Return rslt
         End Function
 
         ''' <summary>
-        ''' 署名送信取消結果取得: 請求の取消結果ファイル（torikeshi\ のすべて）
+        ''' 署名送信取消結果取得: 請求の取消結果ファイル &lt;到達番号&gt;.zip（torikeshi\ から作る。無ければ0件）
         ''' </summary>
         ''' <param name="totatsuNo">到達番号</param>
         ''' <param name="option1">呼出元はNothingを渡す（使わない）</param>
@@ -130,17 +128,18 @@ Namespace LogicClass
             If rslt IsNot Nothing Then Return rslt
             rslt = New ResultClass.ShomeiTorikeshiKekkaResult
 
-            For Each sFile As String In FilesIn(ServerPath("claims", totatsuNo, "torikeshi"))
-                rslt.torikeshiKekkaInfoList.Add(New ResultClass.TorikeshiKekkaInfo With {
-                    .torikeshiKekka = FileStreamOf(sFile), .torikeshiKekkaFileName = Path.GetFileName(sFile)})
-            Next
+            Dim ms As MemoryStream = ResultZip(ServerPath("claims", totatsuNo, "torikeshi"), "")
+            If ms IsNot Nothing Then
+                rslt.torikeshiKekkaInfoList.Add(New ResultClass.TorikeshiKekkaInfo With {.torikeshiKekka = ms, .torikeshiKekkaFileName = totatsuNo & ".zip"})
+            End If
             Return rslt
         End Function
 
     End Class
 
     ''' <summary>
-    ''' 通知文書（審査・支払の通知）。offices\&lt;事業所番号&gt;\tsuchi\&lt;処理対象年月&gt;\&lt;通知番号&gt;.&lt;拡張子&gt; が通知1件。
+    ''' 通知文書（審査・支払の通知）。offices\&lt;事業所番号&gt;\tsuchi\&lt;通知番号&gt;\ が通知1件: kekka.txt（shoriTaishoNengetsu、
+    ''' syoriDate ほか）と &lt;種別コード&gt;\&lt;ファイル&gt;。
     ''' </summary>
     Public Class TsuchiBunshoLogic
 
@@ -158,21 +157,22 @@ Namespace LogicClass
             If rslt IsNot Nothing Then Return rslt
             rslt = New ResultClass.TsuchiBunshoListResult
 
-            For Each sFile As String In Notices(jigyoshoNo)
-                Dim sNo As String = Path.GetFileNameWithoutExtension(sFile)
+            For Each sFolder As String In Notices(jigyoshoNo)
+                Dim sNo As String = Path.GetFileName(sFolder)
                 If Not String.IsNullOrEmpty(fromNo) Then
                     '桁をそろえて比べる
                     Dim iLen As Integer = Math.Max(sNo.Length, fromNo.Length)
                     If String.CompareOrdinal(sNo.PadLeft(iLen, "0"c), fromNo.PadLeft(iLen, "0"c)) < 0 Then Continue For
                 End If
                 rslt.tsuchiBunshoInfoList.Add(New ResultClass.TsuchiBunshoInfo With {
-                    .tsuchiBunshoNo = sNo, .shoriTaishoNengetsu = Path.GetFileName(Path.GetDirectoryName(sFile))})
+                    .tsuchiBunshoNo = sNo, .shoriTaishoNengetsu = Value(ReadValues(Path.Combine(sFolder, "kekka.txt")), "shoriTaishoNengetsu")})
             Next
             Return rslt
         End Function
 
         ''' <summary>
-        ''' 通知文書ファイルダウンロード: 指定の通知の各ファイルを1つにまとめた .kcps（無ければNothing）
+        ''' 通知文書ファイルダウンロード: 指定の通知ごとの &lt;通知番号&gt;.zip（ApiServer.ResultZip、ファイルは &lt;処理対象年月&gt;/&lt;種別コード&gt;/ の下）
+        ''' を1つにまとめた .kcps（無ければNothing）
         ''' </summary>
         ''' <param name="jigyoshoNo">事業所番号</param>
         ''' <param name="todofukenNo">都道府県番号</param>
@@ -184,14 +184,14 @@ Namespace LogicClass
             If rslt IsNot Nothing Then Return rslt
             rslt = New ResultClass.TsuchiBunshoFileResult
 
-            Dim files As List(Of String) = Notices(jigyoshoNo).Where(Function(f) numbers.Contains(Path.GetFileNameWithoutExtension(f))).ToList()
-            If files.Count = 0 Then Return rslt
+            Dim folders As List(Of String) = Notices(jigyoshoNo).Where(Function(f) numbers.Contains(Path.GetFileName(f))).ToList()
+            If folders.Count = 0 Then Return rslt
             Dim ms As New MemoryStream
             Using zip As New ZipArchive(ms, ZipArchiveMode.Create, True)
-                For Each sFile As String In files
-                    Using es As Stream = zip.CreateEntry(Path.GetFileName(sFile)).Open()
-                        Dim bytes As Byte() = File.ReadAllBytes(sFile)
-                        es.Write(bytes, 0, bytes.Length)
+                For Each sFolder As String In folders
+                    Dim sMonth As String = Value(ReadValues(Path.Combine(sFolder, "kekka.txt")), "shoriTaishoNengetsu")
+                    Using es As Stream = zip.CreateEntry(Path.GetFileName(sFolder) & ".zip").Open(), notice As MemoryStream = ResultZip(sFolder, sMonth & "/")
+                        notice.CopyTo(es)
                     End Using
                 Next
             End Using
@@ -201,12 +201,12 @@ Namespace LogicClass
             Return rslt
         End Function
 
-        ' 事業所の通知文書のファイル（通知番号順）
+        ' 事業所の通知文書のフォルダ（kekka.txt のあるもの、通知番号順）
         Private Shared Function Notices(ByVal sJigyoshoNo As String) As List(Of String)
             Dim sFolder As String = ServerPath("offices", If(sJigyoshoNo, ""), "tsuchi")
             If String.IsNullOrEmpty(sJigyoshoNo) OrElse Not Directory.Exists(sFolder) Then Return New List(Of String)
-            Return Directory.GetFiles(sFolder, "*", SearchOption.AllDirectories).
-                OrderBy(Function(f) Path.GetFileNameWithoutExtension(f), StringComparer.Ordinal).ToList()
+            Return Directory.GetDirectories(sFolder).Where(Function(f) File.Exists(Path.Combine(f, "kekka.txt"))).
+                OrderBy(Function(f) Path.GetFileName(f), StringComparer.Ordinal).ToList()
         End Function
 
     End Class

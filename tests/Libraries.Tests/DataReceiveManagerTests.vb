@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.IO.Compression
 Imports KDS_DL_DENSOKANRIXML
 Imports KDS_DL_USERINFO
 Imports Xunit
@@ -10,24 +9,16 @@ Public Class DataReceiveManagerTests
         Return New Dictionary(Of String, String) From {{sKey, sValue}}
     End Function
 
-    ' A zip of (entry name, text) pairs, the texts in UTF-8.
-    Friend Shared Sub MakeZip(ByVal sPath As String, ByVal ParamArray entries() As String)
-        Directory.CreateDirectory(Path.GetDirectoryName(sPath))
-        Using zip = ZipFile.Open(sPath, ZipArchiveMode.Create)
-            For i = 0 To entries.Length - 1 Step 2
-                Using w As New StreamWriter(zip.CreateEntry(entries(i)).Open())
-                    w.Write(entries(i + 1))
-                End Using
-            Next
-        End Using
+    ' A result as a person at the claims server puts it: kekka.txt (名前=値) and its files (relative name, text).
+    Private Shared Sub PutResult(ByVal sFolder As String, ByVal kekka() As String, ByVal ParamArray files() As String)
+        Directory.CreateDirectory(sFolder)
+        File.WriteAllLines(Path.Combine(sFolder, "kekka.txt"), kekka)
+        For i = 0 To files.Length - 1 Step 2
+            Dim sFile = Path.Combine(sFolder, files(i))
+            Directory.CreateDirectory(Path.GetDirectoryName(sFile))
+            File.WriteAllText(sFile, files(i + 1))
+        Next
     End Sub
-
-    ' interface.xml as the claims server writes it into a result file
-    Private Shared Function InterfaceXml(ByVal sKindCode As String, ByVal sSyoriDate As String, ByVal ParamArray attachFiles() As String) As String
-        Return "<?xml version=""1.0"" encoding=""utf-8""?><interface><種別コード>" & sKindCode & "</種別コード><処理日時>" & sSyoriDate & "</処理日時>" &
-               "<点検結果>正常</点検結果><エラーコード></エラーコード><添付ファイル一覧>" &
-               String.Concat(attachFiles.Select(Function(f) "<ファイル名>" & f & "</ファイル名>")) & "</添付ファイル一覧></interface>"
-    End Function
 
     ' What a person at the claims server changes in a claim (claim.txt, 名前=値).
     Private Shared Sub SetClaim(ByVal layout As TestLayout, ByVal sToutatuNo As String, ByVal ParamArray values() As String)
@@ -62,14 +53,13 @@ Public Class DataReceiveManagerTests
             Dim sent = SendFiles(layout, user, "a.csv", "b.csv")
             ' the server moves on: a is accepted with its inspection result, b has a form error, c came in from elsewhere
             SetClaim(layout, sent("a.csv"), "kihonStatusCode", "5C09")
-            MakeZip(Path.Combine(layout.ServerFolder, "claims", sent("a.csv"), "tenken", sent("a.csv") & ".zip"),
-                    "interface.xml", InterfaceXml("25", "20240510123000", "a_kekka.csv"), "a_kekka.csv", "ok",
-                    "TransmitInfo.txt", "<?xml version=""1.0""?>" & vbCrLf & "<TransmitInfo/>")
+            PutResult(Path.Combine(layout.ServerFolder, "claims", sent("a.csv"), "tenken"), {"kindCode=25", "syoriDate=20240510123000", "tenkenKekka=正常"},
+                      "a_kekka.csv", "ok", "TransmitInfo.txt", "<?xml version=""1.0""?>" & vbCrLf & "<TransmitInfo/>")
             SetClaim(layout, sent("b.csv"), "kihonStatusCode", "5C10", "formErrorMessageId", "E001", "formErrorMessage", "様式エラー")
             SetClaim(layout, "20240501000001", "jigyoshoNo", user.JigyosyoNo, "shoriTaishoNengetsu", "202405", "kihonStatusCode", "5C03", "subStatusCode", "0")
             ' a notice for the office, an announcement with an attachment and one of the title kept apart
-            MakeZip(Path.Combine(layout.ServerFolder, "offices", user.JigyosyoNo, "tsuchi", "202405", "0000000001.zip"),
-                    "interface.xml", InterfaceXml("", "20240520090000"), "202405/721/kekka.pdf", "pdf")
+            PutResult(Path.Combine(layout.ServerFolder, "offices", user.JigyosyoNo, "tsuchi", "0000000001"), {"shoriTaishoNengetsu=202405", "syoriDate=20240520090000"},
+                      "721/kekka.pdf", "pdf")
             Dim sOshirase = Path.Combine(layout.ServerFolder, "users", user.UserID, "oshirase")
             Directory.CreateDirectory(Path.Combine(sOshirase, "0001", "temp", "1"))
             File.WriteAllLines(Path.Combine(sOshirase, "0001", "oshirase.txt"), {"title=停止のお知らせ", "updateTime=20240501100000", "kidoku=0"})
@@ -117,8 +107,7 @@ Public Class DataReceiveManagerTests
             Dim sToutatuNo = SendFiles(layout, user, "a.csv")("a.csv")
             Assert.True(New KDS_BL_SEND.DataSendManager().DataSendCancel(user, sToutatuNo))
             SetClaim(layout, sToutatuNo, "kihonStatusCode", "5C12", "subStatusCode", "9")
-            MakeZip(Path.Combine(layout.ServerFolder, "claims", sToutatuNo, "torikeshi", "kekka.zip"),
-                    "interface.xml", InterfaceXml("", "20240601120000"))
+            PutResult(Path.Combine(layout.ServerFolder, "claims", sToutatuNo, "torikeshi"), {"syoriDate=20240601120000"})
 
             Assert.True(Receive(user))
 
@@ -137,8 +126,8 @@ Public Class DataReceiveManagerTests
             mark.NewNoticeNo.Value = "0000000001"
             Call New DataResultXmlTutiBunsyo(user.UserID).Update(mark)
             For Each sNo In {"0000000001", "0000000002"}
-                MakeZip(Path.Combine(layout.ServerFolder, "offices", user.JigyosyoNo, "tsuchi", "202406", sNo & ".zip"),
-                        "interface.xml", InterfaceXml("", "20240620090000"), "202406/751/kekka.pdf", "pdf")
+                PutResult(Path.Combine(layout.ServerFolder, "offices", user.JigyosyoNo, "tsuchi", sNo), {"shoriTaishoNengetsu=202406", "syoriDate=20240620090000"},
+                          "751/kekka.pdf", "pdf")
             Next
 
             Assert.True(Receive(user))

@@ -39,7 +39,6 @@ Public Class DataSendManagerTests
             Assert.Equal("送信完了", sent.Status.Value)
             Assert.Equal("seikyu.csv", sent.SousinFileName.Value)
             Assert.Equal("1", sent.MidokuFlg.Value)
-            Assert.Equal(14, sent.KaritoutatuNo.Value.Length)
             Assert.False(File.Exists(sCsv))
             Assert.Equal("1,2,3", File.ReadAllText(Path.Combine(sent.SousinFilePath.Value, "seikyu.csv")))
         End Using

@@ -1,13 +1,25 @@
 Imports System.IO
+Imports System.IO.Compression
 Imports Xunit
 
 Public Class MDZ66666Tests
+
+    ' A zip of (entry name, text) pairs.
+    Private Shared Sub MakeZip(ByVal sPath As String, ByVal ParamArray entries() As String)
+        Using zip = ZipFile.Open(sPath, ZipArchiveMode.Create)
+            For i = 0 To entries.Length - 1 Step 2
+                Using w As New StreamWriter(zip.CreateEntry(entries(i)).Open())
+                    w.Write(entries(i + 1))
+                End Using
+            Next
+        End Using
+    End Sub
 
     <Fact>
     Public Sub ZipCheck_lists_the_entries_and_a_pdf_wins_over_an_xcp()
         Using layout As New TestLayout
             Dim sZip = Path.Combine(layout.WorkFolder, "attach.zip")
-            DataReceiveManagerTests.MakeZip(sZip, "a.xcp", "x", "b.PDF", "p")
+            MakeZip(sZip, "a.xcp", "x", "b.PDF", "p")
             Dim names As New List(Of String)
             Dim sExt As String = Nothing
 
@@ -22,7 +34,7 @@ Public Class MDZ66666Tests
     Public Sub ZipUnzip_unpacks_beside_the_archive_and_removes_it()
         Using layout As New TestLayout
             Dim sZip = Path.Combine(layout.WorkFolder, "attach.zip")
-            DataReceiveManagerTests.MakeZip(sZip, "a.pdf", "p")
+            MakeZip(sZip, "a.pdf", "p")
 
             Assert.True(OBDARIX.MDZ66666.ZipUnzip(sZip, Path.Combine(layout.WorkFolder, "elsewhere")))
 
