@@ -5,10 +5,6 @@ Imports Xunit
 
 Public Class DataReceiveManagerTests
 
-    Private Shared Function Cond(ByVal sKey As String, ByVal sValue As String) As Dictionary(Of String, String)
-        Return New Dictionary(Of String, String) From {{sKey, sValue}}
-    End Function
-
     ' A result as a person at the claims server puts it: kekka.txt (名前=値) and its files (relative name, text).
     Private Shared Sub PutResult(ByVal sFolder As String, ByVal kekka() As String, ByVal ParamArray files() As String)
         Directory.CreateDirectory(sFolder)
@@ -71,16 +67,16 @@ Public Class DataReceiveManagerTests
             Assert.True(Receive(user))
 
             Dim sends As New DataSendXmlSendData(user.UserID)
-            Dim a = sends.SearchSingle(Nothing, Cond("到達番号", sent("a.csv")))
+            Dim a = sends.SearchSingle(Nothing, DataSendManagerTests.Cond("到達番号", sent("a.csv")))
             Assert.Equal({"正常終了", "○", "－", "○", "20240510123000", "正常", "a_kekka.csv"},
                          {a.Status.Value, a.Toutatu.Value, a.Cancel.Value, a.Accept.Value, a.TenkenDate.Value, a.TenkenResult.Value, a.TenkenReltFileName.Value})
             Assert.Equal("ok", File.ReadAllText(Path.Combine(a.TenkenReltFilePath.Value, "a_kekka.csv")))
             Assert.Contains("Denso.xsl", File.ReadAllText(Path.Combine(a.TenkenReltFilePath.Value, "TransmitInfo.xml")))
-            Dim b = sends.SearchSingle(Nothing, Cond("到達番号", sent("b.csv")))
+            Dim b = sends.SearchSingle(Nothing, DataSendManagerTests.Cond("到達番号", sent("b.csv")))
             Assert.Equal({"取消依頼", "×", "E001", "様式エラー", ""}, {b.Status.Value, b.Toutatu.Value, b.ToutatuMsgId.Value, b.ToutatuMsg.Value, b.TenkenDate.Value})
-            Dim c = sends.SearchSingle(Nothing, Cond("到達番号", "20240501000001"))
+            Dim c = sends.SearchSingle(Nothing, DataSendManagerTests.Cond("到達番号", "20240501000001"))
             Assert.Equal({"－", "受付中", "1"}, {c.SousinFileName.Value, c.Status.Value, c.MidokuFlg.Value})
-            Assert.Equal("4", New DataResultXmlStatusKanri(user.UserID).SearchSingle(Cond("審査年月", Now.ToString("yyyyMM")), Nothing).StatusLevel.Value)
+            Assert.Equal("4", New DataResultXmlStatusKanri(user.UserID).SearchSingle(DataSendManagerTests.Cond("審査年月", Now.ToString("yyyyMM")), Nothing).StatusLevel.Value)
 
             Dim notice = New DataResultXmlSinsaShiharai(user.UserID).SearchSingle(New Dictionary(Of String, String) From {{"通知番号", "0000000001"}, {"審査年月", "202405"}}, Nothing)
             Assert.Equal({"20240520090000", "1", "721", "1"}, {notice.ReceDate.Value, notice.ReceCount.Value, notice.AttachFileList.Single().DataKind.Value, notice.MidokuFlg.Value})
@@ -88,12 +84,12 @@ Public Class DataReceiveManagerTests
             Assert.True(File.Exists(Path.Combine(KDS_DL_COMMON.CommonGlobalObject.PATH_DATARCV, user.JigyosyoNo, "202405", "721", "kekka.pdf")))
             Assert.Equal("0000000001", New DataResultXmlTutiBunsyo(user.UserID).SearchSingle(Nothing, Nothing).NewNoticeNo.Value)
 
-            Dim contact = New DataContactXmlRenraku(user.UserID).SearchSingle(Cond("番号", "0001"), Nothing)
+            Dim contact = New DataContactXmlRenraku(user.UserID).SearchSingle(DataSendManagerTests.Cond("番号", "0001"), Nothing)
             Assert.Equal({"停止のお知らせ", "info.pdf", "1", "20240501100000"}, {contact.CTitle.Value, contact.CFileName.Value, contact.CAttachFileFlg.Value, contact.CReceDate.Value})
             Assert.Equal("pdf", File.ReadAllText(Path.Combine(contact.CFilePath.Value, "info.pdf")))
             Dim sMailBox = Path.Combine(KDS_DL_COMMON.CommonGlobalObject.PATH_MAILBOX, user.UserID)
             Assert.Equal("本文", File.ReadAllText(Path.Combine(sMailBox, "ContactBody", "20240501100000_0001.txt"), KDS_DL_COMMON.CommonManager.IniEncoding).TrimEnd())
-            Assert.Equal("審査状況一覧の送付", New DataContactPXmlRenraku(user.UserID).SearchSingle(Cond("番号", "0002"), Nothing).PTitle.Value)
+            Assert.Equal("審査状況一覧の送付", New DataContactPXmlRenraku(user.UserID).SearchSingle(DataSendManagerTests.Cond("番号", "0002"), Nothing).PTitle.Value)
             Assert.True(File.Exists(Path.Combine(sMailBox, "ContactpBody", "20240502100000_0002.txt")))
             Assert.All({"0001", "0002"}, Sub(n) Assert.Contains("kidoku=1", File.ReadAllLines(Path.Combine(sOshirase, n, "oshirase.txt"))))
         End Using
@@ -111,9 +107,9 @@ Public Class DataReceiveManagerTests
 
             Assert.True(Receive(user))
 
-            Dim cancel = New DataSendXmlCancelData(user.UserID).SearchSingle(Nothing, Cond("取消対象の到達番号", sToutatuNo))
+            Dim cancel = New DataSendXmlCancelData(user.UserID).SearchSingle(Nothing, DataSendManagerTests.Cond("取消対象の到達番号", sToutatuNo))
             Assert.Equal({"データ取消", "○", "－", "20240601120000"}, {cancel.CStatus.Value, cancel.CAccept.Value, cancel.CToutatu.Value, cancel.CancelAcceptDate.Value})
-            Dim sent = New DataSendXmlSendData(user.UserID).SearchSingle(Nothing, Cond("到達番号", sToutatuNo))
+            Dim sent = New DataSendXmlSendData(user.UserID).SearchSingle(Nothing, DataSendManagerTests.Cond("到達番号", sToutatuNo))
             Assert.Equal({"取消完了", "↓"}, {sent.Status.Value, sent.Cancel.Value})
         End Using
     End Sub

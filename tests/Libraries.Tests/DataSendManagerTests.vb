@@ -4,7 +4,7 @@ Imports Xunit
 
 Public Class DataSendManagerTests
 
-    Private Shared Function Cond(ByVal sKey As String, ByVal sValue As String) As Dictionary(Of String, String)
+    Friend Shared Function Cond(ByVal sKey As String, ByVal sValue As String) As Dictionary(Of String, String)
         Return New Dictionary(Of String, String) From {{sKey, sValue}}
     End Function
 
