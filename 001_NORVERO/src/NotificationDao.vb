@@ -94,12 +94,7 @@ Public Class NotificationDao
             ' URL as its argument.
             If BrowzerPath.Equals("既定ブラウザ") = True Then
                 'ブラウザを起動
-                If Environment.OSVersion.Platform = PlatformID.Unix Then
-                    'Mono(6.6以降)は既定のプログラムで開く Process.Start を xdg-open に渡さない(mono/mono#19836)ので、xdg-open を起動する
-                    Process.Start("xdg-open", """" & iniInfo & """")
-                Else
-                    Process.Start(iniInfo)
-                End If
+                ShellOpen.Start(iniInfo)
             Else
                 'ブラウザを起動
                 ps.StartInfo.FileName = (Split(BrowzerPath, ","))(0)

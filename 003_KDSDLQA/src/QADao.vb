@@ -74,12 +74,7 @@ Public Class QADao
             End If
 
             If BrowserINI.Equals("既定ブラウザ") Then
-                If Environment.OSVersion.Platform = PlatformID.Unix Then
-                    'Mono(6.6以降)は既定のプログラムで開く Process.Start を xdg-open に渡さない(mono/mono#19836)ので、xdg-open を起動する
-                    Process.Start("xdg-open", """" & URL & """")
-                Else
-                    Process.Start(URL)
-                End If
+                ShellOpen.Start(URL)
 
             Else
                 ' A browser entry has the form "executable,display name", and only the part before

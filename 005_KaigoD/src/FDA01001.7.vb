@@ -403,7 +403,7 @@ Err1:
                         End If
                     Case ".pdf"
                         ' The PDF is opened with whatever program the system associates with it.
-                        Process.Start(strFileName)
+                        ShellOpen.Start(strFileName)
                         strResult = strExt
                     Case ".zip"
                         Dim fileList As New List(Of String)
@@ -419,7 +419,7 @@ Err1:
                                     For Each innerFile As String In fileList
                                         Dim strInnerPath As String = IO.Path.Combine(strTempDir, innerFile)
                                         If String.Compare(IO.Path.GetExtension(strInnerPath), ".pdf", True) = 0 Then
-                                            Process.Start(strInnerPath)
+                                            ShellOpen.Start(strInnerPath)
                                             strResult = strExtRet
                                         End If
                                     Next

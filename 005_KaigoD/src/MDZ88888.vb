@@ -312,7 +312,7 @@ Module MDZ88888
         Try
             If strBrowser.Contains("既定ブラウザ") Then
                 'ブラウザを開く
-                System.Diagnostics.Process.Start(s_FullFilePath)
+                ShellOpen.Start(s_FullFilePath)
             Else
                 Dim fileExtension = Path.GetExtension(s_FullFilePath)
                 '拡張子判定
@@ -323,7 +323,7 @@ Module MDZ88888
                     System.Diagnostics.Process.Start(strBrowser.Split(","c)(0), """" & s_FullFilePath & """")
                 Else
                     'ブラウザを開く
-                    System.Diagnostics.Process.Start(s_FullFilePath)
+                    ShellOpen.Start(s_FullFilePath)
                 End If
             End If
         Catch
