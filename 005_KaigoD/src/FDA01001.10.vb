@@ -15,6 +15,17 @@ Partial Public Class FDA01001
 
 #Region "起動・利用者・フォルダツリー"
 
+    'フォームがコンポーネントの一覧（タイマー等）をクリーンアップするために dispose をオーバーライドします。
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
     Private Sub FDA01001_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Dim cmnDM As New CommonManager
 

@@ -113,22 +113,26 @@ Public Class ProgramUi
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Try
+            CloseMain()
+        Finally
+            timer.Stop()
+            Kaigo_D.MDZ00000.Gl_UserInfo.Clear()
+            KDS_DL_COMMON.CommonGlobalObject.Gs_UserID = String.Empty
+            Layout.Dispose()
+            For Each s In created
+                Directory.Delete(s, True)
+            Next
+        End Try
+    End Sub
+
+    Private Sub CloseMain()
         If mainForm IsNot Nothing Then
             Answer("FDS09003", Sub(f) f.DialogResult = DialogResult.No)
-            ' the window's timers are not disposed with it (the program ends after it)
-            mainForm.Timer1.Enabled = False
-            mainForm.TimerAutoRcv.Enabled = False
             If mainForm.Visible Then mainForm.Close()
             Pump(100)
             mainForm.Dispose()
         End If
-        timer.Stop()
-        Kaigo_D.MDZ00000.Gl_UserInfo.Clear()
-        KDS_DL_COMMON.CommonGlobalObject.Gs_UserID = String.Empty
-        Layout.Dispose()
-        For Each s In created
-            Directory.Delete(s, True)
-        Next
     End Sub
 
 End Class

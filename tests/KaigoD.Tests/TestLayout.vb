@@ -78,10 +78,11 @@ Public Class TestLayout
     End Sub
 
     ' What the stand-in programs recorded, one line each; they run in processes of their own, so this waits for a line.
-    Public Function Opened() As String
+    Public Function Opened(Optional ByVal lines As Integer = 1) As String
         Dim watch = Stopwatch.StartNew()
         While watch.Elapsed.TotalSeconds < 30
-            If File.Exists(RecordFile) AndAlso File.ReadAllText(RecordFile).EndsWith(vbLf) Then
+            If File.Exists(RecordFile) AndAlso File.ReadAllText(RecordFile).EndsWith(vbLf) AndAlso
+               File.ReadAllText(RecordFile).Split(CChar(vbLf)).Length > lines Then
                 Return File.ReadAllText(RecordFile).TrimEnd(CChar(vbLf))
             End If
             Threading.Thread.Sleep(100)
