@@ -252,9 +252,9 @@ Public Class FDA01001Manager
             ' whole path, so it fails the csv check.
             strEXT1 = path.Substring(path.LastIndexOf(".") + 1)
             '名称取得
-            Dim str_Path As String = path.Substring(0, path.LastIndexOf("\"))
+            Dim str_Path As String = path.Substring(0, path.LastIndexOfAny({"\"c, "/"c}))
             ' The name keeps its leading backslash, which does not affect the comma test.
-            name = path.Substring(path.LastIndexOf("\"))
+            name = path.Substring(path.LastIndexOfAny({"\"c, "/"c}))
 
 
             ' A comma anywhere in the path is rejected because Gsub_Send joins the paths with

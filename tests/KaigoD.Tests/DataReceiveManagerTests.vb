@@ -17,7 +17,7 @@ Public Class DataReceiveManagerTests
     End Sub
 
     ' What a person at the claims server changes in a claim (claim.txt, 名前=値).
-    Private Shared Sub SetClaim(ByVal layout As TestLayout, ByVal sToutatuNo As String, ByVal ParamArray values() As String)
+    Friend Shared Sub SetClaim(ByVal layout As TestLayout, ByVal sToutatuNo As String, ByVal ParamArray values() As String)
         Dim sFile = Path.Combine(layout.ServerFolder, "claims", sToutatuNo, "claim.txt")
         Dim lines As New List(Of String)(If(File.Exists(sFile), File.ReadAllLines(sFile), New String() {}))
         For i = 0 To values.Length - 1 Step 2

@@ -108,4 +108,76 @@ Public Class ProgramJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Send_sends_the_chosen_claim_file_and_lists_its_result()
+        Using ui As New ProgramUi
+            ShipSettings(ui)
+            Dim user = ui.AddUser()
+            Dim sCsv = Path.Combine(ui.Layout.WorkFolder, "seikyu.csv")
+            File.WriteAllText(sCsv, "1,2,3")
+            Dim f = ui.Main()
+            ui.ChooseFiles(sCsv)
+
+            ui.Click(f, "btnSend")
+
+            Dim claim = Assert.Single(DataSendManagerTests.ServerClaims(ui.Layout))
+            Assert.Equal("seikyu.csv", claim.Value("soshinFileName"))
+            ui.SelectNode(f, "送信結果")
+            Assert.Equal({"seikyu.csv", "送信完了", claim.Key}, {f.lsvInfo.Items(0).SubItems(3).Text, f.lsvInfo.Items(0).SubItems(4).Text, f.lsvInfo.Items(0).SubItems(8).Text})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Receive_brings_the_claims_statuses_into_the_result_box()
+        Using ui As New ProgramUi
+            ShipSettings(ui)
+            Dim user = ui.AddUser()
+            DataReceiveManagerTests.SetClaim(ui.Layout, "20240501000001", "jigyoshoNo", user.JigyosyoNo, "shoriTaishoNengetsu", "202405", "kihonStatusCode", "5C03", "subStatusCode", "0")
+            Dim f = ui.Main()
+
+            ui.Click(f, "btnRecieve")
+
+            Assert.Equal({"ID3001"}, ui.Shown.Select(Function(s) s.Substring(0, s.IndexOf(":"c))))
+            Assert.Equal("送信結果（1）", f.sstInfo.Nodes(0).Nodes(0).Text)
+            ui.SelectNode(f, "送信結果")
+            Assert.Equal({"20240501000001", "受付中"}, {f.lsvInfo.Items(0).SubItems(8).Text, f.lsvInfo.Items(0).SubItems(4).Text})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Cancel_asks_then_sends_the_cancel_of_the_chosen_claim()
+        Using ui As New ProgramUi
+            ShipSettings(ui)
+            Dim user = ui.AddUser()
+            Dim sCsv = Path.Combine(ui.Layout.WorkFolder, "seikyu.csv")
+            File.WriteAllText(sCsv, "1,2,3")
+            Call New KDS_BL_SEND.DataSendManager().DataSend(user, sCsv & ",", "1.0.0", 1, False)
+            Dim f = ui.Main()
+            ui.SelectNode(f, "送信結果")
+            ui.SelectRow(f, 0)
+
+            ui.Click(f, "btnSendCancel")
+
+            Assert.Equal({"QD2101"}, ui.Shown.Select(Function(s) s.Substring(0, s.IndexOf(":"c))))
+            Dim claim = Assert.Single(DataSendManagerTests.ServerClaims(ui.Layout))
+            Assert.Equal("2", claim.Value("subStatusCode"))
+            Assert.Equal({"取消依頼", "上記データ取消", "取消依頼"}, {f.lsvInfo.Items(0).SubItems(7).Text, f.lsvInfo.Items(1).SubItems(3).Text, f.lsvInfo.Items(1).SubItems(4).Text})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub The_connection_test_sends_KE99TEST_csv()
+        Using ui As New ProgramUi
+            ShipSettings(ui)
+            ui.Layout.ShipProgram("KE99TEST.csv")
+            ui.AddUser()
+            Dim f = ui.Main()
+
+            ui.Click(f, "mnuConnectTest")
+
+            Assert.Equal({"QD2201"}, ui.Shown.Select(Function(s) s.Substring(0, s.IndexOf(":"c))))
+            Assert.Equal("KE99TEST.csv", Assert.Single(DataSendManagerTests.ServerClaims(ui.Layout)).Value("soshinFileName"))
+        End Using
+    End Sub
+
 End Class

@@ -28,6 +28,8 @@ Public Class ProgramUi
         End If
         Layout.WriteFile(Path.Combine(sApplication, "kaigo_d_s.ini"), "[BACKUP]" & vbCrLf & "BACKUPDATE=" & Date.Today.ToString("yyyyMMdd") & vbCrLf)
         Layout.ShipConfig("status_map.xml")
+        ' the one-time wipe of old send results has run
+        Layout.WriteFile(Path.Combine(Application.StartupPath, "kaigo_d_firststartup.ini"), "")
         timer.Start()
     End Sub
 
@@ -45,9 +47,9 @@ Public Class ProgramUi
         Return user
     End Function
 
-    ''' <summary>The main window as the program shows it, loaded with its users.</summary>
+    ''' <summary>The main window as the program shows it (its default instance), loaded with its users.</summary>
     Public Function Main() As Kaigo_D.FDA01001
-        mainForm = New Kaigo_D.FDA01001
+        mainForm = Kaigo_D.My.MyProject.Forms.FDA01001
         mainForm.Show()
         Pump()
         Return mainForm
@@ -60,6 +62,17 @@ Public Class ProgramUi
             Application.DoEvents()
             Threading.Thread.Sleep(10)
         Loop
+    End Sub
+
+    ''' <summary>Answers the program's next file dialog with these files.</summary>
+    Public Sub ChooseFiles(ByVal ParamArray paths() As String)
+        Answer("DialogForm", Sub(f)
+                                 Dim dialog = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+                                 Dim field = Function(name As String) CType(GetType(FileDialog).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog), Control)
+                                 field("fileNameComboBox").Text = String.Join(" ", paths.Select(Function(p) """" & p & """"))
+                                 ' clicked after this answer returns, so that the program's checks can show their messages
+                                 f.BeginInvoke(New Action(AddressOf CType(field("openSaveButton"), Button).PerformClick))
+                             End Sub)
     End Sub
 
     ''' <summary>Calls a private member of a window, as its menu or button does.</summary>
@@ -132,6 +145,7 @@ Public Class ProgramUi
             If mainForm.Visible Then mainForm.Close()
             Pump(100)
             mainForm.Dispose()
+            Kaigo_D.My.MyProject.Forms.FDA01001 = Nothing
         End If
     End Sub
 
