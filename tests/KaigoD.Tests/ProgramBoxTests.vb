@@ -1,0 +1,144 @@
+Imports System.IO
+Imports System.IO.Compression
+Imports System.Windows.Forms
+Imports KDS_DL_COMMON
+Imports KDS_DL_DENSOKANRIXML
+Imports Xunit
+
+''' <summary>
+''' The program's jobs on the boxes' rows: trash, re-unpacking a notice, attachments; and the user settings.
+''' </summary>
+Public Class ProgramBoxTests
+
+    Private Shared Function Sent(ByVal ui As ProgramUi, ByVal user As KDS_DL_USERINFO.UserInfoEntity, ByVal ParamArray names() As String) As List(Of DataSendXmlSendDataEntity)
+        For Each sName In names
+            Dim sCsv = Path.Combine(ui.Layout.WorkFolder, sName)
+            File.WriteAllText(sCsv, "1,2,3")
+            Call New KDS_BL_SEND.DataSendManager().DataSend(user, sCsv & ",", "1.0.0", 1, False)
+        Next
+        Return New DataSendXmlSendData(user.UserID).SearchList(Nothing, Nothing, False)
+    End Function
+
+    Private Shared Function Rows(ByVal f As Kaigo_D.FDA01001) As String()
+        Return f.lsvInfo.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub Trash_moves_rows_to_the_trash_puts_them_back_deletes_them_and_empties_it()
+        Using ui As New ProgramUi
+            ui.Layout.Ship("KDS_Constant.ini", "KDS_Config.ini", "KDS_Browser.ini", "KDS_BrowserConfig.ini")
+            Dim user = ui.AddUser()
+            Dim sends = Sent(ui, user, "a.csv", "b.csv")
+            Dim f = ui.Main()
+            ui.SelectNode(f, "送信結果")
+
+            ui.SelectRow(f, 0)
+            ui.Click(f, "btnTrash")
+            Assert.Equal({sends(1).KaritoutatuNo.Value}, Rows(f))
+            ui.SelectNode(f, "ゴミ箱")
+            Assert.Equal({"送信結果"}, Rows(f))
+            ui.SelectRow(f, 0)
+            ui.Click(f, "mReturnToOriginCont")
+            Assert.Empty(Rows(f))
+
+            ui.SelectNode(f, "送信結果")
+            ui.SelectRow(f, 0)
+            ui.Click(f, "btnTrash")
+            ui.SelectNode(f, "ゴミ箱")
+            ui.SelectRow(f, 0)
+            ui.Click(f, "mDeleteFromTrashCont")
+            Assert.Empty(Rows(f))
+            ui.SelectNode(f, "送信結果")
+            ui.SelectRow(f, 0)
+            ui.Click(f, "btnTrash")
+            ui.SelectNode(f, "ゴミ箱")
+            ui.Click(f, "mDeleteCont")
+
+            Assert.Empty(Rows(f))
+            Assert.Equal({"QD5002", "QD5001"}, ui.Shown.Select(Function(s) s.Substring(0, s.IndexOf(":"c))))
+            Assert.Empty(New DataSendXmlSendData(user.UserID).SearchList(Nothing, Nothing, False))
+            Assert.Empty(New DataSendXmlSendData(user.UserID).SearchList(Nothing, Nothing, True))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_review_notice_is_unpacked_again_into_the_received_data()
+        Using ui As New ProgramUi
+            Dim user = ui.AddUser()
+            Dim sAttach = Path.Combine(CommonGlobalObject.PATH_MAILBOX, user.UserID, "Attachment", "ResultAttach")
+            Using archive = ZipFile.Open(Path.Combine(sAttach, "0000000001.zip"), ZipArchiveMode.Create)
+                Using w As New StreamWriter(archive.CreateEntry("202405/721/kekka.pdf").Open())
+                    w.Write("pdf")
+                End Using
+            End Using
+            Dim notice As New DataResultXmlSinsaShiharaiEntity
+            notice.Attr_No.Value = "0000000001"
+            notice.Attr_YearMon.Value = "202405"
+            notice.FileName.Value = "0000000001.zip"
+            notice.FilePath.Value = sAttach
+            Call New DataResultXmlSinsaShiharai(user.UserID).Create(notice)
+            Dim f = ui.Main()
+            ui.SelectNode(f, "審査・支払")
+            ui.SelectRow(f, 0)
+
+            ui.Click(f, "mpReUnlhaCont")
+
+            Assert.Equal("pdf", File.ReadAllText(Path.Combine(CommonGlobalObject.PATH_DATARCV, user.JigyosyoNo, "202405", "721", "kekka.pdf")))
+            Assert.Equal({"ID4001"}, ui.Shown.Select(Function(s) s.Substring(0, s.IndexOf(":"c))))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Double_clicking_a_result_opens_its_arrival_confirmation_in_the_browser()
+        Using ui As New ProgramUi
+            ui.Layout.Ship("KDS_Constant.ini", "KDS_Config.ini", "KDS_Browser.ini", "KDS_BrowserConfig.ini")
+            Dim user = ui.AddUser()
+            Dim send = Sent(ui, user, "a.csv")(0)
+            Dim sResult = Path.Combine(CommonGlobalObject.PATH_MAILBOX, user.UserID, "Attachment", "RegistAttach", send.KaritoutatuNo.Value)
+            Directory.CreateDirectory(sResult)
+            File.WriteAllText(Path.Combine(sResult, "到達確認.html"), "<html></html>")
+            send.TenkenReltFilePath.Value = sResult
+            Call New DataSendXmlSendData(user.UserID).Update(send)
+            Dim f = ui.Main()
+            ui.SelectNode(f, "送信結果")
+            ui.SelectRow(f, 0)
+
+            ProgramUi.Invoke(f, "lsvInfo_DoubleClick", f.lsvInfo, EventArgs.Empty)
+
+            Assert.Equal("xdg-open" & vbTab & sResult & "\到達確認.html", ui.Layout.Opened())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub User_settings_add_an_office_user_with_its_mailbox()
+        Using ui As New ProgramUi
+            ui.AddUser()
+            Dim f = ui.Main()
+            Dim lists = 0
+            ui.Answer("FDA02001", Sub(d)
+                                      lists += 1
+                                      Dim button = If(lists = 1, CType(d, Kaigo_D.FDA02001)._cmdEdit_0, CType(d, Kaigo_D.FDA02001)._cmdEdit_3)
+                                      d.BeginInvoke(New Action(AddressOf button.PerformClick))
+                                  End Sub)
+            ui.Answer("FDA02003", Sub(d)
+                                      Dim edit = CType(d, Kaigo_D.FDA02003)
+                                      edit.txtUserId_i.Text = "KJ131111111111"
+                                      d.BeginInvoke(New Action(AddressOf edit.cmdOK.PerformClick))
+                                  End Sub)
+
+            ui.Click(f, "mnuUserSetting")
+
+            Dim sConfig = Path.Combine(CommonGlobalObject.PATH_CONFIG, "KJ131111111111")
+            Dim sMailBox = Path.Combine(CommonGlobalObject.PATH_MAILBOX, "KJ131111111111")
+            Try
+                Assert.Equal("", New CommonManager().ProfileGet("KJ131111111111", "PASS", "-", sConfig))
+                Assert.True(File.Exists(Path.Combine(sMailBox, "DataSend.xml")))
+                Assert.Contains("KJ131111111111", f.cmbJigyosyo.Items.Cast(Of String)())
+            Finally
+                File.Delete(sConfig)
+                Directory.Delete(sMailBox, True)
+            End Try
+        End Using
+    End Sub
+
+End Class
