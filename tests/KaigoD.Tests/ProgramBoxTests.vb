@@ -141,4 +141,36 @@ Public Class ProgramBoxTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub The_attachment_check_lists_a_results_files_and_saves_the_chosen_one()
+        Using ui As New ProgramUi
+            ui.Layout.Ship("KDS_Constant.ini", "KDS_Config.ini", "KDS_Browser.ini", "KDS_BrowserConfig.ini")
+            Dim user = ui.AddUser()
+            Dim send = Sent(ui, user, "a.csv")(0)
+            Dim sResult = Path.Combine(CommonGlobalObject.PATH_MAILBOX, user.UserID, "Attachment", "RegistAttach", send.KaritoutatuNo.Value)
+            Directory.CreateDirectory(sResult)
+            File.WriteAllText(Path.Combine(sResult, "a_kekka.csv"), "ok")
+            File.WriteAllText(Path.Combine(sResult, "TransmitInfo.xml"), "<TransmitInfo/>")
+            send.TenkenReltFilePath.Value = sResult
+            Call New DataSendXmlSendData(user.UserID).Update(send)
+            Dim listed As String() = Nothing
+            ui.Answer("FDA01002", Sub(d)
+                                      Dim w = CType(d, Kaigo_D.FDA01002)
+                                      listed = w.lsvSaveFile.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
+                                      w.lsvSaveFile.Items(Array.IndexOf(listed, "a_kekka.csv")).Selected = True
+                                      d.BeginInvoke(New Action(AddressOf w.cmdSave.PerformClick))
+                                  End Sub)
+            Dim sSaved = Path.Combine(ui.Layout.WorkFolder, "saved.csv")
+            ui.ChooseFiles(sSaved)
+            Dim f = ui.Main()
+            ui.SelectNode(f, "送信結果")
+            ui.SelectRow(f, 0)
+
+            ui.Click(f, "btnSave")
+
+            Assert.Equal({"TransmitInfo.xml", "a_kekka.csv"}, listed.OrderBy(Function(s) s, StringComparer.Ordinal))
+            Assert.Equal("ok", File.ReadAllText(sSaved))
+        End Using
+    End Sub
+
 End Class

@@ -180,4 +180,47 @@ Public Class ProgramJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub The_manual_update_downloads_the_manuals()
+        Using ui As New ProgramUi, server As New TestServer
+            ShipSettings(ui, server)
+            Dim sStore = Path.Combine(TestLayout.Repository, "stubs", "www", "storage", "kaigosoft")
+            server.Files("/storage/kaigosoft/kaigo100_d_mk.xml") = File.ReadAllBytes(Path.Combine(sStore, "kaigo100_d_mk.xml"))
+            server.Files("/storage/kaigosoft/manual_d.pdf") = File.ReadAllBytes(Path.Combine(sStore, "manual_d.pdf"))
+            ui.AddUser()
+            Dim sManual = Path.Combine(CommonGlobalObject.PATH_KAIGO_D, "Manual")
+            Dim f = ui.Main()
+            Try
+                ui.Click(f, "mnuManualDownLoad")
+
+                Assert.True(File.Exists(Path.Combine(sManual, "manual_d.pdf")))
+                Assert.True(File.Exists(Path.Combine(sManual, "kaigo100_d_mk.xml")))
+            Finally
+                If Directory.Exists(sManual) Then Directory.Delete(sManual, True)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub The_program_update_downloads_a_newer_installer_and_starts_it()
+        Using ui As New ProgramUi, server As New TestServer
+            ShipSettings(ui, server)
+            ui.Layout.ShipProgram("kaigo_d_v.ini")
+            ' the newer installer: a program that records that it was started
+            server.Files("/storage/kaigosoft/skaigo100_d_v.ini") = Text.Encoding.ASCII.GetBytes("[Version]" & vbCrLf & "FILE=Update_D2000.exe" & vbCrLf)
+            server.Files("/storage/kaigosoft/Update_D2000.exe") = File.ReadAllBytes(Path.Combine(TestLayout.Repository, "stubs", "bin", "StubBrowser.exe"))
+            ui.AddUser()
+            Dim sDownload = Path.Combine(CommonGlobalObject.PATH_KAIGO_D, "Download")
+            Dim f = ui.Main()
+            Try
+                ui.Click(f, "mnuPgDownLoad")
+
+                Assert.True(File.Exists(Path.Combine(sDownload, "Update_D2000.exe")))
+                Assert.StartsWith("StubBrowser", ui.Layout.Opened())
+            Finally
+                If Directory.Exists(sDownload) Then Directory.Delete(sDownload, True)
+            End Try
+        End Using
+    End Sub
+
 End Class

@@ -69,7 +69,7 @@ Public Class ProgramUi
         Answer("DialogForm", Sub(f)
                                  Dim dialog = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
                                  Dim field = Function(name As String) CType(GetType(FileDialog).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog), Control)
-                                 field("fileNameComboBox").Text = String.Join(" ", paths.Select(Function(p) """" & p & """"))
+                                 field("fileNameComboBox").Text = If(paths.Length = 1, paths(0), String.Join(" ", paths.Select(Function(p) """" & p & """")))
                                  ' clicked after this answer returns, so that the program's checks can show their messages
                                  f.BeginInvoke(New Action(AddressOf CType(field("openSaveButton"), Button).PerformClick))
                              End Sub)
