@@ -38,7 +38,7 @@ Public Class FDA06001
     ''' sDefPath "C:\App\Backup\".
     ''' </summary>
     Private Shared sAppPath As String = Path.GetDirectoryName(Application.StartupPath & "\")
-    Private Shared iCount As String = sAppPath.LastIndexOf("\")
+    Private Shared iCount As String = sAppPath.LastIndexOf(Path.DirectorySeparatorChar)
     Private Shared sCurPath As String = sAppPath.Substring(0, iCount)
     ''' <summary>
     ''' The trailing "\" matters: file names are appended straight onto this path, and

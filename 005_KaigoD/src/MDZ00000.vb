@@ -291,7 +291,7 @@ Module MDZ00000
     '________________________________________________________________________________________________________________
 
     '解凍構造体宣言
-    Private Declare Function Unlha Lib "UnLHA32.DLL" Alias "Unlha" (ByVal hwnd As Integer, ByVal szCmdLine As String, ByRef szOutput As String, ByVal dwSize As Integer) As Integer
+    Private Declare Function Unlha Lib "UnLHA32.DLL" Alias "Unlha" (ByVal hwnd As Integer, ByVal szCmdLine As String, ByVal szOutput As String, ByVal dwSize As Integer) As Integer
     Private Declare Function UnlhaCheckArchive Lib "UnLHA32.DLL" (ByVal szFilename As String, ByVal iMode As Integer) As Integer
     Private Declare Function UnlhaGetBackGroundMode Lib "UnLHA32.DLL" () As Integer
     Private Declare Function UnlhaSetBackGroundMode Lib "UnLHA32.DLL" (ByVal BackGroundMode As Integer) As Integer

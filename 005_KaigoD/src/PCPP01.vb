@@ -1,17 +1,17 @@
 Module PCPP01
 
     Declare Function GetProfileString Lib "kernel32" Alias "GetProfileStringA" _
-                  (ByRef lpAppName As String, _
-                   ByRef lpKeyName As String, _
-                   ByRef lpDefault As String, _
-                   ByRef lpReturnedString As String, _
+                  (ByVal lpAppName As String, _
+                   ByVal lpKeyName As String, _
+                   ByVal lpDefault As String, _
+                   ByVal lpReturnedString As String, _
                    ByVal nSize As Integer) As Integer
 
     <System.Runtime.InteropServices.DllImport("ReportPrinter.dll", EntryPoint:="ReportPrint", CallingConvention:=System.Runtime.InteropServices.CallingConvention.Cdecl)>
     Public Function ReportPrint(ByVal XMLFile As String, ByVal CsvFile As String, ByVal PrintMode As Integer, ByVal PrintName As String, ByRef ErrCode As Integer, ByVal ErrMessage As System.Text.StringBuilder) As Integer
     End Function
 
-    Declare Function ReportPrintXcp Lib "ReportPrinter.dll" (ByRef XCPFile As String, ByVal PrintMode As Integer, ByRef PrinterName As String, ByRef ErrCode As Integer, ByVal ErrMessage As System.Text.StringBuilder) As Integer
+    Declare Function ReportPrintXcp Lib "ReportPrinter.dll" (ByVal XCPFile As String, ByVal PrintMode As Integer, ByVal PrinterName As String, ByRef ErrCode As Integer, ByVal ErrMessage As System.Text.StringBuilder) As Integer
 
     Public Function PCPP01_GetPrinter(ByRef lngErrCD As Integer, ByRef strErrMsg As String) As String
         On Error GoTo Errors

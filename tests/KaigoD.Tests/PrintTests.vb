@@ -1,0 +1,95 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports KDS_DL_DENSOKANRIXML
+Imports Xunit
+
+''' <summary>
+''' J8: printing an attachment of a print (印刷物) from the main window. The default printer is win.ini [windows]
+''' device (the kernel32 stand-in reads $KERNEL32_WIN_INI); the printer is the ReportPrinter stand-in, which records
+''' what it was asked to print.
+''' </summary>
+Public Class PrintTests
+
+    ''' <summary>A print with its attachment files in the user's mailbox, listed under 連絡文書 and selected.</summary>
+    Friend Shared Function ShowPrint(ByVal ui As ProgramUi, ByVal ParamArray files() As String) As Kaigo_D.FDA01001
+        Dim user = ui.AddUser()
+        Dim sFolder As String = Path.Combine(KDS_DL_COMMON.CommonGlobalObject.PATH_MAILBOX, user.UserID, "Attachment", "ContactpAttach", "0001")
+        Directory.CreateDirectory(sFolder)
+        For Each sFile In files
+            File.WriteAllText(Path.Combine(sFolder, sFile), "printable " & sFile)
+        Next
+        Dim print As New DataContactPXmlRenrakuEntity
+        print.Attr_No.Value = "0001"
+        print.PTitle.Value = "審査状況一覧の送付"
+        print.PReceDate.Value = DateTime.Now.ToString("yyyyMMddHHmmss")
+        print.PFilePath.Value = sFolder
+        print.PAttachFileFlg.Value = "1"
+        Call New DataContactPXmlRenraku(user.UserID).Create(print)
+
+        Dim f = ui.Main()
+        f.cmbJigyosyo.SelectedItem = user.UserID
+        ui.Pump()
+        ui.SelectNode(f, KDS_DL_COMMON.CommonGlobalObject.NODE_VALUE_RENRAKU_BUNSYO)
+        ui.SelectRow(f, 0)
+        Return f
+    End Function
+
+    ''' <summary>win.ini with the default printer (or none), for this test only.</summary>
+    Friend Shared Sub SetPrinter(ByVal ui As ProgramUi, ByVal sDevice As String)
+        Dim sWinIni As String = Path.Combine(ui.Layout.WorkFolder, "win.ini")
+        ui.Layout.WriteFile(sWinIni, If(sDevice Is Nothing, "", "[windows]" & vbCrLf & "device=" & sDevice & vbCrLf))
+        Environment.SetEnvironmentVariable("KERNEL32_WIN_INI", sWinIni)
+    End Sub
+
+    <Fact>
+    Public Sub Print_sends_an_xcp_attachment_to_the_default_printer()
+        Using ui As New ProgramUi
+            SetPrinter(ui, "OfficePrinter,winspool,Ne00:")
+            Dim f = ShowPrint(ui, "form.xcp")
+            Assert.True(f.mnuPrint.Enabled)
+
+            ui.Click(f, "mnuPrint")
+
+            Assert.Empty(ui.Shown.Where(Function(s) Not s.StartsWith("FDS09901")))
+            Dim record = ui.Layout.Opened().Split(CChar(vbTab))
+            Assert.Equal("ReportPrintXcp", record(0))
+            Assert.Equal("form.xcp", Path.GetFileName(record(1).Replace("\", "/")))
+            Assert.Equal("OfficePrinter", record(2))
+            Assert.True(f.Enabled)
+            ' the printing form is shown again for the next print
+            ui.Click(f, "btnPrint")
+            Assert.Equal(2, File.ReadAllLines(ui.Layout.RecordFile).Length)
+            Assert.Empty(ui.Shown.Where(Function(s) Not s.StartsWith("FDS09901")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_PDF_attachment_is_opened_in_the_viewer_not_printed()
+        Using ui As New ProgramUi
+            SetPrinter(ui, "OfficePrinter,winspool,Ne00:")
+            Dim f = ShowPrint(ui, "notice.pdf")
+
+            ui.Click(f, "btnPrint")
+
+            Dim record = ui.Layout.Opened().Split(CChar(vbTab))
+            Assert.Equal("xdg-open", record(0))
+            Assert.Equal("notice.pdf", Path.GetFileName(record(1).Replace("\", "/")))
+            Assert.Empty(ui.Shown)
+            Assert.Single(File.ReadAllLines(ui.Layout.RecordFile))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Without_a_default_printer_print_shows_WD4001_and_prints_nothing()
+        Using ui As New ProgramUi
+            SetPrinter(ui, Nothing)
+            Dim f = ShowPrint(ui, "form.xcp")
+
+            ui.Click(f, "mnuPrint")
+
+            Assert.Equal({"WD4001"}, ui.Shown.Select(Function(s) s.Substring(0, s.IndexOf(":"c))))
+            Assert.False(File.Exists(ui.Layout.RecordFile))
+        End Using
+    End Sub
+
+End Class
