@@ -153,9 +153,9 @@ Public Class FDA06001
                 ' with a separator, as sDefPath and drive roots such as "D:\" do.
                 If rdoSelDef.Checked = True Then
                     ' 既定フォルダのバックアップの時
-                    retList.Add(ary(i).Substring(sDefPath.Length)) ' ファイル名のみ
+                    retList.Add(Path.GetFileName(ary(i))) ' ファイル名のみ
                 Else
-                    retList.Add(ary(i).Substring(dir.Length))    ' ファイル名のみ
+                    retList.Add(Path.GetFileName(ary(i)))    ' ファイル名のみ
                 End If
             Next
 
@@ -1171,7 +1171,7 @@ Public Class FDA06001
             '範囲指定　年月日から年月日まで＊＊＊＊＊＊＊.kaigo
             For Each kaigoFile As String In Directory.GetFiles(sDefPath, "*.kaigo")
                 Dim target As String
-                target = kaigoFile.Substring(kaigoFile.LastIndexOf("\") + 1)
+                target = Path.GetFileName(kaigoFile)
                 ''日付＋バージョン（上５桁）＋kaigoの名称
                 '名称チェック
                 '拡張子kaigo ファイル存在日付存在をチェック
