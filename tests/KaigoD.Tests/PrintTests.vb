@@ -13,6 +13,7 @@ Public Class PrintTests
     ''' <summary>A print with its attachment files in the user's mailbox, listed under 連絡文書 and selected.</summary>
     Friend Shared Function ShowPrint(ByVal ui As ProgramUi, ByVal ParamArray files() As String) As Kaigo_D.FDA01001
         Dim user = ui.AddUser()
+        ui.Layout.ProgramFolder("Temp_Print")
         Dim sFolder As String = Path.Combine(KDS_DL_COMMON.CommonGlobalObject.PATH_MAILBOX, user.UserID, "Attachment", "ContactpAttach", "0001")
         Directory.CreateDirectory(sFolder)
         For Each sFile In files
@@ -59,6 +60,27 @@ Public Class PrintTests
             ' the printing form is shown again for the next print
             ui.Click(f, "btnPrint")
             Assert.Equal(2, File.ReadAllLines(ui.Layout.RecordFile).Length)
+            Assert.Empty(ui.Shown.Where(Function(s) Not s.StartsWith("FDS09901")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub An_xcp_inside_a_zip_is_unpacked_into_Temp_Print_and_printed()
+        Using ui As New ProgramUi
+            SetPrinter(ui, "OfficePrinter,winspool,Ne00:")
+            Dim f = ShowPrint(ui)
+            Dim sFolder As String = Path.Combine(KDS_DL_COMMON.CommonGlobalObject.PATH_MAILBOX, f.cmbJigyosyo.Text, "Attachment", "ContactpAttach", "0001")
+            Using zip = IO.Compression.ZipFile.Open(Path.Combine(sFolder, "forms.zip"), IO.Compression.ZipArchiveMode.Create)
+                Using w As New StreamWriter(zip.CreateEntry("form.xcp").Open())
+                    w.Write("printable form.xcp")
+                End Using
+            End Using
+
+            ui.Click(f, "mnuPrint")
+
+            Dim record = ui.Layout.Opened().Split(CChar(vbTab))
+            Assert.Equal("ReportPrintXcp", record(0))
+            Assert.Equal(Path.Combine(KDS_DL_COMMON.CommonGlobalObject.PATH_TEMP_PRINT, "form.xcp").Replace("\", "/"), record(1).Replace("\", "/").Replace("//", "/"))
             Assert.Empty(ui.Shown.Where(Function(s) Not s.StartsWith("FDS09901")))
         End Using
     End Sub
