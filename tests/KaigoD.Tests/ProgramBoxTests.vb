@@ -110,6 +110,33 @@ Public Class ProgramBoxTests
     End Sub
 
     <Fact>
+    Public Sub Double_clicking_a_result_with_its_check_information_shows_it_in_FDA02004()
+        Using ui As New ProgramUi
+            ui.Layout.Ship("KDS_Constant.ini", "KDS_Config.ini", "KDS_Browser.ini", "KDS_BrowserConfig.ini")
+            Dim user = ui.AddUser()
+            Dim send = Sent(ui, user, "a.csv")(0)
+            Dim sResult = Path.Combine(CommonGlobalObject.PATH_MAILBOX, user.UserID, "Attachment", "RegistAttach", send.KaritoutatuNo.Value)
+            Directory.CreateDirectory(sResult)
+            File.WriteAllText(Path.Combine(sResult, "a_kekka.csv"), "ok")
+            File.WriteAllText(Path.Combine(sResult, "TransmitInfo.xml"), "<TransmitInfo/>")
+            send.TenkenReltFilePath.Value = sResult
+            Call New DataSendXmlSendData(user.UserID).Update(send)
+            Dim shown As String = Nothing
+            ui.Answer("FDA02004", Sub(d)
+                                      shown = CStr(d.GetType().GetField("_TransmitInfo_Path", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d))
+                                      d.Close()
+                                  End Sub)
+            Dim f = ui.Main()
+            ui.SelectNode(f, "送信結果")
+            ui.SelectRow(f, 0)
+
+            ProgramUi.Invoke(f, "lsvInfo_DoubleClick", f.lsvInfo, EventArgs.Empty)
+
+            Assert.Equal(sResult & "\TransmitInfo.xml", shown)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub User_settings_add_an_office_user_with_its_mailbox()
         Using ui As New ProgramUi
             ui.AddUser()

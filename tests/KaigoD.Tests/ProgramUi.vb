@@ -22,10 +22,13 @@ Public Class ProgramUi
         NORVERO.PDZ10000.Gs_InitialININame = Path.Combine(Application.StartupPath, "Kaigo_D.ini")
         ' kaigo_d_s.ini is read from ..\Application beside the program
         Dim sApplication = Path.GetFullPath(Path.Combine(Application.StartupPath, "..", "Application"))
-        If Not Directory.Exists(sApplication) Then
-            Directory.CreateDirectory(sApplication)
-            created.Add(sApplication)
-        End If
+        ' and the installed folders: the file dialogs start in Document (Mono's dialog refuses to save from a missing folder)
+        For Each sFolder In {sApplication, Path.GetFullPath(Path.Combine(Application.StartupPath, "..", "Document"))}
+            If Not Directory.Exists(sFolder) Then
+                Directory.CreateDirectory(sFolder)
+                created.Add(sFolder)
+            End If
+        Next
         Layout.WriteFile(Path.Combine(sApplication, "kaigo_d_s.ini"), "[BACKUP]" & vbCrLf & "BACKUPDATE=" & Date.Today.ToString("yyyyMMdd") & vbCrLf)
         Layout.ShipConfig("status_map.xml")
         ' the one-time wipe of old send results has run
@@ -69,7 +72,7 @@ Public Class ProgramUi
         Answer("DialogForm", Sub(f)
                                  Dim dialog = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
                                  Dim field = Function(name As String) CType(GetType(FileDialog).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog), Control)
-                                 field("fileNameComboBox").Text = If(paths.Length = 1, paths(0), String.Join(" ", paths.Select(Function(p) """" & p & """")))
+                                 field("fileNameComboBox").Text = String.Join(" ", paths.Select(Function(p) """" & p & """"))
                                  ' clicked after this answer returns, so that the program's checks can show their messages
                                  f.BeginInvoke(New Action(AddressOf CType(field("openSaveButton"), Button).PerformClick))
                              End Sub)
