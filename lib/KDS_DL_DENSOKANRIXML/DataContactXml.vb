@@ -23,14 +23,6 @@ Public Class DataContactXmlRenraku
         MyBase.New(sFolder, DataContactXml.FILE_NAME)
     End Sub
 
-    ''' <summary>
-    ''' ゴミ箱から削除する
-    ''' </summary>
-    ''' <param name="sAttrNo">番号（空ならゴミ箱の全件）</param>
-    Public Sub Clean(ByVal sAttrNo As String)
-        CleanByKey(sAttrNo)
-    End Sub
-
 End Class
 
 ''' <summary>
@@ -74,14 +66,7 @@ End Class
 ''' 連絡文書XML・連絡文書（印刷物）XMLのルート（利用者ID）
 ''' </summary>
 Public Class DataContactPXmlEntity
-    Inherits DataXmlEntity
-
-    Public UserId As New DataXmlItem("ユーザID", CommonGlobalObject.XmlItemType.ATTRIBUTE)
-
-    Public Sub New()
-        MyBase.New(DataXmlFile.ROOT_NAME)
-    End Sub
-
+    Inherits DataXmlRootEntity
 End Class
 
 ''' <summary>
@@ -92,14 +77,6 @@ Public Class DataContactPXmlRenraku
 
     Public Sub New(ByVal sFolder As String)
         MyBase.New(sFolder, DataContactPXml.FILE_NAME)
-    End Sub
-
-    ''' <summary>
-    ''' ゴミ箱から削除する
-    ''' </summary>
-    ''' <param name="sAttrNo">番号（空ならゴミ箱の全件）</param>
-    Public Sub Clean(ByVal sAttrNo As String)
-        CleanByKey(sAttrNo)
     End Sub
 
 End Class

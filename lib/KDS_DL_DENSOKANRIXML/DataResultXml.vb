@@ -17,14 +17,7 @@ End Class
 ''' 結果管理XMLのルート（利用者ID）
 ''' </summary>
 Public Class DataResultXmlEntity
-    Inherits DataXmlEntity
-
-    Public UserId As New DataXmlItem("ユーザID", CommonGlobalObject.XmlItemType.ATTRIBUTE)
-
-    Public Sub New()
-        MyBase.New(DataXmlFile.ROOT_NAME)
-    End Sub
-
+    Inherits DataXmlRootEntity
 End Class
 
 ''' <summary>
@@ -61,15 +54,6 @@ Public Class DataResultXmlSinsaShiharai
 
     Public Sub New(ByVal sFolder As String)
         MyBase.New(sFolder, DataResultXml.FILE_NAME)
-    End Sub
-
-    ''' <summary>
-    ''' ゴミ箱から削除する（キーが空ならゴミ箱の全件）
-    ''' </summary>
-    ''' <param name="sAttrNo">通知番号</param>
-    ''' <param name="sAttrYearMon">審査年月</param>
-    Public Sub Clean(ByVal sAttrNo As String, ByVal sAttrYearMon As String)
-        CleanByKey(sAttrNo, sAttrYearMon)
     End Sub
 
 End Class

@@ -17,14 +17,7 @@ End Class
 ''' 送信管理XMLのルート（利用者ID）
 ''' </summary>
 Public Class DataSendXmlEntity
-    Inherits DataXmlEntity
-
-    Public UserId As New DataXmlItem("ユーザID", CommonGlobalObject.XmlItemType.ATTRIBUTE)
-
-    Public Sub New()
-        MyBase.New(DataXmlFile.ROOT_NAME)
-    End Sub
-
+    Inherits DataXmlRootEntity
 End Class
 
 ''' <summary>
@@ -35,14 +28,6 @@ Public Class DataSendXmlSendData
 
     Public Sub New(ByVal sFolder As String)
         MyBase.New(sFolder, DataSendXml.FILE_NAME)
-    End Sub
-
-    ''' <summary>
-    ''' ゴミ箱から削除する
-    ''' </summary>
-    ''' <param name="sKaritoutatuNo">仮到達番号（空ならゴミ箱の全件）</param>
-    Public Sub Clean(ByVal sKaritoutatuNo As String)
-        CleanByKey(sKaritoutatuNo)
     End Sub
 
 End Class
@@ -93,14 +78,6 @@ Public Class DataSendXmlCancelData
 
     Public Sub New(ByVal sFolder As String)
         MyBase.New(sFolder, DataSendXml.FILE_NAME)
-    End Sub
-
-    ''' <summary>
-    ''' ゴミ箱から削除する
-    ''' </summary>
-    ''' <param name="sKaritoutatuNo">仮到達番号（空ならゴミ箱の全件）</param>
-    Public Sub Clean(ByVal sKaritoutatuNo As String)
-        CleanByKey(sKaritoutatuNo)
     End Sub
 
 End Class

@@ -73,6 +73,20 @@ Public MustInherit Class DataXmlRootFile
 End Class
 
 ''' <summary>
+''' 伝送管理XMLファイルのルートの属性（利用者ID）。DataXmlRootFile.Create に渡す
+''' </summary>
+Public MustInherit Class DataXmlRootEntity
+    Inherits DataXmlEntity
+
+    Public UserId As New DataXmlItem("ユーザID", CommonGlobalObject.XmlItemType.ATTRIBUTE)
+
+    Public Sub New()
+        MyBase.New(DataXmlFile.ROOT_NAME)
+    End Sub
+
+End Class
+
+''' <summary>
 ''' 伝送管理XMLファイルの中の1種類のレコードを扱う
 ''' </summary>
 ''' <typeparam name="T">レコードのエンティティ</typeparam>
@@ -143,9 +157,10 @@ Public MustInherit Class DataXmlStore(Of T As {DataXmlEntity, New})
     End Sub
 
     ''' <summary>
-    ''' 削除フラグの立ったレコードを物理削除する（キーが空なら全件）
+    ''' ゴミ箱から削除する：削除フラグの立ったレコードを物理削除する
     ''' </summary>
-    Protected Sub CleanByKey(ByVal ParamArray keyValues As String())
+    ''' <param name="keyValues">キー属性の値（エンティティのキーの順。空のキーは条件にしない。すべて空ならゴミ箱の全件）</param>
+    Public Sub Clean(ByVal ParamArray keyValues As String())
         CleanRecords(sRecordName, New T().KeyItems().ConvertAll(Function(k) k.Key), keyValues)
     End Sub
 

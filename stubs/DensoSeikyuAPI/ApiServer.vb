@@ -27,7 +27,7 @@ Friend Module ApiServer
     ''' サイレントモードでない時は、本物ならAPIがログイン画面を出すが、代替には画面が無いので確認できない。
     ''' </summary>
     ''' <returns>エラーの結果（確認できればNothing）</returns>
-    Friend Function LoginError(Of T As New)(ByVal sUserId As String) As T
+    Friend Function LoginError(Of T As {ResultClass.ApiResult, New})(ByVal sUserId As String) As T
         Dim sPasswordFile As String = ServerPath("users", If(sUserId, ""), "password.txt")
         If Not SilentModeManager.Enabled OrElse String.IsNullOrEmpty(sUserId) OrElse Not File.Exists(sPasswordFile) OrElse
            File.ReadAllText(sPasswordFile).Trim() <> SilentModeManager.Password Then
@@ -37,12 +37,8 @@ Friend Module ApiServer
     End Function
 
     ''' <summary>FatalErrorの結果</summary>
-    Friend Function Failure(Of T As New)(ByVal sMessageId As String, ByVal sMessage As String) As T
-        Dim rslt As Object = New T
-        rslt.result = [Enum].Result.FatalError
-        rslt.messageId = sMessageId
-        rslt.message = sMessage
-        Return CType(rslt, T)
+    Friend Function Failure(Of T As {ResultClass.ApiResult, New})(ByVal sMessageId As String, ByVal sMessage As String) As T
+        Return New T With {.result = [Enum].Result.FatalError, .messageId = sMessageId, .message = sMessage}
     End Function
 
     ''' <summary>「名前=値」のファイルを読む（無ければ空）</summary>

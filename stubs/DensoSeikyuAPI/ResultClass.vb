@@ -2,11 +2,16 @@
 ''' 伝送請求APIの代替（stand-in）: 各APIの結果。呼出元が読む項目だけを持つ。
 ''' </summary>
 Namespace ResultClass
-    ''' <summary>署名送信ステータス取得の結果</summary>
-    Public Class ShomeiStatusResult
+    ''' <summary>各APIの結果に共通の項目</summary>
+    Public MustInherit Class ApiResult
         Public result As [Enum].Result
         Public message As String = ""
         Public messageId As String = ""
+    End Class
+
+    ''' <summary>署名送信ステータス取得の結果</summary>
+    Public Class ShomeiStatusResult
+        Inherits ApiResult
         ''' <summary>請求ごとの状態</summary>
         Public seikyuInfoList As New List(Of SeikyuInfo)
     End Class
@@ -29,9 +34,7 @@ Namespace ResultClass
 
     ''' <summary>署名送信点検結果取得の結果</summary>
     Public Class ShomeiTenkenResult
-        Public result As [Enum].Result
-        Public message As String = ""
-        Public messageId As String = ""
+        Inherits ApiResult
         ''' <summary>点検結果ファイル（無ければNothing）</summary>
         Public tenkenKekka As Stream
         ''' <summary>点検結果ファイル名</summary>
@@ -40,9 +43,7 @@ Namespace ResultClass
 
     ''' <summary>署名送信取消結果取得の結果</summary>
     Public Class ShomeiTorikeshiKekkaResult
-        Public result As [Enum].Result
-        Public message As String = ""
-        Public messageId As String = ""
+        Inherits ApiResult
         ''' <summary>取消結果ファイル</summary>
         Public torikeshiKekkaInfoList As New List(Of TorikeshiKekkaInfo)
     End Class
@@ -57,9 +58,7 @@ Namespace ResultClass
 
     ''' <summary>通知文書一覧取得の結果</summary>
     Public Class TsuchiBunshoListResult
-        Public result As [Enum].Result
-        Public message As String = ""
-        Public messageId As String = ""
+        Inherits ApiResult
         ''' <summary>通知文書</summary>
         Public tsuchiBunshoInfoList As New List(Of TsuchiBunshoInfo)
     End Class
@@ -74,9 +73,7 @@ Namespace ResultClass
 
     ''' <summary>通知文書ファイルダウンロードの結果</summary>
     Public Class TsuchiBunshoFileResult
-        Public result As [Enum].Result
-        Public message As String = ""
-        Public messageId As String = ""
+        Inherits ApiResult
         ''' <summary>通知文書をまとめたファイル（無ければNothing）</summary>
         Public tsuchiBunshoFile As Stream
         ''' <summary>ファイル名</summary>
@@ -85,9 +82,7 @@ Namespace ResultClass
 
     ''' <summary>お知らせ情報一覧取得の結果</summary>
     Public Class OshiraseInfoResult
-        Public result As [Enum].Result
-        Public message As String = ""
-        Public messageId As String = ""
+        Inherits ApiResult
         ''' <summary>お知らせ</summary>
         Public oshiraseInfoList As New List(Of OshiraseInfo)
     End Class
@@ -120,41 +115,31 @@ Namespace ResultClass
 
     ''' <summary>お知らせ添付ファイルダウンロードの結果</summary>
     Public Class OshiraseTempFileResult
-        Public result As [Enum].Result
-        Public message As String = ""
-        Public messageId As String = ""
+        Inherits ApiResult
         ''' <summary>添付ファイル（無ければNothing）</summary>
         Public tempFile As Stream
     End Class
 
     ''' <summary>お知らせ既読情報更新の結果</summary>
     Public Class OshiraseKidokuResult
-        Public result As [Enum].Result
-        Public message As String = ""
-        Public messageId As String = ""
+        Inherits ApiResult
     End Class
 
     ''' <summary>復号の結果</summary>
     Public Class FukugoResult
-        Public result As [Enum].Result
-        Public message As String = ""
-        Public messageId As String = ""
+        Inherits ApiResult
     End Class
 
     ''' <summary>署名送信（請求ファイルの送信）の結果</summary>
     Public Class ShomeiSoshinResult
-        Public result As [Enum].Result
-        Public message As String = ""
-        Public messageId As String = ""
+        Inherits ApiResult
         ''' <summary>到達番号</summary>
         Public totatsuNo As String = ""
     End Class
 
     ''' <summary>署名送信取消（取消依頼）の結果</summary>
     Public Class ShomeiSoshinTorikeshiResult
-        Public result As [Enum].Result
-        Public message As String = ""
-        Public messageId As String = ""
+        Inherits ApiResult
     End Class
 
 End Namespace

@@ -14,31 +14,14 @@
  * 005 の App.config（Kaigo_D.exe.config）の dllmap が ReportPrinter.dll をこのライブラリ(libReportPrinter.so)に向ける。
  *
  * ReportPrintXcp は Declare なので、文字列は書き戻せる文字列(VBByRefStr)として UTF-8 で渡る。Mono は呼出後に
- * 元の文字数と同じバイト数から文字列を作り直すので、使い終えた文字列は stubs/kernel32/kernel32.c の settle と同じく
+ * 元の文字数と同じバイト数から文字列を作り直すので、使い終えた文字列は stubs/settle.h の settle で
  * その文字数のバイトに収まる先頭だけを残す（ASCII だけの文字列は変わらない）。
  */
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
 #include <unistd.h>
-
-static void settle(char *s)
-{
-    size_t units = 0, len, i, keep;
-    if (s == NULL)
-        return;
-    len = strlen(s);
-    for (i = 0; i < len; i++) {
-        unsigned char c = (unsigned char)s[i];
-        if ((c & 0xC0) != 0x80)
-            units += c >= 0xF0 ? 2 : 1;
-    }
-    if (len <= units)
-        return;
-    for (keep = units; keep > 0 && ((unsigned char)s[keep] & 0xC0) == 0x80; keep--)
-        ;
-    memset(s + keep, 0, units - keep);
-}
+#include "../settle.h"
 
 /* Windows のパスの \ を / にして、読めるファイルかを見る */
 static int readable(const char *path)

@@ -17,7 +17,7 @@
  * UnlhaCheckArchive(書庫, モード) は書庫として読め、全ファイルの CRC が合えば 1、そうでなければ 0 を返す。
  *
  * Declare の ByVal String は書き戻せる文字列(VBByRefStr)として UTF-8 で渡るので、使い終えた文字列は
- * stubs/kernel32/kernel32.c の settle と同じく、その文字数のバイトに収まる先頭だけを残す。
+ * stubs/settle.h の settle で、その文字数のバイトに収まる先頭だけを残す。
  */
 #define _GNU_SOURCE /* fnmatch の FNM_CASEFOLD */
 #include <dirent.h>
@@ -31,6 +31,7 @@
 #include <sys/stat.h>
 #include <time.h>
 #include <lhasa.h>
+#include "../settle.h"
 
 /* MDZ00000 のエラー番号 */
 #define ERROR_FILE_CRC 0x800C
@@ -47,24 +48,6 @@
 #define MAX_WORDS 64
 
 static int background_mode = 0;
-
-static void settle(char *s)
-{
-    size_t units = 0, len, i, keep;
-    if (s == NULL)
-        return;
-    len = strlen(s);
-    for (i = 0; i < len; i++) {
-        unsigned char c = (unsigned char)s[i];
-        if ((c & 0xC0) != 0x80)
-            units += c >= 0xF0 ? 2 : 1;
-    }
-    if (len <= units)
-        return;
-    for (keep = units; keep > 0 && ((unsigned char)s[keep] & 0xC0) == 0x80; keep--)
-        ;
-    memset(s + keep, 0, units - keep);
-}
 
 /* 文字コード変換（書庫の名前は CP932、ファイルシステムは UTF-8）。変換できなければそのまま */
 static char *convert(const char *to, const char *from, const char *src)

@@ -17,7 +17,7 @@
  *
  * Mono（6.8）での Declare の文字列の渡り方（確かめた結果）:
  *   ByVal String は書き戻せる文字列(VBByRefStr)として UTF-8 のバッファで渡り、呼出後に元の文字数と同じバイト数から
- *   文字列が作り直される（settle を参照。日本語を含む入力を変数で渡すと、その変数には先頭の文字だけが残る）。
+ *   文字列が作り直される（stubs/settle.h の settle を参照。日本語を含む入力を変数で渡すと、その変数には先頭の文字だけが残る）。
  *   ByRef String（AnsiBStr）は Mono が扱えず、呼ぶ前に MarshalDirectiveException になる（005 PCPP01 の GetProfileStringA）。
  *   ByVal String に Nothing を渡すと、呼出後に NullReferenceException になる。
  */
@@ -29,6 +29,7 @@
 #include <strings.h>
 #include <time.h>
 #include <unistd.h>
+#include "../settle.h"
 
 #define INI_CODE "CP932"
 
@@ -69,30 +70,6 @@ static char *convert(const char *to, const char *from, const char *src, size_t l
     *o = '\0';
     iconv_close(cd);
     return out;
-}
-
-/*
- * VB の Declare は ByVal String を書き戻し可能な文字列(VBByRefStr)として渡す。Mono は呼出後に、バッファの先頭から
- * 元の文字列の文字数と同じバイト数だけを UTF-8 として読んで文字列を作り直すので、日本語を含む入力の文字列では
- * 文字の途中で切れて例外になる。入力に使い終えた文字列は、その文字数のバイトに収まる先頭の文字だけを残し、
- * 残りを NUL にしておく（ASCII だけの文字列は変わらない）。
- */
-static void settle(char *s)
-{
-    size_t units = 0, len, i, keep;
-    if (s == NULL)
-        return;
-    len = strlen(s);
-    for (i = 0; i < len; i++) {
-        unsigned char c = (unsigned char)s[i];
-        if ((c & 0xC0) != 0x80)
-            units += c >= 0xF0 ? 2 : 1;
-    }
-    if (len <= units)
-        return;
-    for (keep = units; keep > 0 && ((unsigned char)s[keep] & 0xC0) == 0x80; keep--)
-        ;
-    memset(s + keep, 0, units - keep);
 }
 
 /* Windows のパスの \ を / にしたコピー */
