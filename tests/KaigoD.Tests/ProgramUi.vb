@@ -22,13 +22,10 @@ Public Class ProgramUi
         NORVERO.PDZ10000.Gs_InitialININame = Path.Combine(Application.StartupPath, "Kaigo_D.ini")
         ' kaigo_d_s.ini is read from ..\Application beside the program
         Dim sApplication = Path.GetFullPath(Path.Combine(Application.StartupPath, "..", "Application"))
-        ' and the installed folders: the file dialogs start in Document (Mono's dialog refuses to save from a missing folder)
-        For Each sFolder In {sApplication, Path.GetFullPath(Path.Combine(Application.StartupPath, "..", "Document"))}
-            If Not Directory.Exists(sFolder) Then
-                Directory.CreateDirectory(sFolder)
-                created.Add(sFolder)
-            End If
-        Next
+        If Not Directory.Exists(sApplication) Then
+            Directory.CreateDirectory(sApplication)
+            created.Add(sApplication)
+        End If
         Layout.WriteFile(Path.Combine(sApplication, "kaigo_d_s.ini"), "[BACKUP]" & vbCrLf & "BACKUPDATE=" & Date.Today.ToString("yyyyMMdd") & vbCrLf)
         Layout.ShipConfig("status_map.xml")
         ' the one-time wipe of old send results has run
