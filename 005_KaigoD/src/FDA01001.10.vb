@@ -82,9 +82,9 @@ Partial Public Class FDA01001
             root = root.Parent
         Loop
 
-        'メールボックス（利用者ID、代理人は事業所番号）
+        'メールボックス（利用者ID、代理人は自分のIDか事業所番号）
         CommonGlobalObject.Gs_UserID = root.Name
-        If cmnDM.UserKindGet(cmbJigyosyo.Text) = CommonManager.UserKind.Agent Then
+        If cmnDM.UserKindGet(cmbJigyosyo.Text) = CommonManager.UserKind.Agent AndAlso root.Name <> cmbJigyosyo.Text Then
             CommonGlobalObject.Gs_SeletedJigyosyoNo = root.Name
         Else
             CommonGlobalObject.Gs_SeletedJigyosyoNo = String.Empty
@@ -101,9 +101,10 @@ Partial Public Class FDA01001
         Dim cmnDM As New CommonManager
         Dim sUser As String = cmbJigyosyo.Text
 
-        'メールボックスの一覧（代理人は事業所ごと）
+        'メールボックスの一覧（代理人は自分と事業所ごと）
         Dim folders As New List(Of String)
         If cmnDM.UserKindGet(sUser) = CommonManager.UserKind.Agent Then
+            folders.Add(sUser)
             For Each user As KDS_DL_USERINFO.UserInfoEntity In MDZ00000.Gl_UserInfo
                 If user.UserID = sUser AndAlso Not folders.Contains(user.JigyosyoNo) Then folders.Add(user.JigyosyoNo)
             Next

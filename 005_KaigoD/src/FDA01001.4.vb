@@ -158,13 +158,8 @@ Partial Public Class FDA01001
             Exit Sub
         End If
 
-        ' ファイルOPEN
-        Ll_FreeFile = FreeFile()
-        FileOpen(Ll_FreeFile, strFPath, OpenMode.Input)
-
-        While Not EOF(Ll_FreeFile)
-            ' 行の読み込み
-            FileData = LineInput(Ll_FreeFile)
+        ' ファイルOPEN: the receive writes the body in Shift_JIS, and Mono's FileOpen reads only UTF-8.
+        For Each FileData In File.ReadAllLines(strFPath, Encoding.GetEncoding(932))
 
             ' Lines are joined with CRLF and no trailing line break; empty lines before the first
             ' non-empty one are dropped, and a file of only empty lines shows nothing.
@@ -174,12 +169,7 @@ Partial Public Class FDA01001
                 ArrData = ArrData & vbCrLf & FileData
             End If
 
-        End While
-
-        ' ファイルCLOSE
-        FileClose(Ll_FreeFile)
-        ' FreeFile never returns -1, so -1 marks that no file is open.
-        Ll_FreeFile = -1
+        Next
 
 
         ' テキストへの書き出し
@@ -233,13 +223,8 @@ Partial Public Class FDA01001
             Exit Sub
         End If
 
-        ' ファイルOPEN
-        Ll_FreeFile = FreeFile()
-        FileOpen(Ll_FreeFile, strFPath, OpenMode.Input)
-
-        While Not EOF(Ll_FreeFile)
-            ' 行の読み込み
-            FileData = LineInput(Ll_FreeFile)
+        ' ファイルOPEN: the receive writes the body in Shift_JIS, and Mono's FileOpen reads only UTF-8.
+        For Each FileData In File.ReadAllLines(strFPath, Encoding.GetEncoding(932))
 
             If ArrData = "" Then
                 ArrData = FileData
@@ -247,11 +232,7 @@ Partial Public Class FDA01001
                 ArrData = ArrData & vbCrLf & FileData
             End If
 
-        End While
-
-        ' ファイルCLOSE
-        FileClose(Ll_FreeFile)
-        Ll_FreeFile = -1
+        Next
 
 
         ' テキストへの書き出し

@@ -22,15 +22,15 @@ Partial Public Class FDA02003
                 If File.Exists(LS_Kill_File) Then Kill(LS_Kill_File)
                 If bAgent Then
                     Call New KDS_DL_DENSOKANRIXML.AgentJigyosyoXml().SubSetAgentJigyosyoNo(sUserId, New List(Of String))
-                Else
-                    Call Lsub_Del_UsrDir()
                 End If
+                Call Lsub_Del_UsrDir()
                 Me.Close()
                 Exit Sub
             End If
 
-            '追加・変更：メールボックス（代理人は事業所ごと）
-            Dim folders As List(Of String) = If(bAgent, LstJigyosyoNo, New List(Of String) From {sUserId})
+            '追加・変更：メールボックス（代理人は自分と事業所ごと。事業所宛でないお知らせは代理人のメールボックスに届く）
+            Dim folders As New List(Of String) From {sUserId}
+            If bAgent Then folders.AddRange(LstJigyosyoNo)
             For Each sFolder As String In folders
                 If Not Directory.Exists(Path.Combine(CommonGlobalObject.PATH_MAILBOX, sFolder)) Then
                     If Not Lsub_Set_UsrDir_i(sFolder) OrElse Not Lsub_CreateDataXml(sFolder) Then

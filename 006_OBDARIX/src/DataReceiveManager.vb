@@ -2069,13 +2069,10 @@ Public Class DataReceiveManager
                 Return 0
             End If
 
-            Dim iFile As Integer = FreeFile()
-            Dim sFileStr As String
             Dim ii As Int16 = 0
 
-            FileOpen(iFile, infoFilePath, OpenMode.Input)
-
-            While Not EOF(iFile)
+            ' The file comes in Shift_JIS, and Mono's FileOpen reads only UTF-8.
+            For Each sFileStr As String In IO.File.ReadAllLines(infoFilePath, System.Text.Encoding.GetEncoding("shift_jis"))
                 If ii = 1 Then
                     ' The stylesheet line is inserted after the first input line, so an XML
                     ' declaration on line one stays first. The href climbs five folders from
@@ -2086,15 +2083,10 @@ Public Class DataReceiveManager
                     ii = ii + 1
                 End If
 
-                sFileStr = LineInput(iFile)
                 sMsg = sMsg & sFileStr & vbCrLf
 
                 ii = ii + 1
-            End While
-
-            FileClose(iFile)
-
-            iFile = -1
+            Next
 
             System.IO.File.WriteAllText(xmlPath, sMsg, System.Text.Encoding.GetEncoding("shift_jis"))
             ' The text file is deleted only after the XML is written. A failure in between

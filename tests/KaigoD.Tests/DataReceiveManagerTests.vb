@@ -5,14 +5,14 @@ Imports Xunit
 
 Public Class DataReceiveManagerTests
 
-    ' A result as a person at the claims server puts it: kekka.txt (名前=値) and its files (relative name, text).
+    ' A result as a person at the claims server puts it: kekka.txt (名前=値) and its files (relative name, text in Shift_JIS).
     Private Shared Sub PutResult(ByVal sFolder As String, ByVal kekka() As String, ByVal ParamArray files() As String)
         Directory.CreateDirectory(sFolder)
         File.WriteAllLines(Path.Combine(sFolder, "kekka.txt"), kekka)
         For i = 0 To files.Length - 1 Step 2
             Dim sFile = Path.Combine(sFolder, files(i))
             Directory.CreateDirectory(Path.GetDirectoryName(sFile))
-            File.WriteAllText(sFile, files(i + 1))
+            File.WriteAllText(sFile, files(i + 1), KDS_DL_COMMON.CommonManager.IniEncoding)
         Next
     End Sub
 
@@ -50,7 +50,7 @@ Public Class DataReceiveManagerTests
             ' the server moves on: a is accepted with its inspection result, b has a form error, c came in from elsewhere
             SetClaim(layout, sent("a.csv"), "kihonStatusCode", "5C09")
             PutResult(Path.Combine(layout.ServerFolder, "claims", sent("a.csv"), "tenken"), {"kindCode=25", "syoriDate=20240510123000", "tenkenKekka=正常"},
-                      "a_kekka.csv", "ok", "TransmitInfo.txt", "<?xml version=""1.0""?>" & vbCrLf & "<TransmitInfo/>")
+                      "a_kekka.csv", "ok", "TransmitInfo.txt", "<?xml version=""1.0"" encoding=""Shift_JIS""?>" & vbCrLf & "<TransmitInfo><結果>正常</結果></TransmitInfo>")
             SetClaim(layout, sent("b.csv"), "kihonStatusCode", "5C10", "formErrorMessageId", "E001", "formErrorMessage", "様式エラー")
             SetClaim(layout, "20240501000001", "jigyoshoNo", user.JigyosyoNo, "shoriTaishoNengetsu", "202405", "kihonStatusCode", "5C03", "subStatusCode", "0")
             ' a notice for the office, an announcement with an attachment and one of the title kept apart
@@ -71,7 +71,7 @@ Public Class DataReceiveManagerTests
             Assert.Equal({"正常終了", "○", "－", "○", "20240510123000", "正常", "a_kekka.csv"},
                          {a.Status.Value, a.Toutatu.Value, a.Cancel.Value, a.Accept.Value, a.TenkenDate.Value, a.TenkenResult.Value, a.TenkenReltFileName.Value})
             Assert.Equal("ok", File.ReadAllText(Path.Combine(a.TenkenReltFilePath.Value, "a_kekka.csv")))
-            Assert.Contains("Denso.xsl", File.ReadAllText(Path.Combine(a.TenkenReltFilePath.Value, "TransmitInfo.xml")))
+            Assert.Contains("Denso.xsl""?>" & vbCrLf & "<TransmitInfo><結果>正常</結果>", File.ReadAllText(Path.Combine(a.TenkenReltFilePath.Value, "TransmitInfo.xml"), KDS_DL_COMMON.CommonManager.IniEncoding))
             Dim b = sends.SearchSingle(Nothing, DataSendManagerTests.Cond("到達番号", sent("b.csv")))
             Assert.Equal({"取消依頼", "×", "E001", "様式エラー", ""}, {b.Status.Value, b.Toutatu.Value, b.ToutatuMsgId.Value, b.ToutatuMsg.Value, b.TenkenDate.Value})
             Dim c = sends.SearchSingle(Nothing, DataSendManagerTests.Cond("到達番号", "20240501000001"))

@@ -144,6 +144,90 @@ Public Class ProgramJobTests
         End Using
     End Sub
 
+    ' An announcement on the claims server for a user (oshirase.txt 名前=値, and its body).
+    Private Shared Sub Announce(ByVal ui As ProgramUi, ByVal sUserId As String, ByVal sNo As String, ByVal sBody As String, ByVal ParamArray values() As String)
+        Dim sFolder = Path.Combine(ui.Layout.ServerFolder, "users", sUserId, "oshirase", sNo)
+        Directory.CreateDirectory(sFolder)
+        File.WriteAllLines(Path.Combine(sFolder, "oshirase.txt"), values.Concat({"kidoku=0"}))
+        File.WriteAllText(Path.Combine(sFolder, "naiyo.txt"), sBody)
+    End Sub
+
+    <Fact>
+    Public Sub A_received_contact_document_shows_its_Japanese_body()
+        Using ui As New ProgramUi
+            ShipSettings(ui)
+            Dim user = ui.AddUser()
+            Announce(ui, user.UserID, "0001", "本文その1 です。" & vbCrLf & "二行目", "title=停止のお知らせ", "updateTime=20240501100000")
+            Dim f = ui.Main()
+
+            ui.Click(f, "btnRecieve")
+            ui.SelectNode(f, "連絡文書")
+            ui.SelectRow(f, 0)
+
+            Assert.Equal("本文その1 です。" & vbCrLf & "二行目", f.txt_Guide.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub An_agent_added_in_the_user_settings_receives_announcements_for_itself_and_for_its_office()
+        Using ui As New ProgramUi
+            ShipSettings(ui)
+            Dim sDigits = (Guid.NewGuid().GetHashCode() And &H7FFFFFFF).ToString("0000000000").Substring(0, 8)
+            Dim sAgent = "HD13" & sDigits, sOffice = "13" & sDigits, sPassword = "pw" & sDigits
+            Directory.CreateDirectory(Path.Combine(ui.Layout.ServerFolder, "users", sAgent))
+            File.WriteAllText(Path.Combine(ui.Layout.ServerFolder, "users", sAgent, "password.txt"), sPassword)
+            Announce(ui, sAgent, "0001", "代理人宛", "title=代理人へのお知らせ", "updateTime=20240501100000")
+            Announce(ui, sAgent, "0002", "事業所宛", "title=事業所へのお知らせ", "updateTime=20240502100000", "soshinSakiJigyoshoNo=" & sOffice)
+            Dim sAgentJigyosyo = Path.Combine(CommonGlobalObject.PATH_CONFIG, CommonGlobalObject.DAIRININ_JIGYOSYO_XML_FILE)
+            Dim bAgentJigyosyo = File.Exists(sAgentJigyosyo)
+            Dim lists = 0
+            ui.Answer("FDA02001", Sub(d)
+                                      lists += 1
+                                      Dim button = If(lists = 1, CType(d, Kaigo_D.FDA02001)._cmdEdit_0, If(lists = 3, CType(d, Kaigo_D.FDA02001)._cmdEdit_2, CType(d, Kaigo_D.FDA02001)._cmdEdit_3))
+                                      If lists = 3 Then CType(d, Kaigo_D.FDA02001).lsvUser.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = sAgent).Selected = True
+                                      d.BeginInvoke(New Action(AddressOf button.PerformClick))
+                                  End Sub)
+            ui.Answer("FDA02003", Sub(d)
+                                      Dim edit = CType(d, Kaigo_D.FDA02003)
+                                      If lists = 1 Then
+                                          edit.txtUserId_i.Text = sAgent
+                                          ProgramUi.Invoke(edit, "txtUserId_i_KeyUp", edit.txtUserId_i, New KeyEventArgs(Keys.D4))
+                                          edit.JigyosyoNo.Text = sOffice
+                                          edit.cmdJigyosyoAdd.PerformClick()
+                                          edit.chkSilentMode.Checked = True
+                                          edit.txtPassWord_i.Text = sPassword
+                                      End If
+                                      d.BeginInvoke(New Action(AddressOf edit.cmdOK.PerformClick))
+                                  End Sub)
+            Dim f = ui.Main()
+            Try
+                ui.Click(f, "mnuUserSetting")
+                f.cmbJigyosyo.SelectedItem = sAgent
+                ui.Pump()
+
+                ui.Click(f, "btnRecieve")
+
+                Assert.Equal({"ID3001"}, ui.Shown.Where(Function(s) Not s.StartsWith("FDA020")).Select(Function(s) s.Substring(0, s.IndexOf(":"c))))
+                Assert.Equal({sAgent, sOffice}, f.sstInfo.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Name))
+                Assert.All(f.sstInfo.Nodes.Cast(Of TreeNode)(), Sub(n) Assert.Equal("連絡文書（1）", n.Nodes("連絡文書").Text))
+                ui.SelectNode(f, "連絡文書")
+                ui.SelectRow(f, 0)
+                Assert.Equal("代理人宛", f.txt_Guide.Text)
+                Assert.All({"0001", "0002"}, Sub(n) Assert.Contains("kidoku=1", File.ReadAllLines(Path.Combine(ui.Layout.ServerFolder, "users", sAgent, "oshirase", n, "oshirase.txt"))))
+
+                ' deleting the agent removes its own mailbox
+                ui.Click(f, "mnuUserSetting")
+                Assert.False(Directory.Exists(Path.Combine(CommonGlobalObject.PATH_MAILBOX, sAgent)))
+            Finally
+                File.Delete(Path.Combine(CommonGlobalObject.PATH_CONFIG, sAgent))
+                If Not bAgentJigyosyo Then File.Delete(sAgentJigyosyo)
+                For Each sFolder In {sAgent, sOffice}
+                    If Directory.Exists(Path.Combine(CommonGlobalObject.PATH_MAILBOX, sFolder)) Then Directory.Delete(Path.Combine(CommonGlobalObject.PATH_MAILBOX, sFolder), True)
+                Next
+            End Try
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Cancel_asks_then_sends_the_cancel_of_the_chosen_claim()
         Using ui As New ProgramUi
