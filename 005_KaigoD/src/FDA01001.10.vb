@@ -63,8 +63,10 @@ Partial Public Class FDA01001
     End Sub
 
     Private Async Sub FDA01001_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Shown
-        '起動時受信
+        '起動時受信（マニュアルのダウンロードと並行）
+        Dim tskManual As Task = GSub_ManualDownload()
         Await LFnc_StartupRecieve()
+        Await tskManual
     End Sub
 
     Private Sub cmbJigyosyo_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cmbJigyosyo.SelectedIndexChanged

@@ -535,6 +535,9 @@ Partial Public Class FDA01001
 
         End If
 
+        ' Mono opens the context menu before it raises MouseUp, so the menu is chosen on the right button's press too.
+        If e.Button = System.Windows.Forms.MouseButtons.Right Then lsvInfo_MouseUp(sender, e)
+
     End Sub
 
     Private Sub lsvInfo_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lsvInfo.SelectedIndexChanged

@@ -12,4 +12,12 @@ Public Class FDS09901
         CreateHandle()
     End Sub
 
+    ''' <summary>
+    ''' Mono は閉じたダイアログのウィンドウを破棄する。次の印刷のスレッドのために作り直しておく。
+    ''' </summary>
+    Public Shadows Function ShowDialog() As DialogResult
+        ShowDialog = MyBase.ShowDialog()
+        CreateHandle()
+    End Function
+
 End Class

@@ -22,7 +22,7 @@ Module MDZ00000
         Dim all_Process() As System.Diagnostics.Process
         Dim lng_ExecCon As Long
         ''処理二重起動チェック
-        all_Process = System.Diagnostics.Process.GetProcessesByName(System.Diagnostics.Process.GetCurrentProcess().ProcessName)
+        all_Process = Processes.GetProcessesByName(System.Diagnostics.Process.GetCurrentProcess().ProcessName)
         lng_ExecCon = UBound(all_Process)
 
         If lng_ExecCon > 0 Then

@@ -1110,9 +1110,6 @@ Friend Class clsDenso3
         End Get
     End Property
     ''' <summary>
-    ''' Stored as "1"; setting False writes nothing, so a stored 1 is kept.
-    ''' </summary>
-    ''' <summary>
     ''' 再送のとき True（[REGIST] RETRY = "1"）
     ''' </summary>
     Public ReadOnly Property Regist_reTRY() As Boolean
@@ -1120,6 +1117,9 @@ Friend Class clsDenso3
             Return subGetProfile(LS_SEC_REGIST, "RETRY", "", Ls_DknFile) = "1"
         End Get
     End Property
+    ''' <summary>
+    ''' Stored as "1"; setting False writes nothing, so a stored 1 is kept.
+    ''' </summary>
     Public Property Regist_CsvErr() As Boolean
         Get
             If subGetProfile(LS_SEC_REGIST, LS_KEY_CSVERR, "", Ls_DknFile) = "1" Then

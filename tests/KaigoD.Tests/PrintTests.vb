@@ -57,10 +57,31 @@ Public Class PrintTests
             Assert.Equal("form.xcp", Path.GetFileName(record(1).Replace("\", "/")))
             Assert.Equal("OfficePrinter", record(2))
             Assert.True(f.Enabled)
-            ' the printing form is shown again for the next print
+            ' the printing form is shown again for the next print: its window is there for the next print's thread
+            Assert.True(CType(GetType(Kaigo_D.FDA01001).GetField("FDS09901", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), Form).IsHandleCreated)
             ui.Click(f, "btnPrint")
             Assert.Equal(2, File.ReadAllLines(ui.Layout.RecordFile).Length)
             Assert.Empty(ui.Shown.Where(Function(s) Not s.StartsWith("FDS09901")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_right_click_on_a_print_row_opens_its_menu_whose_print_item_prints_it()
+        Using ui As New ProgramUi
+            SetPrinter(ui, "OfficePrinter,winspool,Ne00:")
+            Dim f = ShowPrint(ui, "form.xcp")
+            Dim row = f.lsvInfo.Items(0).Bounds
+            Dim pt = f.lsvInfo.PointToScreen(New Drawing.Point(row.Left + 10, row.Top + row.Height \ 2))
+
+            ' the user's right click, through the X server
+            Process.Start("xdotool", String.Format("mousemove {0} {1} click 3", pt.X, pt.Y)).WaitForExit()
+            ui.Pump()
+
+            Assert.True(f.mpContactContextMenu.Visible)
+            Assert.True(f.mPrintCont.Enabled)
+            f.mPrintCont.PerformClick()
+            ui.Pump()
+            Assert.Equal("ReportPrintXcp", ui.Layout.Opened().Split(CChar(vbTab))(0))
         End Using
     End Sub
 

@@ -105,7 +105,7 @@ Public Class ProgramBoxTests
 
             ProgramUi.Invoke(f, "lsvInfo_DoubleClick", f.lsvInfo, EventArgs.Empty)
 
-            Assert.Equal("xdg-open" & vbTab & sResult & "\到達確認.html", ui.Layout.Opened())
+            Assert.Equal("xdg-open" & vbTab & (sResult & "\\到達確認.html").Replace("\", "/"), ui.Layout.Opened())
         End Using
     End Sub
 

@@ -26,6 +26,13 @@ Public Class ProgramJobTests
             server.LastModified = New DateTime(2026, 11, 3, 9, 30, 0, DateTimeKind.Utc)
             Dim user = ui.AddUser()
             ui.Layout.WriteFile(Path.Combine(Application.StartupPath, "Kaigo_D.ini"), "[LAST]" & vbCrLf & "DEBUGLOG=ON" & vbCrLf)
+            ' the main window is closed once the start's manual download has ended (closing before it is refused)
+            ui.Answer("FDA01001", Sub(f)
+                                      Do While NORVERO.PDZ10000.Gb_ManualRcvFlg
+                                          Threading.Thread.Sleep(10)
+                                      Loop
+                                      f.DialogResult = DialogResult.Cancel
+                                  End Sub)
 
             Kaigo_D.MDZ00000.Main()
 
@@ -265,7 +272,7 @@ Public Class ProgramJobTests
     End Sub
 
     <Fact>
-    Public Sub The_manual_update_downloads_the_manuals()
+    Public Sub The_start_and_the_manual_update_download_the_manuals()
         Using ui As New ProgramUi, server As New TestServer
             ShipSettings(ui, server)
             Dim sStore = Path.Combine(TestLayout.Repository, "stubs", "www", "storage", "kaigosoft")
@@ -273,8 +280,17 @@ Public Class ProgramJobTests
             server.Files("/storage/kaigosoft/manual_d.pdf") = File.ReadAllBytes(Path.Combine(sStore, "manual_d.pdf"))
             ui.AddUser()
             Dim sManual = Path.Combine(CommonGlobalObject.PATH_KAIGO_D, "Manual")
+            If Directory.Exists(sManual) Then Directory.Delete(sManual, True)
             Dim f = ui.Main()
             Try
+                ' the start downloads them beside the start-up receive
+                Dim watch = Stopwatch.StartNew()
+                Do While (NORVERO.PDZ10000.Gb_ManualRcvFlg OrElse Not File.Exists(Path.Combine(sManual, "kaigo100_d_mk.xml"))) AndAlso watch.ElapsedMilliseconds < 10000
+                    ui.Pump(50)
+                Loop
+                Assert.True(File.Exists(Path.Combine(sManual, "manual_d.pdf")))
+                Directory.Delete(sManual, True)
+
                 ui.Click(f, "mnuManualDownLoad")
 
                 Assert.True(File.Exists(Path.Combine(sManual, "manual_d.pdf")))
