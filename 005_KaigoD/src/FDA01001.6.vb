@@ -190,6 +190,8 @@ Partial Public Class FDA01001
         frmBackUp.action = frmBackUp.RestoreAction
         frmBackUp.ShowDialog()
         frmBackUp.Dispose()
+        'リストア後はプログラムを終了する
+        If frmBackUp.DialogResult = DialogResult.Abort Then Application.Exit() : Exit Sub
 
         If blnStartFlg Then
             TimerAutoRcv.Enabled = True

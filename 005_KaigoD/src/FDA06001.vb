@@ -488,9 +488,10 @@ Public Class FDA06001
                 If DoRestore() Then
                     MDZ99999.GFnc_Message("ID8002", "リストアが完了しました。" & vbCrLf & vbCrLf & "伝送通信ソフトを終了しますので、再度起動してください。", MessageBoxDefaultButton.Button1)
                     ' Restore has replaced the settings files in use, so the program exits after
-                    ' the message instead of going back to the dialog.
+                    ' the message instead of going back to the dialog: the main window ends it
+                    ' (under Mono, Application.Exit inside this dialog ends only the dialog's loop).
                     Thread.Sleep(500)
-                    Application.Exit()
+                    Me.DialogResult = DialogResult.Abort
                 End If
             Else
                 cmdOk.Enabled = True
@@ -566,7 +567,7 @@ Public Class FDA06001
 
         '【注意】Downloadフォルダは後にコピー対象とする
         copyFiles.Add("\Application\kaigo_d_s.ini")
-        copyFiles.Add("\Application\Config\")
+        copyFiles.Add("\Application\config\")
         copyFiles.Add("\MailBox\")
         copyFiles.Add("\Datarcv\")
 
@@ -1004,15 +1005,15 @@ Public Class FDA06001
                 copyFiles.Add("\Application\kaigo_d_s.ini")
             End If
 
-            If Directory.Exists(replaceDir & "Kaigo_D\Application\Config") Then
-                copyFiles.Add("\Application\Config\")
+            If Directory.Exists(replaceDir & "Kaigo_D\Application\config") Then
+                copyFiles.Add("\Application\config\")
             End If
-            If Directory.Exists(replaceDir & "Kaigo_D\DownLoad") Then
+            If Directory.Exists(replaceDir & "Kaigo_D\Download") Then
                 ' Download files are listed one by one, so only names the archive holds are set
                 ' aside; other installers stay put.
-                Dim kaigoFiles As String() = Directory.GetFiles(replaceDir & "Kaigo_D\DownLoad\")
+                Dim kaigoFiles As String() = Directory.GetFiles(replaceDir & "Kaigo_D\Download\")
                 For Each kaigoFile As String In kaigoFiles
-                    copyFiles.Add("\DownLoad\" & kaigoFile.Substring(kaigoFile.LastIndexOf("\") + 1))
+                    copyFiles.Add("\Download\" & kaigoFile.Substring(kaigoFile.LastIndexOf("\") + 1))
                 Next
             End If
 

@@ -25,10 +25,14 @@ Public Class BackupTests
         Next
     End Sub
 
-    ''' <summary>The program's data folders a backup takes, with one file in the user's mailbox.</summary>
+    ''' <summary>
+    ''' The program's folders as the build lays them out (Application\config with the status map it ships, the empty
+    ''' MailBox and Datarcv), one user with a file in its mailbox and nothing received yet.
+    ''' </summary>
     Private Shared Function LayOut(ByVal ui As ProgramUi) As String
         Dim user = ui.AddUser()
-        ui.Layout.ProgramFolder(Path.Combine("Application", "Config"))
+        Dim sConfig As String = ui.Layout.ProgramFolder(Path.Combine("Application", "config"))
+        File.Copy(Path.Combine(TestLayout.Repository, "005_KaigoD", "src", "config", "status_map.xml"), Path.Combine(sConfig, "status_map.xml"), True)
         ui.Layout.ProgramFolder("Datarcv")
         ui.Layout.ProgramFolder("Backup")
         ui.Layout.ProgramFolder("Save")
@@ -41,14 +45,14 @@ Public Class BackupTests
 
     ''' <summary>
     ''' Answers FDA06001 by running it (restoring the archive named) and then closing it. A restore ends the program
-    ''' (Application.Exit), whose main window's clock then stops.
+    ''' (Application.Exit from the main window), whose clock then stops.
     ''' </summary>
     Private Shared Sub RunDialog(ByVal ui As ProgramUi, ByVal main As Kaigo_D.FDA01001, Optional ByVal sArchive As String = Nothing)
         ui.Answer("FDA06001", Sub(f) f.BeginInvoke(Sub()
                                                        Dim d = CType(f, Kaigo_D.FDA06001)
                                                        If sArchive IsNot Nothing Then d.cmbDateTime.SelectedItem = Kaigo_D.FDA06001.ToJapaneseTime(sArchive.Substring(0, 14))
                                                        d.cmdOk.PerformClick()
-                                                       If d.Visible Then d.cmdCancel.PerformClick()
+                                                       If d.Visible AndAlso d.DialogResult = DialogResult.None Then d.cmdCancel.PerformClick()
                                                        If Not main.Visible Then main.Timer1.Enabled = False
                                                    End Sub))
     End Sub
@@ -64,31 +68,42 @@ Public Class BackupTests
         Return ui.Shown.Select(Function(s) s.Substring(0, s.IndexOf(":"c))).ToArray()
     End Function
 
+    ''' <summary>What the user does in the main window: a backup, a change to the mailbox's file, a restore of the backup.</summary>
+    Private Sub BackUpChangeRestore(ByVal ui As ProgramUi, ByVal main As Kaigo_D.FDA01001, ByVal sFile As String)
+        Do While NORVERO.PDZ10000.Gb_ManualRcvFlg OrElse NORVERO.PDZ10000.Gb_StartupRcvFlg
+            ui.Pump(50)
+        Loop
+        RunDialog(ui, main)
+        ui.Click(main, "mnuBackup")
+        File.WriteAllText(sFile, "changed")
+        RunDialog(ui, main, Backups.Single())
+        ' no pumping after it: the window's own loop takes the end of the program
+        main.mnuRestore.PerformClick()
+    End Sub
+
     <Fact>
-    Public Sub Backup_then_restore_brings_the_data_back_and_ends_the_program()
+    Public Sub A_backup_on_a_new_install_then_a_restore_brings_the_data_back_and_ends_the_program()
         Using ui As New ProgramUi
             Dim sFile As String = LayOut(ui)
-            Dim f = ui.Main()
-            RunDialog(ui, f)
+            ui.Answer("FDA01001", Sub(f) f.BeginInvoke(Sub() BackUpChangeRestore(ui, CType(f, Kaigo_D.FDA01001), sFile)))
 
-            ui.Click(f, "mnuBackup")
+            ' the program from its start; if the restore did not end it, its window's loop would wait for ever
+            Using watchdog As New Threading.Timer(Sub(state) Environment.FailFast("the program did not end after the restore"), Nothing, 120000, Threading.Timeout.Infinite)
+                Kaigo_D.MDZ00000.Main()
+            End Using
 
-            Assert.Equal({"FDA06001", "QD8001", "ID8001"}, Codes(ui))
+            Assert.Equal({"FDA06001", "QD8001", "ID8001", "FDA06001", "QD8002", "ID8002"}, Codes(ui).SkipWhile(Function(c) c <> "FDA06001"))
             Dim sBackup As String = Assert.Single(Backups)
             Assert.Matches("^" & Date.Today.ToString("yyyyMMdd") & "\d{6}-[0-9.]*-D\.kaigo$", sBackup)
             Assert.Equal(Date.Today.ToString("yyyyMMdd"), New KDS_DL_COMMON.CommonManager().ProfileGet("BACKUP", "BACKUPDATE", "", Path.Combine(Application.StartupPath, "kaigo_d_s.ini")))
-            Assert.Empty(Directory.GetFileSystemEntries(Path.Combine(Application.StartupPath, "..", "Save", "Lzh")))
-
-            File.WriteAllText(sFile, "changed")
-            ui.Shown.Clear()
-            RunDialog(ui, f, sBackup)
-
-            ui.Click(f, "mnuRestore")
-
-            Assert.Equal({"FDA06001", "QD8002", "ID8002"}, Codes(ui))
+            Dim sUnpacked As String = Path.Combine(ui.Layout.WorkFolder, "unpacked")
+            Assert.True(Kaigo_D.MDZ00000.subUnlha(0, Path.Combine(BackupFolder, sBackup), sUnpacked & "\"))
+            Dim listed = Directory.GetFiles(sUnpacked, "*", SearchOption.AllDirectories).Select(Function(s) s.Substring(sUnpacked.Length + 1).Replace("\", "/")).ToList()
+            Assert.Contains("Kaigo_D/Application/config/status_map.xml", listed)
+            Assert.Contains("Kaigo_D/Application/kaigo_d_s.ini", listed)
+            Assert.Contains("Kaigo_D/" & sFile.Substring(sFile.IndexOf("MailBox")).Replace("\", "/"), listed)
             Assert.Equal("連絡文書の本文", File.ReadAllText(sFile))
             Assert.Equal("changed", File.ReadAllText(sFile.Replace(KDS_DL_COMMON.CommonGlobalObject.PATH_MAILBOX, Path.Combine(Application.StartupPath, "..", "Save", "Before", "MailBox") & Path.DirectorySeparatorChar)))
-            Assert.False(f.Visible)
         End Using
     End Sub
 

@@ -131,6 +131,7 @@ Public Class ProgramUi
         Finally
             timer.Stop()
             Kaigo_D.MDZ00000.Gl_UserInfo.Clear()
+            NORVERO.PDZ10000.dictSikibetu.Clear()
             KDS_DL_COMMON.CommonGlobalObject.Gs_UserID = String.Empty
             Layout.Dispose()
             For Each s In created
