@@ -19,6 +19,21 @@ Public Class ProgramBoxTests
         Return New DataSendXmlSendData(user.UserID).SearchList(Nothing, Nothing, False)
     End Function
 
+    ''' <summary>A new user's sent claim (a.csv) whose inspection result holds these files (name, text); the result's folder.</summary>
+    Private Shared Function SentWithResult(ByVal ui As ProgramUi, ByVal ParamArray files() As String) As String
+        ui.Layout.Ship("KDS_Constant.ini", "KDS_Config.ini", "KDS_Browser.ini", "KDS_BrowserConfig.ini")
+        Dim user = ui.AddUser()
+        Dim send = Sent(ui, user, "a.csv")(0)
+        Dim sResult = Path.Combine(CommonGlobalObject.PATH_MAILBOX, user.UserID, "Attachment", "RegistAttach", send.KaritoutatuNo.Value)
+        Directory.CreateDirectory(sResult)
+        For i = 0 To files.Length - 1 Step 2
+            File.WriteAllText(Path.Combine(sResult, files(i)), files(i + 1))
+        Next
+        send.TenkenReltFilePath.Value = sResult
+        Call New DataSendXmlSendData(user.UserID).Update(send)
+        Return sResult
+    End Function
+
     Private Shared Function Rows(ByVal f As Kaigo_D.FDA01001) As String()
         Return f.lsvInfo.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
     End Function
@@ -91,14 +106,7 @@ Public Class ProgramBoxTests
     <Fact>
     Public Sub Double_clicking_a_result_opens_its_arrival_confirmation_in_the_browser()
         Using ui As New ProgramUi
-            ui.Layout.Ship("KDS_Constant.ini", "KDS_Config.ini", "KDS_Browser.ini", "KDS_BrowserConfig.ini")
-            Dim user = ui.AddUser()
-            Dim send = Sent(ui, user, "a.csv")(0)
-            Dim sResult = Path.Combine(CommonGlobalObject.PATH_MAILBOX, user.UserID, "Attachment", "RegistAttach", send.KaritoutatuNo.Value)
-            Directory.CreateDirectory(sResult)
-            File.WriteAllText(Path.Combine(sResult, "到達確認.html"), "<html></html>")
-            send.TenkenReltFilePath.Value = sResult
-            Call New DataSendXmlSendData(user.UserID).Update(send)
+            Dim sResult = SentWithResult(ui, "到達確認.html", "<html></html>")
             Dim f = ui.Main()
             ui.SelectNode(f, "送信結果")
             ui.SelectRow(f, 0)
@@ -112,15 +120,7 @@ Public Class ProgramBoxTests
     <Fact>
     Public Sub Double_clicking_a_result_with_its_check_information_shows_it_in_FDA02004()
         Using ui As New ProgramUi
-            ui.Layout.Ship("KDS_Constant.ini", "KDS_Config.ini", "KDS_Browser.ini", "KDS_BrowserConfig.ini")
-            Dim user = ui.AddUser()
-            Dim send = Sent(ui, user, "a.csv")(0)
-            Dim sResult = Path.Combine(CommonGlobalObject.PATH_MAILBOX, user.UserID, "Attachment", "RegistAttach", send.KaritoutatuNo.Value)
-            Directory.CreateDirectory(sResult)
-            File.WriteAllText(Path.Combine(sResult, "a_kekka.csv"), "ok")
-            File.WriteAllText(Path.Combine(sResult, "TransmitInfo.xml"), "<TransmitInfo/>")
-            send.TenkenReltFilePath.Value = sResult
-            Call New DataSendXmlSendData(user.UserID).Update(send)
+            Dim sResult = SentWithResult(ui, "a_kekka.csv", "ok", "TransmitInfo.xml", "<TransmitInfo/>")
             Dim shown As String = Nothing
             ui.Answer("FDA02004", Sub(d)
                                       shown = CStr(d.GetType().GetField("_TransmitInfo_Path", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d))
@@ -171,15 +171,7 @@ Public Class ProgramBoxTests
     <Fact>
     Public Sub The_attachment_check_lists_a_results_files_and_saves_the_chosen_one()
         Using ui As New ProgramUi
-            ui.Layout.Ship("KDS_Constant.ini", "KDS_Config.ini", "KDS_Browser.ini", "KDS_BrowserConfig.ini")
-            Dim user = ui.AddUser()
-            Dim send = Sent(ui, user, "a.csv")(0)
-            Dim sResult = Path.Combine(CommonGlobalObject.PATH_MAILBOX, user.UserID, "Attachment", "RegistAttach", send.KaritoutatuNo.Value)
-            Directory.CreateDirectory(sResult)
-            File.WriteAllText(Path.Combine(sResult, "a_kekka.csv"), "ok")
-            File.WriteAllText(Path.Combine(sResult, "TransmitInfo.xml"), "<TransmitInfo/>")
-            send.TenkenReltFilePath.Value = sResult
-            Call New DataSendXmlSendData(user.UserID).Update(send)
+            Dim sResult = SentWithResult(ui, "a_kekka.csv", "ok", "TransmitInfo.xml", "<TransmitInfo/>")
             Dim listed As String() = Nothing
             ui.Answer("FDA01002", Sub(d)
                                       Dim w = CType(d, Kaigo_D.FDA01002)
