@@ -366,11 +366,12 @@ Function_Error:
         Me.Lsub_ToolMenu_Disable()
         ' 受信中の場合前面に表示
         sbStatusBar_Panel1.Text = strAutoRecieving
+        ' Raised before the work starts, so that a receive ending first leaves the menus locked.
+        PDZ10000.Gb_ManualRcvFlg = True
 
         Await Task.Run(Function() As Integer
                            'データ配信
                            Dim man_dl As New KDS_BL_MANUALDOWNLOAD.ManualDownloadManager
-                           PDZ10000.Gb_ManualRcvFlg = True
                            Dim intResult As Integer = man_dl.ManualDownload(1, 1)
                            PDZ10000.Gb_ManualRcvFlg = False
                            Return intResult
@@ -397,16 +398,16 @@ Function_Error:
         Me.Lsub_ToolMenu_Disable()
         ' 受信中の場合前面に表示
         sbStatusBar_Panel1.Text = strAutoRecieving
+        ' Raised before the receive starts, so that the manual download ending first leaves the menus
+        ' locked. An empty user list never raises Gb_StartupRcvFlg.
+        If MDZ00000.Gl_UserInfo.Count > 0 Then PDZ10000.Gb_StartupRcvFlg = True
 
         Await Task.Run(Function() As Integer
                            'データ配信
                            If MDZ00000.Gl_UserInfo.Count = 0 Then
-                               ' Exit Function inside the lambda returns 0 before the flag is set,
-                               ' so an empty user list never raises Gb_StartupRcvFlg.
                                Exit Function
                            End If
                            Try
-                               PDZ10000.Gb_StartupRcvFlg = True
                                '対象者なしログ用
                                Dim workUserID As String = ""
 
@@ -463,12 +464,13 @@ Function_Error:
         ' Receives for every user with AutoRcv and a password. TimerAutoRcv is started only after
         ' this pass finishes. Unlike the other receives, this re-enables the menus without
         ' checking the manual or startup flag.
+        ' Raised before the receive starts, so that closing is refused from the first tick on.
+        If MDZ00000.Gl_UserInfo.Count > 0 Then PDZ10000.Gb_AutoRcvFlg = True
         Await Task.Run(Function() As Integer
                            If MDZ00000.Gl_UserInfo.Count = 0 Then
                                Exit Function
                            End If
                            Try
-                               PDZ10000.Gb_AutoRcvFlg = True
                                '対象者なしログ用
                                Dim workUserID As String = ""
 

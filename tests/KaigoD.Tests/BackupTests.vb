@@ -70,9 +70,7 @@ Public Class BackupTests
 
     ''' <summary>What the user does in the main window: a backup, a change to the mailbox's file, a restore of the backup.</summary>
     Private Sub BackUpChangeRestore(ByVal ui As ProgramUi, ByVal main As Kaigo_D.FDA01001, ByVal sFile As String)
-        Do While NORVERO.PDZ10000.Gb_ManualRcvFlg OrElse NORVERO.PDZ10000.Gb_StartupRcvFlg
-            ui.Pump(50)
-        Loop
+        ui.WaitForBackgroundWork()
         RunDialog(ui, main)
         ui.Click(main, "mnuBackup")
         File.WriteAllText(sFile, "changed")

@@ -75,7 +75,7 @@ Public Class PrintTests
 
             ' the user's right click, through the X server
             Process.Start("xdotool", String.Format("mousemove {0} {1} click 3", pt.X, pt.Y)).WaitForExit()
-            ui.Pump()
+            ui.PumpUntil(Function() f.mpContactContextMenu.Visible)
 
             Assert.True(f.mpContactContextMenu.Visible)
             Assert.True(f.mPrintCont.Enabled)

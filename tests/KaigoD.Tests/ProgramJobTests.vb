@@ -26,13 +26,11 @@ Public Class ProgramJobTests
             server.LastModified = New DateTime(2026, 11, 3, 9, 30, 0, DateTimeKind.Utc)
             Dim user = ui.AddUser()
             ui.Layout.WriteFile(Path.Combine(Application.StartupPath, "Kaigo_D.ini"), "[LAST]" & vbCrLf & "DEBUGLOG=ON" & vbCrLf)
-            ' the main window is closed once the start's manual download has ended (closing before it is refused)
-            ui.Answer("FDA01001", Sub(f)
-                                      Do While NORVERO.PDZ10000.Gb_ManualRcvFlg
-                                          Threading.Thread.Sleep(10)
-                                      Loop
-                                      f.DialogResult = DialogResult.Cancel
-                                  End Sub)
+            ' the main window is closed once its start (manual download, start-up receive) has ended (closing before it is refused)
+            ui.Answer("FDA01001", Sub(f) f.BeginInvoke(Sub()
+                                                           ui.WaitForBackgroundWork()
+                                                           f.DialogResult = DialogResult.Cancel
+                                                       End Sub))
 
             Kaigo_D.MDZ00000.Main()
 
@@ -281,13 +279,10 @@ Public Class ProgramJobTests
             ui.AddUser()
             Dim sManual = Path.Combine(CommonGlobalObject.PATH_KAIGO_D, "Manual")
             If Directory.Exists(sManual) Then Directory.Delete(sManual, True)
+            ' the start downloads them beside the start-up receive
             Dim f = ui.Main()
             Try
-                ' the start downloads them beside the start-up receive
-                Dim watch = Stopwatch.StartNew()
-                Do While (NORVERO.PDZ10000.Gb_ManualRcvFlg OrElse Not File.Exists(Path.Combine(sManual, "kaigo100_d_mk.xml"))) AndAlso watch.ElapsedMilliseconds < 10000
-                    ui.Pump(50)
-                Loop
+                Assert.True(File.Exists(Path.Combine(sManual, "kaigo100_d_mk.xml")))
                 Assert.True(File.Exists(Path.Combine(sManual, "manual_d.pdf")))
                 Directory.Delete(sManual, True)
 

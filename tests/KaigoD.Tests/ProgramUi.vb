@@ -16,7 +16,8 @@ Public Class ProgramUi
     Private ReadOnly handled As New HashSet(Of Form)
     Private WithEvents timer As New Timer With {.Interval = 50}
     Private ReadOnly created As New List(Of String)
-    Private mainForm As Kaigo_D.FDA01001
+    Private ReadOnly mainForm As Kaigo_D.FDA01001 = Kaigo_D.My.MyProject.Forms.FDA01001
+    Private mainShown As Boolean
 
     Public Sub New()
         NORVERO.PDZ10000.Gs_InitialININame = Path.Combine(Application.StartupPath, "Kaigo_D.ini")
@@ -30,6 +31,8 @@ Public Class ProgramUi
         Layout.ShipConfig("status_map.xml")
         ' the one-time wipe of old send results has run
         Layout.WriteFile(Path.Combine(Application.StartupPath, "kaigo_d_firststartup.ini"), "")
+        ' the main window's Shown handler (the program's own comes first) has started its background work
+        AddHandler mainForm.Shown, Sub() mainShown = True
         timer.Start()
     End Sub
 
@@ -47,15 +50,36 @@ Public Class ProgramUi
         Return user
     End Function
 
-    ''' <summary>The main window as the program shows it (its default instance), loaded with its users.</summary>
+    ''' <summary>The main window as the program shows it (its default instance, which MDZ00000.Main shows too), loaded with its users, its start done.</summary>
     Public Function Main() As Kaigo_D.FDA01001
-        mainForm = Kaigo_D.My.MyProject.Forms.FDA01001
         mainForm.Show()
-        Pump()
+        WaitForBackgroundWork()
         Return mainForm
     End Function
 
-    ''' <summary>Lets the windows work (and the startup receive finish) for a while.</summary>
+    ''' <summary>
+    ''' Lets the windows work until the main window is shown and its background work has ended: the manual download
+    ''' and the start-up receive it starts (the last to end gives the Tools menu back), and any receive on the timer.
+    ''' </summary>
+    Public Sub WaitForBackgroundWork()
+        If Not PumpUntil(Function() mainShown AndAlso mainForm.mnuTool.Enabled AndAlso
+                             Not (NORVERO.PDZ10000.Gb_ManualRcvFlg OrElse NORVERO.PDZ10000.Gb_StartupRcvFlg OrElse NORVERO.PDZ10000.Gb_AutoRcvFlg)) Then
+            Throw New TimeoutException("the main window's background work did not end")
+        End If
+    End Sub
+
+    ''' <summary>Lets the windows work until the condition holds (a minute at most); whether it holds.</summary>
+    Public Function PumpUntil(ByVal condition As Func(Of Boolean)) As Boolean
+        Dim watch = Stopwatch.StartNew()
+        Do Until condition()
+            If watch.Elapsed.TotalSeconds > 60 Then Return False
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+        Return True
+    End Function
+
+    ''' <summary>Lets the windows work for a while.</summary>
     Public Sub Pump(Optional ByVal milliseconds As Integer = 300)
         Dim watch = Stopwatch.StartNew()
         Do While watch.ElapsedMilliseconds < milliseconds
@@ -141,13 +165,18 @@ Public Class ProgramUi
     End Sub
 
     Private Sub CloseMain()
-        If mainForm IsNot Nothing Then
-            Answer("FDS09003", Sub(f) f.DialogResult = DialogResult.No)
-            If mainForm.Visible Then mainForm.Close()
-            Pump(100)
+        Answer("FDS09003", Sub(f) f.DialogResult = DialogResult.No)
+        Try
+            If mainForm.Visible Then
+                ' no test ends while the window's background work still runs
+                WaitForBackgroundWork()
+                mainForm.Close()
+                Pump(100)
+            End If
+        Finally
             mainForm.Dispose()
             Kaigo_D.My.MyProject.Forms.FDA01001 = Nothing
-        End If
+        End Try
     End Sub
 
 End Class

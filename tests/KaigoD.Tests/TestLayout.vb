@@ -28,7 +28,11 @@ Public Class TestLayout
     ' The claims server behind the stand-in of the claim-transmission API (stubs/DensoSeikyuAPI): a folder of this test's own.
     Public ReadOnly ServerFolder As String = Path.Combine(WorkFolder, "server")
 
+    ' Set once what earlier runs left beside the test host is gone (a stopped run cannot take its files away).
+    Private Shared earlierRunsRemoved As Boolean
+
     Public Sub New()
+        If Not earlierRunsRemoved Then RemoveEarlierRuns()
         commonCreated = Not Directory.Exists(CommonFolder)
         Directory.CreateDirectory(CommonFolder)
         Directory.CreateDirectory(WorkFolder)
@@ -42,6 +46,19 @@ Public Class TestLayout
         If Not Environment.GetEnvironmentVariable("PATH").StartsWith(xdgOpen & ":") Then
             Environment.SetEnvironmentVariable("PATH", xdgOpen & ":" & Environment.GetEnvironmentVariable("PATH"))
         End If
+    End Sub
+
+    ' The program's folders and files beside the test host, as an earlier run may have left them.
+    Private Sub RemoveEarlierRuns()
+        Dim sRoot As String = KDS_DL_COMMON.CommonGlobalObject.PATH_KAIGO_D
+        For Each sFolder In {CommonFolder, KDS_DL_COMMON.CommonGlobalObject.PATH_CONFIG}.Concat(
+            {"Application", "MailBox", "Backup", "Datarcv", "Datasend", "Download", "Log", "Manual", "Save", "Temp", "Temp_Print", "Temp_Log"}.Select(Function(s) Path.Combine(sRoot, s)))
+            If Directory.Exists(sFolder) Then Directory.Delete(sFolder, True)
+        Next
+        For Each sFile In {"Kaigo_D.ini", "kaigo_d_firststartup.ini", "kaigo_d_s.ini", "kaigo_d_v.ini", "System.html", "FAXSND.csv", "FAXSND.xml", "KE99TEST.csv"}
+            File.Delete(Path.Combine(Application.StartupPath, sFile))
+        Next
+        earlierRunsRemoved = True
     End Sub
 
     ' Puts a data file the program ships (005_KaigoD/src/config) into the program's config folder.
