@@ -82,10 +82,7 @@ Public Class ProgramUi
     ''' <summary>Lets the windows work for a while.</summary>
     Public Sub Pump(Optional ByVal milliseconds As Integer = 300)
         Dim watch = Stopwatch.StartNew()
-        Do While watch.ElapsedMilliseconds < milliseconds
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Loop
+        PumpUntil(Function() watch.ElapsedMilliseconds >= milliseconds)
     End Sub
 
     ''' <summary>Answers the program's next file dialog with these files.</summary>
