@@ -159,7 +159,7 @@ Partial Public Class FDA01001
         End If
 
         ' ファイルOPEN: the receive writes the body in Shift_JIS, and Mono's FileOpen reads only UTF-8.
-        For Each FileData In File.ReadAllLines(strFPath, Encoding.GetEncoding(932))
+        For Each FileData In File.ReadAllLines(strFPath, CommonManager.IniEncoding)
 
             ' Lines are joined with CRLF and no trailing line break; empty lines before the first
             ' non-empty one are dropped, and a file of only empty lines shows nothing.
@@ -224,7 +224,7 @@ Partial Public Class FDA01001
         End If
 
         ' ファイルOPEN: the receive writes the body in Shift_JIS, and Mono's FileOpen reads only UTF-8.
-        For Each FileData In File.ReadAllLines(strFPath, Encoding.GetEncoding(932))
+        For Each FileData In File.ReadAllLines(strFPath, CommonManager.IniEncoding)
 
             If ArrData = "" Then
                 ArrData = FileData
