@@ -236,6 +236,7 @@ Public Class FDZ10000
             Dim Frm As New FDZ10001
             Frm.DispMode = 2
             Dim frmResult = Frm.ShowDialog()
+            Frm.Dispose()
             '<3.0.2.0>--------------------------------------
             If frmResult = Windows.Forms.DialogResult.OK Then
                 Dim he = WebBrowser1.Document.GetElementById("SerialNo")
@@ -245,7 +246,6 @@ Public Class FDZ10000
                 he.InnerText = SupportEntity.SerialNo
             End If
             '----------------------------------------------
-            Frm.Dispose()
         Catch ex As Exception
             MDZ99999.GFnc_Message("ED9991", "アプリケーションでエラーが発生しました。" &
                                     vbNewLine & "伝送通信ソフトを終了し、再度実施してください。" & vbNewLine & vbNewLine & ex.ToString, MessageBoxDefaultButton.Button1)

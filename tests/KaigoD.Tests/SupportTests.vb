@@ -42,7 +42,9 @@ Public Class SupportTests
             LayOut(ui)
             Dim sZipFolder As String = Path.Combine(ui.Layout.WorkFolder, "zip")
             Directory.CreateDirectory(sZipFolder)
+            Dim bDialogDisposed As Boolean = False
             ui.Answer("FDZ10001", Sub(f) f.BeginInvoke(Sub()
+                                                           AddHandler f.Disposed, Sub() bDialogDisposed = True
                                                            CType(f, Kaigo_D.FDZ10001).txtSerialNo.Text = "1012345"
                                                            CType(f, Kaigo_D.FDZ10001).cmdRegist.PerformClick()
                                                        End Sub))
@@ -59,6 +61,10 @@ Public Class SupportTests
             ' Mono has no browser engine: the page has no document, so putting the new number into it fails (ED9991)
             ' after the number is stored
             Assert.Equal({"FDZ10000", "FDZ10001", "ED9991", "DialogForm", "ID0010", "ID0009"}, Codes(ui).Where(Function(s) s <> "FDS09901"))
+            ' the dialog is disposed on that path too: left to the finalizer with a message box it owned (ID0001 after a
+            ' refused number), it is laid out with a finalized font and the program ends (the test host runs on through a
+            ' finalizer's exception, legacyUnhandledExceptionPolicy, so the test sees the dispose itself)
+            Assert.True(bDialogDisposed)
             Dim sPage As String = File.ReadAllText(Path.Combine(Application.StartupPath, "System.html"))
             Assert.Contains("helpdesk@example.com", sPage)
             Assert.Equal("1012345", New KDS_DL_SUPPORT.SupportDao().SerialNoGet().SerialNo)
