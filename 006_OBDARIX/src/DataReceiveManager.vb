@@ -802,7 +802,7 @@ Public Class DataReceiveManager
                     ' Writes are serialized on o_LockObj. The lock belongs to this instance
                     ' only.
                     SyncLock o_LockObj
-                        Using fstTk As New FileStream(Lfnc_Combine_SavePath(sSaveFolderPath, ShomeiRt.tenkenKekkaFileName), FileMode.OpenOrCreate, IO.FileAccess.Write)
+                        Using fstTk As New FileStream(Lfnc_Combine_SavePath(sSaveFolderPath, ShomeiRt.tenkenKekkaFileName), FileMode.Create, IO.FileAccess.Write)
                             ' A zero-length stream gives an empty array, and only an empty
                             ' file is created. A stream longer than Integer.MaxValue bytes
                             ' makes CInt throw OverflowException.
@@ -942,7 +942,7 @@ Public Class DataReceiveManager
                 Else 'kcps以外
                     If Not String.IsNullOrEmpty(Tkis.torikeshiKekkaFileName) Then
                         SyncLock o_LockObj
-                            Using fstTk As New FileStream(Lfnc_Combine_SavePath(sSaveFolderPath, Tkis.torikeshiKekkaFileName), FileMode.OpenOrCreate, IO.FileAccess.Write)
+                            Using fstTk As New FileStream(Lfnc_Combine_SavePath(sSaveFolderPath, Tkis.torikeshiKekkaFileName), FileMode.Create, IO.FileAccess.Write)
                                 Dim bytTkRt(CInt(Tkis.torikeshiKekka.Length) - 1) As Byte
                                 Tkis.torikeshiKekka.Read(bytTkRt, 0, Tkis.torikeshiKekka.Length)
                                 fstTk.Write(bytTkRt, 0, bytTkRt.Length)
@@ -1181,7 +1181,7 @@ Public Class DataReceiveManager
                 Dim sOpenFilePath As String = Lfnc_Combine_SavePath(CommonGlobalObject.PATH_TEMP, TsuchiBunshoRt.tsuchiBunshoFileName)
 
                 SyncLock o_LockObj
-                    Using fstTbns As New FileStream(sOpenFilePath, FileMode.OpenOrCreate, IO.FileAccess.Write)
+                    Using fstTbns As New FileStream(sOpenFilePath, FileMode.Create, IO.FileAccess.Write)
                         Dim bytRt(CInt(TsuchiBunshoRt.tsuchiBunshoFile.Length) - 1) As Byte
                         TsuchiBunshoRt.tsuchiBunshoFile.Read(bytRt, 0, TsuchiBunshoRt.tsuchiBunshoFile.Length)
                         fstTbns.Write(bytRt, 0, bytRt.Length)
@@ -1806,7 +1806,7 @@ Public Class DataReceiveManager
                 ' success.
                 If Not String.IsNullOrEmpty(sAttaFileName) Then
                     SyncLock o_LockObj
-                        Using fstTbns As New FileStream(Lfnc_Combine_SavePath(sSavePath, sAttaFileName), FileMode.OpenOrCreate, IO.FileAccess.Write)
+                        Using fstTbns As New FileStream(Lfnc_Combine_SavePath(sSavePath, sAttaFileName), FileMode.Create, IO.FileAccess.Write)
                             Dim bytRt(CInt(OshiraseFlRt.tempFile.Length) - 1) As Byte
                             OshiraseFlRt.tempFile.Read(bytRt, 0, OshiraseFlRt.tempFile.Length)
                             fstTbns.Write(bytRt, 0, bytRt.Length)
@@ -2133,7 +2133,7 @@ Public Class DataReceiveManager
             Dim silentMode As New KokuhoChuokai.DensoSeikyuAPILibrary.SilentModeManager
             silentMode.EnableSilentMode(API_Password, sContinue, Nothing, Nothing)
             If SilentModeLog Then
-                ComLogMan.OutputDebugLog(String.Format("〔サイレントモード切替処理API〕　{0},{1},Nothing,Nothing", API_Password, sContinue))
+                ComLogMan.OutputDebugLog(String.Format("〔サイレントモード切替処理API〕　{0},{1},Nothing,Nothing", "********", sContinue))
             End If
         End If
 

@@ -51,8 +51,8 @@ Public Module MDZ66666
         Dim dao As New DALVERO.ArchiveDao
         Dim base As New GARTEDOR_DL_RESULTINFO.DataSourceResultInfoEntity
 
-        ' Files unpack into the archive's own folder.
-        Dim TargetPath As String = System.IO.Path.GetDirectoryName(s_AttachFile)
+        ' Files unpack into the given folder.
+        Dim TargetPath As String = s_AttachPath
 
         ' A missing archive counts as success, so a repeated call does not fail.
         If System.IO.File.Exists(s_AttachFile) = False Then

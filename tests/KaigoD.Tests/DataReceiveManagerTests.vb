@@ -154,6 +154,27 @@ Public Class DataReceiveManagerTests
     End Sub
 
     <Fact>
+    Public Sub The_silent_mode_log_keeps_the_password_out_of_the_debug_log()
+        Using layout As New TestLayout
+            Dim user = layout.OfficeUser()
+            layout.WriteFile(Path.Combine(Windows.Forms.Application.StartupPath, "Kaigo_D.ini"), "[LAST]" & vbCrLf & "SILENTMODELOG=ON" & vbCrLf)
+            Directory.CreateDirectory(layout.LogFolder)
+            Dim sDebugLog = Path.Combine(layout.LogFolder, "Debug" & Now.ToString("yyyyMMdd") & ".log")
+            layout.WriteFile(sDebugLog, "")
+            KDS_DL_COMMON.CommonGlobalObject.Gb_DebugLog = True
+            Try
+                Assert.True(Receive(user))
+            Finally
+                KDS_DL_COMMON.CommonGlobalObject.Gb_DebugLog = False
+            End Try
+
+            Dim sLog = File.ReadAllText(sDebugLog, KDS_DL_COMMON.CommonManager.IniEncoding)
+            Assert.Contains("〔サイレントモード切替処理API〕", sLog)
+            Assert.DoesNotContain(user.Password, sLog)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub WaitForAutoReceiveMutex_waits_while_the_program_holds_its_auto_receive_lock()
         Dim held As New Threading.ManualResetEvent(False)
         Dim release As New Threading.ManualResetEvent(False)

@@ -31,16 +31,16 @@ Public Class MDZ66666Tests
     End Sub
 
     <Fact>
-    Public Sub ZipUnzip_unpacks_beside_the_archive_and_removes_it()
+    Public Sub ZipUnzip_unpacks_into_the_given_folder_and_removes_the_archive()
         Using layout As New TestLayout
             Dim sZip = Path.Combine(layout.WorkFolder, "attach.zip")
             MakeZip(sZip, "a.pdf", "p")
 
             Assert.True(OBDARIX.MDZ66666.ZipUnzip(sZip, Path.Combine(layout.WorkFolder, "elsewhere")))
 
-            Assert.Equal("p", File.ReadAllText(Path.Combine(layout.WorkFolder, "a.pdf")))
+            Assert.Equal("p", File.ReadAllText(Path.Combine(layout.WorkFolder, "elsewhere", "a.pdf")))
             Assert.False(File.Exists(sZip))
-            Assert.False(Directory.Exists(Path.Combine(layout.WorkFolder, "elsewhere")))
+            Assert.False(File.Exists(Path.Combine(layout.WorkFolder, "a.pdf")))
         End Using
     End Sub
 
