@@ -101,8 +101,8 @@ Public Module MDZ88888
                 strBrowserName = strBrowserName.Substring(1, InStr(1, strBrowserName, vbNullChar, vbBinaryCompare) - 1)
             End If
         Else
-            ' "ブラウザ" is the fallback when the code name has no entry, and the SUPPORT branch
-            ' below checks for exactly this text.
+            ' "ブラウザ" is the fallback when the code name has no entry, and both branches below
+            ' check for exactly this text.
             strBrowserName = "ブラウザ"
         End If
 
@@ -124,7 +124,7 @@ Public Module MDZ88888
             End If
         Else 'ブラウザを起動する場合
             'ブラウザ記録がない場合　or 既定ブラウザの指定がある場合
-            If Not strBrowserName.Equals("既定ブラウザ") Then
+            If Not strBrowserName.Equals("既定ブラウザ") AndAlso Not strBrowserName.Equals("ブラウザ") Then
                 objBrowser = CreateLocalBrowsersList(strBrowserName)
                 ' If no registry entry matches, ExeName stays Nothing, so the result starts
                 ' with a comma, for example ",Google Chrome".
@@ -142,12 +142,16 @@ Public Module MDZ88888
 
         ' The ProgId of the user's http association is only consulted when no browser name was
         ' given or it names the default browser. Names are matched by substring in the order
-        ' below, and the first hit wins.
-        Dim DefaultBrowserKey As String = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\Shell\Associations\UrlAssociations\HTTP\UserChoice").GetValue("ProgId").ToString()
+        ' below, and the first hit wins. Without a chosen association the ProgId is empty and
+        ' matches none of them.
+        Dim DefaultBrowserKey As String = Nothing
         Dim BrowserKey As String = Nothing
 
         BrowserKey = "MSEdgeHTM"
         If String.IsNullOrEmpty(browserName) OrElse browserName.Contains("既定ブラウザ") Then
+            Using UserChoiceKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\Shell\Associations\UrlAssociations\HTTP\UserChoice")
+                DefaultBrowserKey = Convert.ToString(UserChoiceKey?.GetValue("ProgId"))
+            End Using
             If DefaultBrowserKey.Contains(BrowserKey) Then
                 browserName = "Microsoft Edge"
             Else
@@ -215,6 +219,7 @@ Public Module MDZ88888
                     wkBrowser.Name = subKey.GetValue("").ToString()
                     Dim browserKey As RegistryKey = subKey.OpenSubKey("shell\open\command")
                     wkBrowser.Path = browserKey.GetValue("").ToString()
+                    browserKey.Close()
                     '先頭（開始）のダブルクォーテーションを除去
                     wkBrowser.Path = System.Text.RegularExpressions.Regex.Replace(wkBrowser.Path, "^[""]+", "")
                     '後尾（終端）のダブルクォーテーションを除去
@@ -230,7 +235,9 @@ Public Module MDZ88888
                         wkBrowser.ExeName = ""
                     End If
                 End If
+                subKey.Close()
             Next
+            openKey.Close()
 
         Catch
 

@@ -40,6 +40,13 @@ Public Class NotificationDaoTests
 
             Assert.True(result.Result, result.ErrorMessage)
             Assert.Equal("xdg-open" & vbTab & "http://127.0.0.1:8080/help/notice.html", layout.Opened())
+
+            ' a browser code name that KDS_BrowserConfig.ini does not list: the default browser opens it too
+            layout.WriteFile(layout.Common("KDS_Browser.ini"), "[Browser]" & vbCrLf & "Browser=NOSUCH" & vbCrLf)
+            result = New NORVERO.NotificationDao().NotificationOpen()
+
+            Assert.True(result.Result, result.ErrorMessage)
+            Assert.Equal(2, layout.Opened(2).Split(CChar(vbLf)).Count(Function(l) l = "xdg-open" & vbTab & "http://127.0.0.1:8080/help/notice.html"))
         End Using
     End Sub
 
@@ -49,6 +56,18 @@ Public Class NotificationDaoTests
             layout.WriteFile(layout.Common("KDS_Browser.ini"), "[Browser]" & vbCrLf & "Browser=STUB" & vbCrLf)
             layout.WriteFile(layout.Common("KDS_BrowserConfig.ini"), "[CodeName]" & vbCrLf & "STUB=StubBrowser" & vbCrLf)
             Assert.Equal("StubBrowser(Ver.1.2.3.0)", NORVERO.MDZ88888.GFnc_Browser("SUPPORT"))
+
+            ' a profile where the user never chose a default browser (no HTTP UserChoice key)
+            Const USER_CHOICE As String = "Software\Microsoft\Windows\Shell\Associations\UrlAssociations\HTTP\UserChoice"
+            Dim progId = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(USER_CHOICE).GetValue("ProgId")
+            Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(USER_CHOICE)
+            Try
+                Assert.Equal("StubBrowser(Ver.1.2.3.0)", NORVERO.MDZ88888.GFnc_Browser("SUPPORT"))
+                layout.WriteFile(layout.Common("KDS_BrowserConfig.ini"), "[CodeName]" & vbCrLf & "STUB=既定ブラウザ" & vbCrLf)
+                Assert.Equal("(Ver.－)", NORVERO.MDZ88888.GFnc_Browser("SUPPORT"))
+            Finally
+                Microsoft.Win32.Registry.CurrentUser.CreateSubKey(USER_CHOICE).SetValue("ProgId", progId)
+            End Try
         End Using
     End Sub
 
