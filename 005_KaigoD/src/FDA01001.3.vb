@@ -632,10 +632,11 @@ Partial Public Class FDA01001
                     xmlEntity = lsvInfo.SelectedItems(0).Tag
 
                     ' The error-text items are enabled only when the inspection-related folder is
-                    ' set and contains at least one entry.
+                    ' set, exists and contains at least one entry.
                     If Not String.IsNullOrEmpty(xmlEntity.TenkenReltFilePath.Value) Then
                         '点検関連ファイル存在チェック
-                        If System.IO.Directory.GetFileSystemEntries(cmnDM.ConvertDrivePath(xmlEntity.TenkenReltFilePath.Value)).Length > 0 Then
+                        If System.IO.Directory.Exists(cmnDM.ConvertDrivePath(xmlEntity.TenkenReltFilePath.Value)) AndAlso
+                           System.IO.Directory.GetFileSystemEntries(cmnDM.ConvertDrivePath(xmlEntity.TenkenReltFilePath.Value)).Length > 0 Then
                             mErrtext.Enabled = True
                             mErrtextCont.Enabled = True
                         End If

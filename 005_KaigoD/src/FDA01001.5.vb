@@ -270,13 +270,12 @@ Partial Public Class FDA01001
             End If
             objDknXml = Nothing
             ' When the row says "取消失敗", this replaces the text set above. The file is read from
-            ' the Delete folder under the selected row's own text, not the text of the document
-            ' row.
+            ' the Delete folder under the text of the document row, as above.
             If lsvInfo.SelectedItems(0).SubItems(2).Text = "取消失敗" Then
                 sDir_Path = Lfnc_Get_Dir_SendData((cmbJigyosyo.Text), "Delete")
 
                 objDknXml = New clsDenso3
-                objDknXml.DknFile = sDir_Path & lsvInfo.SelectedItems(0).Text & ".dkn"
+                objDknXml.DknFile = sDir_Path & lsvInfo.Items(typeInt).Text & ".dkn"
                 txt_Guide.Text = objDknXml.DeleteRegist_X_Ex1_IFArea & " >> " & ObjCmn.ProfileGet("ERRCODE", objDknXml.DeleteRegist_X_Ex1_IFArea, "", Application.StartupPath & "\errcode.dat")
 
                 objDknXml = Nothing

@@ -241,16 +241,16 @@ Partial Public Class FDA01001
 
             End If
 
-
-            If blnStartFlg Then
-                TimerAutoRcv.Enabled = True
-            End If
-
         Catch ex As Exception
             'DB系ExceptionはDB共通で処理
             GFnc_Message("ED9991",
                          ("アプリケーションでエラーが発生しました。" + vbCrLf + "伝送通信ソフトを終了し、再度実施してください。" _
                         + vbCrLf + vbCrLf + ex.ToString))
+        Finally
+            ' The auto-receive timer runs again after an error too.
+            If blnStartFlg Then
+                TimerAutoRcv.Enabled = True
+            End If
         End Try
 
     End Sub
@@ -276,16 +276,17 @@ Partial Public Class FDA01001
             manualDownloadManager.ManualDownload(KDS_BL_MANUALDOWNLOAD.Enums.BlKind.Knz,
                                                     KDS_DL_MANUAL.Enums.DlKind.Kds)
 
-            If blnStartFlg Then
-                TimerAutoRcv.Enabled = True
-            End If
-
         Catch ex As Exception
             'DB系ExceptionはDB共通で処理
             GFnc_Message("ED9991",
                          ("アプリケーションでエラーが発生しました。" + vbCrLf + "伝送通信ソフトを終了し、再度実施してください。" _
                         + vbCrLf + vbCrLf + ex.ToString))
 
+        Finally
+            ' The auto-receive timer runs again after an error too.
+            If blnStartFlg Then
+                TimerAutoRcv.Enabled = True
+            End If
         End Try
     End Sub
 
@@ -900,7 +901,7 @@ Partial Public Class FDA01001
 
                 If (Gary_AttachFile.Count = 2 AndAlso System.IO.Path.GetFileName(Gary_AttachFile(0)).Equals("到達確認.html")) Then
 
-                    Call Browser_Execute(LS_Path + "\\" + "到達確認.html")
+                    Call Browser_Execute(LS_Path + "\" + "到達確認.html")
                     Exit Sub
 
                 End If

@@ -136,9 +136,10 @@ Exit_Proc:
 
         Exit Sub
 
-' Any runtime error in this procedure lands here. No message is shown; the list is just re-enabled
+' Any runtime error in this procedure lands here. The error is shown, and the list is re-enabled
 ' and refocused.
 Err1:
+        MDZ99999.GFnc_Message("ED9991", "アプリケーションでエラーが発生しました。" & vbNewLine & "伝送通信ソフトを終了し、再度実施してください。" & vbNewLine & vbNewLine & Err.Description, MessageBoxDefaultButton.Button1)
         Cls_denso3 = Nothing
 
         lsvInfo.Enabled = True
@@ -277,7 +278,7 @@ Err1:
 
         Catch objEx As Exception
             MDZ99999.GFnc_Message("ED4003", "印刷に失敗しました。" & vbNewLine & vbNewLine &
-                                 String.Format("Code={0}  Reason={1}", CInt(objEx.Message.GetTypeCode), objEx.Message) & vbNewLine & vbNewLine &
+                                 String.Format("Code={0}  Reason={1}", Err.Number, objEx.Message) & vbNewLine & vbNewLine &
                                  "伝送通信ソフトを終了し、再度実施してください。", MessageBoxDefaultButton.Button1)
         End Try
 
@@ -303,6 +304,9 @@ Err1:
                     ReDim Preserve Gary_AttachFile(UBound(Gary_AttachFile) + 1)
                     strTemp = Dir()
                 End While
+            Else                                                            '添付ファイルがない場合
+                MDZ99999.GFnc_Message("ED9901", "ファイルが存在しません。" & vbNewLine & "伝送通信ソフトを終了し、再度実施してください。", MessageBoxDefaultButton.Button1)
+                Exit Sub
             End If
 
             Dim SendFileName As String = Gary_AttachFile(0)
@@ -319,7 +323,10 @@ Err1:
             objCmnConst.GSUB_FOLDER_CLEAR(CommonGlobalObject.PATH_TEMP_PRINT)
 
             If String.Equals(extDln.ToLower, "lzh") Then
-                MDZ00000.subUnlha(Me.Handle.ToInt32, SendFileName, CommonGlobalObject.PATH_TEMP_PRINT)
+                If Not MDZ00000.subUnlha(Me.Handle.ToInt32, SendFileName, CommonGlobalObject.PATH_TEMP_PRINT) Then
+                    MDZ99999.GFnc_Message("ED9915", "ファイルの解凍に失敗しました。" & vbNewLine & "伝送通信ソフトを終了し、再度実施してください。", MessageBoxDefaultButton.Button1)
+                    Exit Sub
+                End If
 
                 ' ファイルは一つ
                 strTemp = Dir(CommonGlobalObject.PATH_TEMP_PRINT, FileAttribute.Normal)
@@ -361,7 +368,7 @@ Err1:
                 End If
             Catch objEx As Exception
                 MDZ99999.GFnc_Message("ED4003", "印刷に失敗しました。" & vbNewLine & vbNewLine &
-                                     String.Format("Code={0}  Reason={1}", CInt(objEx.Message.GetTypeCode), objEx.Message) & vbNewLine & vbNewLine &
+                                     String.Format("Code={0}  Reason={1}", Err.Number, objEx.Message) & vbNewLine & vbNewLine &
                                      "伝送通信ソフトを終了し、再度実施してください。", MessageBoxDefaultButton.Button1)
 
                 Exit Sub
@@ -369,7 +376,7 @@ Err1:
 
         Catch objEx As Exception
             MDZ99999.GFnc_Message("ED4003", "印刷に失敗しました。" & vbNewLine & vbNewLine &
-                                 String.Format("Code={0}  Reason={1}", CInt(objEx.Message.GetTypeCode), objEx.Message) & vbNewLine & vbNewLine &
+                                 String.Format("Code={0}  Reason={1}", Err.Number, objEx.Message) & vbNewLine & vbNewLine &
                                  "伝送通信ソフトを終了し、再度実施してください。", MessageBoxDefaultButton.Button1)
         End Try
 
@@ -483,7 +490,7 @@ Err1:
 
         If Not Directory.Exists(Ls_Filepath_SendData) Then
             MDZ99999.GFnc_Message("ED9901", "ファイルが存在しません。" & vbNewLine & "伝送通信ソフトを終了し、再度実施してください。", MessageBoxDefaultButton.Button1)
-            Return Ls_Filepath_SendData
+            Return ""
         End If
 
         Return Ls_Filepath_SendData

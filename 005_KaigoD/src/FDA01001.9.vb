@@ -72,7 +72,7 @@ Partial Public Class FDA01001
         FileOpen(lngFreeFile, strFileName, OpenMode.Input)
 
         '//////' 項目名行の読み込み ''/////
-        Do Until EOF(1)
+        Do Until EOF(lngFreeFile)
 
             ''1行目はxsl設定の為、INPUTしない
             If sysLine = 1 Then
@@ -111,6 +111,8 @@ Partial Public Class FDA01001
 
 Function_Error:
         ' Any error while reading or deleting lands here and returns 1; 0 means the XML was built.
+        ' The text file is closed if the error left it open.
+        If lngFreeFile > 0 Then FileClose(lngFreeFile)
         Lfnc_Xml_Update = 1
     End Function
     Private Function Lfnc_Write_Txt(ByRef s_FilePath As String, ByRef s_Contents As String) As Boolean
@@ -215,6 +217,8 @@ Function_Error:
         Exit Function
 
 Function_Error:
+        ' The error jump passes the FileClose above, so the file is closed here.
+        FileClose(1)
 
     End Function
     ''' <summary>
@@ -372,8 +376,15 @@ Function_Error:
         Await Task.Run(Function() As Integer
                            'データ配信
                            Dim man_dl As New KDS_BL_MANUALDOWNLOAD.ManualDownloadManager
-                           Dim intResult As Integer = man_dl.ManualDownload(1, 1)
-                           PDZ10000.Gb_ManualRcvFlg = False
+                           Dim intResult As Integer = -1
+                           Try
+                               intResult = man_dl.ManualDownload(1, 1)
+                           Catch ex As Exception
+                           Finally
+                               ' Reset in Finally, as the startup receive does, so a failed download
+                               ' cannot leave the manual flag raised and the menus locked.
+                               PDZ10000.Gb_ManualRcvFlg = False
+                           End Try
                            Return intResult
                        End Function)
 

@@ -442,8 +442,8 @@ Partial Public Class FDA01001
 
         ' Drops the reference to the record object. Only Ls_Msg is used after this point.
         cnvDensoKanriXML = Nothing
-        ' This replaces the placeholder set at the top every time, including when Ls_Msg is empty.
-        txt_Guide.Text = Ls_Msg
+        ' This replaces the placeholder set at the top only when a line was added.
+        If Ls_Msg <> "" Then txt_Guide.Text = Ls_Msg
 
     End Sub
 

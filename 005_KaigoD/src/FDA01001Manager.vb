@@ -167,10 +167,10 @@ Public Class FDA01001Manager
             '自事業所の設定情報を取得する（ユーザID、事業所番号を元に取得）
             Dim ensetting As New GARTEDOR_DL_USERINFO.UserInfoEntity
             ' Finds the settings entry matching both user ID and office number. With no match,
-            ' ensetting holds the last entry of Gl_UserInfo. With an empty list, it keeps the
-            ' new blank entity.
-            For Each ensetting In MDZ00000.Gl_UserInfo
-                If ensetting.UserID = struserguid AndAlso ensetting.JigyosyoNo = strJigyosyoNo Then
+            ' ensetting keeps the new blank entity, never another user's or office's settings.
+            For Each entry As GARTEDOR_DL_USERINFO.UserInfoEntity In MDZ00000.Gl_UserInfo
+                If entry.UserID = struserguid AndAlso entry.JigyosyoNo = strJigyosyoNo Then
+                    ensetting = entry
                     Exit For
                 End If
             Next
@@ -392,8 +392,9 @@ Public Class FDA01001Manager
 
             '自事業所の設定情報を取得する（ユーザID、事業所番号を元に取得）
             Dim ensetting As New GARTEDOR_DL_USERINFO.UserInfoEntity
-            For Each ensetting In MDZ00000.Gl_UserInfo
-                If ensetting.UserID = struserguid AndAlso ensetting.JigyosyoNo = strJigyosyoNo Then
+            For Each entry As GARTEDOR_DL_USERINFO.UserInfoEntity In MDZ00000.Gl_UserInfo
+                If entry.UserID = struserguid AndAlso entry.JigyosyoNo = strJigyosyoNo Then
+                    ensetting = entry
                     Exit For
                 End If
             Next
@@ -462,8 +463,9 @@ Public Class FDA01001Manager
             Dim Str_filename As String = Path.Combine(Application.StartupPath, "KE99TEST.csv")
             '自事業所の設定情報を取得する（ユーザID、事業所番号を元に取得）
             Dim ensetting As New GARTEDOR_DL_USERINFO.UserInfoEntity
-            For Each ensetting In MDZ00000.Gl_UserInfo
-                If ensetting.UserID = struserguid AndAlso ensetting.JigyosyoNo = strJigyosyoNo Then
+            For Each entry As GARTEDOR_DL_USERINFO.UserInfoEntity In MDZ00000.Gl_UserInfo
+                If entry.UserID = struserguid AndAlso entry.JigyosyoNo = strJigyosyoNo Then
+                    ensetting = entry
                     Exit For
                 End If
             Next

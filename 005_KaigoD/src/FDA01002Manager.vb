@@ -30,7 +30,7 @@ Public Class FDA01002Manager
                 ' disposed here.
                 wForm.Dispose()
             Else
-                MDZ88888.Browser_Execute(s_FilePath & "\\" & s_FileName)
+                MDZ88888.Browser_Execute(s_FilePath & "\" & s_FileName)
             End If
 
         Catch ex As Exception

@@ -635,7 +635,7 @@ Public Class FDA02003
             JigyosyoNo.Focus()
             Return False
         Else
-            If "HD" = Microsoft.VisualBasic.Left(txtUserId_i.Text, 2) AndAlso New KDS_DL_DENSOKANRIXML.AgentJigyosyoXml().SubChkJigyosyoNoExist(txtUserId_i.Text, lsvJigyosyo.SelectedItems(0).Text) Then
+            If "HD" = Microsoft.VisualBasic.Left(txtUserId_i.Text, 2) AndAlso lsvJigyosyo.Items.Cast(Of ListViewItem)().Any(Function(item) New KDS_DL_DENSOKANRIXML.AgentJigyosyoXml().SubChkJigyosyoNoExist(txtUserId_i.Text, item.Text)) Then
                 If MDZ99999.GFnc_Message("QD1002", "他の代理人ユーザで同じ事業所番号が使用されています。" & vbCrLf & vbCrLf & "このまま登録してよろしいですか？" & vbCrLf & vbCrLf & "登録した場合は他の代理人ユーザから重複する事業所番号を" & vbCrLf & "削除してください。", MessageBoxDefaultButton.Button1) = 1 Then
                     Return True
                 End If

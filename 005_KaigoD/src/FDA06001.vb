@@ -918,9 +918,9 @@ Public Class FDA06001
             res = resFiles(cmbDateTime.SelectedIndex).ToString
             If Restore(srcPath, res) = False Then
                 '「リストアに失敗しました」
-                MDZ99999.GFnc_Message("ED8002", "リストアに失敗しました。" & vbCrLf & "Code={0}  Reason={1}" & vbCrLf & vbCrLf & _
+                MDZ99999.GFnc_Message("ED8002", String.Format("リストアに失敗しました。" & vbCrLf & "Code={0}  Reason={1}" & vbCrLf & vbCrLf & _
                                       "開いているフォルダ（エクスプローラ）は一旦全て閉じて、" & vbCrLf & _
-                                      "伝送通信ソフトを終了し、再度実施してください。", MessageBoxDefaultButton.Button1)
+                                      "伝送通信ソフトを終了し、再度実施してください。", "", MDZ00000.OutPut), MessageBoxDefaultButton.Button1)
                 Me.Focus()
                 Return False
             Else

@@ -345,7 +345,7 @@ Public Class FDZ10000
                 Me.Activate()
                 '自身を使用可
                 Me.Enabled = True
-                If iResult <> 0 Then
+                If lngRet <> 0 Then
                     MDZ99999.GFnc_Message("ED4003", _
                                         String.Format("印刷に失敗しました。" & vbCrLf & vbCrLf & "Code={0}  Reason={1}" & vbCrLf & vbCrLf & "伝送通信ソフトを終了し、再度実施してください。", _
                                                         iErrCode, strErrMessage.ToString()), MessageBoxDefaultButton.Button1)
@@ -354,7 +354,7 @@ Public Class FDZ10000
             Catch exp As Exception
                 MDZ99999.GFnc_Message("ED4003", _
                                         String.Format("印刷に失敗しました。" & vbCrLf & vbCrLf & "Code={0}  Reason={1}" & vbCrLf & vbCrLf & "伝送通信ソフトを終了し、再度実施してください。", _
-                                                        CInt(exp.Message.GetTypeCode()), exp.Message), MessageBoxDefaultButton.Button1)
+                                                        Err.Number, exp.Message), MessageBoxDefaultButton.Button1)
             End Try
 
         Catch ex As Exception

@@ -378,7 +378,7 @@ Module MDZ00000
             If InStr(sp_lzhPath, " ") <> 0 Then
                 Out_File_Path = """" & sp_lzhPath & "\" & """"
             Else
-                Out_File_Path = sp_lzhPath
+                Out_File_Path = sp_lzhPath & "\"
             End If
         End If
 
@@ -497,8 +497,8 @@ L0:
 
         '上書き指定でない場合
         If lngFileCheck = 0 Then
-            '書庫ファイルの存在チェック
-            If obj_Common.FileExistCheck(obj_Common.FilePathEdit(strOutPath) & strFileName & ".lzh") = True Then
+            '書庫ファイルの存在チェック（拡張子のない書庫名には .lzh が付く）
+            If obj_Common.FileExistCheck(obj_Common.FilePathEdit(strOutPath) & strFileName & If(Extension(strFileName) = "", ".lzh", "")) = True Then
                 ArchivePackFolder = -1
                 OutPut = "指定された圧縮先に同名のLZHファイルが存在します。圧縮処理を中断します。"
                 Exit Function
@@ -568,6 +568,8 @@ L0:
 ArchivePackFolderErrors:
         ArchivePackFolder = -1
         OutPut = Err.Description
+        '移動していれば元のディレクトリに戻る
+        If strCurrentDir <> "" Then Call SetCurrentDirectory(strCurrentDir)
     End Function
 #End Region
 

@@ -137,7 +137,7 @@ Module MDZ88888
             End If
         Else
             ' "ブラウザ" means no code name was found. The SUPPORT branch tests for this exact text
-            ' and reports an unknown version.
+            ' and reports an unknown version; the launch branch opens the default browser.
             strResult = "ブラウザ"
         End If
 
@@ -158,8 +158,8 @@ Module MDZ88888
                 End If
             End If
         Else
-            ' 取得したブラウザから表示するブラウザを選択する。
-            If Not strResult.Equals(strDefaultBrowser) Then
+            ' 取得したブラウザから表示するブラウザを選択する。コード名称がない（"ブラウザ"）時は既定ブラウザ。
+            If Not strResult.Equals(strDefaultBrowser) AndAlso Not strResult.Equals("ブラウザ") Then
                 objBrowser = CreateLocalBrowsersList(strResult)
                 ' The result has the form "executable,display name". Browser_Execute starts the
                 ' part before the first comma and shows the part after it in its error message.
@@ -179,17 +179,20 @@ Module MDZ88888
     Private Function GetDefaultBrowser(ByVal browserName As String) As Browser
         Dim objBrowser As New Browser
         Dim key As String = Nothing
-        ' レジストリ呼び出し
-        Dim progId As String = Registry.CurrentUser _
-          .OpenSubKey("Software\Microsoft\Windows\Shell\Associations\UrlAssociations\HTTP\UserChoice") _
-          .GetValue("ProgId").ToString()
+        Dim progId As String = Nothing
         '-----------------------------------------------
         'Edge(Windows8.1からIEより上位にきました)
         'OS:Windows10
         key = "MSEdgeHTM"
         ' The user's HTTP handler is looked up only when no name is given or the name contains
         ' "既定ブラウザ". Otherwise the given name goes straight to the machine registry lookup.
+        ' Without a chosen handler the ProgId is empty and matches no browser below.
         If String.IsNullOrEmpty(browserName) OrElse browserName.Contains("既定ブラウザ") Then
+            ' レジストリ呼び出し
+            Using userChoice As RegistryKey = Registry.CurrentUser _
+              .OpenSubKey("Software\Microsoft\Windows\Shell\Associations\UrlAssociations\HTTP\UserChoice")
+                progId = Convert.ToString(userChoice?.GetValue("ProgId"))
+            End Using
             ' ProgIds are matched by substring in this fixed order, and the first match wins.
             If progId.Contains(key) Then
                 browserName = "Microsoft Edge"
@@ -268,6 +271,7 @@ Module MDZ88888
 
                     'ブラウザの実行ファイルパスを取得
                     objBrowser.Path = Comkey.GetValue("").ToString()
+                    Comkey.Close()
 
                     '前後の半角ダブルクォーテーションを削除する
                     objBrowser.Path = Regex.Replace(objBrowser.Path, "^[""]+", "")
@@ -286,7 +290,9 @@ Module MDZ88888
                         objBrowser.ExeName = ""
                     End If
                 End If
+                newKey.Close()
             Next
+            regkey.Close()
         Catch
             ' Any registry or version-read failure leaves ExeName empty and Version "不明", but
             ' keeps the requested name.

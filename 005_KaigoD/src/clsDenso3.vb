@@ -1353,7 +1353,7 @@ Friend Class clsDenso3
             Contact_File = LFNC_ADD_AppPath(Ls_Directory)
         End Get
         Set(ByVal Value As String)
-            subSetProfile(LS_SEC_CONTACT, LS_KEY_FILE, Value, Ls_DknFile)
+            subSetProfile(LS_SEC_CONTACT, LS_KEY_FILE, LFNC_REMOVE_AppPath(Value), Ls_DknFile)
         End Set
     End Property
 

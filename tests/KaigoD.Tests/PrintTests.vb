@@ -123,6 +123,20 @@ Public Class PrintTests
     End Sub
 
     <Fact>
+    Public Sub A_print_whose_attachment_folder_is_gone_shows_ED9901_and_prints_nothing()
+        Using ui As New ProgramUi
+            SetPrinter(ui, "OfficePrinter,winspool,Ne00:")
+            Dim f = ShowPrint(ui, "form.xcp")
+            Directory.Delete(Path.Combine(KDS_DL_COMMON.CommonGlobalObject.PATH_MAILBOX, f.cmbJigyosyo.Text, "Attachment", "ContactpAttach", "0001"), True)
+
+            ui.Click(f, "mnuPrint")
+
+            Assert.Equal({"ED9901"}, ui.Shown.Select(Function(s) s.Substring(0, s.IndexOf(":"c))))
+            Assert.False(File.Exists(ui.Layout.RecordFile))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Without_a_default_printer_print_shows_WD4001_and_prints_nothing()
         Using ui As New ProgramUi
             SetPrinter(ui, Nothing)

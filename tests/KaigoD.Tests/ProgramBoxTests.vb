@@ -113,7 +113,22 @@ Public Class ProgramBoxTests
 
             ProgramUi.Invoke(f, "lsvInfo_DoubleClick", f.lsvInfo, EventArgs.Empty)
 
-            Assert.Equal("xdg-open" & vbTab & (sResult & "\\到達確認.html").Replace("\", "/"), ui.Layout.Opened())
+            Assert.Equal("xdg-open" & vbTab & (sResult & "\到達確認.html").Replace("\", "/"), ui.Layout.Opened())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_right_click_on_a_result_whose_inspection_folder_is_gone_leaves_the_error_items_off()
+        Using ui As New ProgramUi
+            Directory.Delete(SentWithResult(ui, "a_kekka.csv", "ok"), True)
+            Dim f = ui.Main()
+            ui.SelectNode(f, "送信結果")
+            ui.SelectRow(f, 0)
+
+            ProgramUi.Invoke(f, "lsvInfo_MouseUp", f.lsvInfo, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
+
+            Assert.True(f.mResultDeleteCont.Enabled)
+            Assert.False(f.mErrtextCont.Enabled)
         End Using
     End Sub
 
@@ -169,6 +184,51 @@ Public Class ProgramBoxTests
     End Sub
 
     <Fact>
+    Public Sub Adding_an_agent_warns_of_any_of_its_offices_that_another_agent_uses_QD1002()
+        Using ui As New ProgramUi
+            ui.AddUser()
+            Dim sDigits = (Guid.NewGuid().GetHashCode() And &H7FFFFFFF).ToString("0000000000").Substring(0, 8)
+            Dim sAgent = "HD13" & sDigits, sShared = "13" & sDigits, sOwn = "14" & sDigits
+            Dim sAgentJigyosyo = Path.Combine(CommonGlobalObject.PATH_CONFIG, CommonGlobalObject.DAIRININ_JIGYOSYO_XML_FILE)
+            Dim bAgentJigyosyo = File.Exists(sAgentJigyosyo)
+            ' another agent files for the shared office
+            Call New AgentJigyosyoXml().SubSetAgentJigyosyoNo("HD14" & sDigits, New List(Of String) From {sShared})
+            Dim lists = 0
+            ui.Answer("FDA02001", Sub(d)
+                                      lists += 1
+                                      Dim button = If(lists = 1, CType(d, Kaigo_D.FDA02001)._cmdEdit_0, CType(d, Kaigo_D.FDA02001)._cmdEdit_3)
+                                      d.BeginInvoke(New Action(AddressOf button.PerformClick))
+                                  End Sub)
+            ui.Answer("FDA02003", Sub(d)
+                                      Dim edit = CType(d, Kaigo_D.FDA02003)
+                                      edit.txtUserId_i.Text = sAgent
+                                      ProgramUi.Invoke(edit, "txtUserId_i_KeyUp", edit.txtUserId_i, New KeyEventArgs(Keys.D4))
+                                      ' the shared office first: the office added last is the selected one
+                                      For Each sOffice In {sShared, sOwn}
+                                          edit.JigyosyoNo.Text = sOffice
+                                          edit.cmdJigyosyoAdd.PerformClick()
+                                      Next
+                                      d.BeginInvoke(New Action(AddressOf edit.cmdOK.PerformClick))
+                                  End Sub)
+            Dim f = ui.Main()
+            Try
+                ui.Click(f, "mnuUserSetting")
+
+                Assert.Equal({"QD1002"}, ui.Shown.Where(Function(s) Not s.StartsWith("FDA020")).Select(Function(s) s.Substring(0, s.IndexOf(":"c))))
+            Finally
+                File.Delete(Path.Combine(CommonGlobalObject.PATH_CONFIG, sAgent))
+                For Each sUser In {sAgent, "HD14" & sDigits}
+                    Call New AgentJigyosyoXml().SubSetAgentJigyosyoNo(sUser, New List(Of String))
+                Next
+                If Not bAgentJigyosyo Then File.Delete(sAgentJigyosyo)
+                For Each sFolder In {sAgent, sShared, sOwn}
+                    If Directory.Exists(Path.Combine(CommonGlobalObject.PATH_MAILBOX, sFolder)) Then Directory.Delete(Path.Combine(CommonGlobalObject.PATH_MAILBOX, sFolder), True)
+                Next
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub The_attachment_check_lists_a_results_files_and_saves_the_chosen_one()
         Using ui As New ProgramUi
             Dim sResult = SentWithResult(ui, "a_kekka.csv", "ok", "TransmitInfo.xml", "<TransmitInfo/>")
@@ -177,6 +237,7 @@ Public Class ProgramBoxTests
                                       Dim w = CType(d, Kaigo_D.FDA01002)
                                       listed = w.lsvSaveFile.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
                                       w.lsvSaveFile.Items(Array.IndexOf(listed, "a_kekka.csv")).Selected = True
+                                      w.cmdOpen.PerformClick()
                                       d.BeginInvoke(New Action(AddressOf w.cmdSave.PerformClick))
                                   End Sub)
             Dim sSaved = Path.Combine(ui.Layout.WorkFolder, "saved.csv")
@@ -188,6 +249,7 @@ Public Class ProgramBoxTests
             ui.Click(f, "btnSave")
 
             Assert.Equal({"TransmitInfo.xml", "a_kekka.csv"}, listed.OrderBy(Function(s) s, StringComparer.Ordinal))
+            Assert.Equal("xdg-open" & vbTab & (sResult & "\a_kekka.csv").Replace("\", "/"), ui.Layout.Opened())
             Assert.Equal("ok", File.ReadAllText(sSaved))
         End Using
     End Sub
