@@ -131,10 +131,13 @@ Public Class SupportDao
             objSrch = New ManagementObjectSearcher("Select * From Win32_OperatingSystem")
 
             ' If more than one instance is returned, the last one wins.
-            For Each oneData In objSrch.Get()
+            Dim objResults As ManagementObjectCollection = objSrch.Get()
+            For Each oneData In objResults
                 rtnEntity.OS = oneData("Caption")
                 rtnEntity.ServicePack = CStr(oneData("Version")) & " " & CStr(oneData("CSDVersion"))
             Next
+            objResults.Dispose()
+            objSrch.Dispose()
 
             '【ブラウザ】
             Dim strBrowser As String

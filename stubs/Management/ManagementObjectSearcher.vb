@@ -1,11 +1,12 @@
 ''' <summary>
 ''' WMI（System.Management）の代替（stand-in: Mono の System.Management は NotImplementedException を投げる）。
-''' 呼ばれているメンバーだけを持つ: New ManagementObjectSearcher(query)、Get()、For Each、obj("プロパティ名")。
+''' 呼ばれているメンバーだけを持つ: New ManagementObjectSearcher(query)、Get()、For Each、obj("プロパティ名")、Dispose()。
 ''' 答えられるのは Win32_OperatingSystem の Caption、Version、CSDVersion で、このマシンから取る:
 ''' Caption は /etc/os-release の PRETTY_NAME、Version はカーネルのリリース（/proc/sys/kernel/osrelease）、
 ''' CSDVersion（サービスパック）は Linux に無いので Nothing（Windows でもサービスパックが無いときは Null）。
 ''' </summary>
 Public Class ManagementObjectSearcher
+    Implements IDisposable
 
     Private ReadOnly sQuery As String
 
@@ -38,13 +39,17 @@ Public Class ManagementObjectSearcher
         Return Nothing
     End Function
 
+    ''' <summary>WMI の接続は持たないので、解放するものは無い</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+    End Sub
+
 End Class
 
 ''' <summary>
 ''' 問合せの結果（For Each で ManagementBaseObject を返す）
 ''' </summary>
 Public Class ManagementObjectCollection
-    Implements IEnumerable
+    Implements IEnumerable, IDisposable
 
     Private ReadOnly objects As List(Of ManagementBaseObject)
 
@@ -55,6 +60,9 @@ Public Class ManagementObjectCollection
     Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
         Return objects.GetEnumerator()
     End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+    End Sub
 
 End Class
 
