@@ -420,7 +420,8 @@ ErrorHandler:
         With SelectFolder
             .ShowNewFolderButton = False
 
-            .SelectedPath = Environment.SpecialFolder.MyComputer
+            ' The dialog starts at the desktop, the default the caller names (デスクトップ).
+            .SelectedPath = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
             .Description = szPrompt
             If .ShowDialog = Windows.Forms.DialogResult.OK Then
                 ShowSelectFolderDialog = SelectFolder.SelectedPath
