@@ -34,6 +34,21 @@ Public Class ProgramBoxTests
         Return sResult
     End Function
 
+    ''' <summary>Answers the user settings as a user adding one user does: 設定追加, the new user's settings (filled in here), OK, then 終了.</summary>
+    Private Shared Sub AnswerAddUser(ByVal ui As ProgramUi, ByVal fill As Action(Of Kaigo_D.FDA02003))
+        Dim lists = 0
+        ui.Answer("FDA02001", Sub(d)
+                                  lists += 1
+                                  Dim button = If(lists = 1, CType(d, Kaigo_D.FDA02001)._cmdEdit_0, CType(d, Kaigo_D.FDA02001)._cmdEdit_3)
+                                  d.BeginInvoke(New Action(AddressOf button.PerformClick))
+                              End Sub)
+        ui.Answer("FDA02003", Sub(d)
+                                  Dim edit = CType(d, Kaigo_D.FDA02003)
+                                  fill(edit)
+                                  d.BeginInvoke(New Action(AddressOf edit.cmdOK.PerformClick))
+                              End Sub)
+    End Sub
+
     Private Shared Function Rows(ByVal f As Kaigo_D.FDA01001) As String()
         Return f.lsvInfo.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
     End Function
@@ -156,17 +171,7 @@ Public Class ProgramBoxTests
         Using ui As New ProgramUi
             ui.AddUser()
             Dim f = ui.Main()
-            Dim lists = 0
-            ui.Answer("FDA02001", Sub(d)
-                                      lists += 1
-                                      Dim button = If(lists = 1, CType(d, Kaigo_D.FDA02001)._cmdEdit_0, CType(d, Kaigo_D.FDA02001)._cmdEdit_3)
-                                      d.BeginInvoke(New Action(AddressOf button.PerformClick))
-                                  End Sub)
-            ui.Answer("FDA02003", Sub(d)
-                                      Dim edit = CType(d, Kaigo_D.FDA02003)
-                                      edit.txtUserId_i.Text = "KJ131111111111"
-                                      d.BeginInvoke(New Action(AddressOf edit.cmdOK.PerformClick))
-                                  End Sub)
+            AnswerAddUser(ui, Sub(edit) edit.txtUserId_i.Text = "KJ131111111111")
 
             ui.Click(f, "mnuUserSetting")
 
@@ -193,23 +198,15 @@ Public Class ProgramBoxTests
             Dim bAgentJigyosyo = File.Exists(sAgentJigyosyo)
             ' another agent files for the shared office
             Call New AgentJigyosyoXml().SubSetAgentJigyosyoNo("HD14" & sDigits, New List(Of String) From {sShared})
-            Dim lists = 0
-            ui.Answer("FDA02001", Sub(d)
-                                      lists += 1
-                                      Dim button = If(lists = 1, CType(d, Kaigo_D.FDA02001)._cmdEdit_0, CType(d, Kaigo_D.FDA02001)._cmdEdit_3)
-                                      d.BeginInvoke(New Action(AddressOf button.PerformClick))
-                                  End Sub)
-            ui.Answer("FDA02003", Sub(d)
-                                      Dim edit = CType(d, Kaigo_D.FDA02003)
-                                      edit.txtUserId_i.Text = sAgent
-                                      ProgramUi.Invoke(edit, "txtUserId_i_KeyUp", edit.txtUserId_i, New KeyEventArgs(Keys.D4))
-                                      ' the shared office first: the office added last is the selected one
-                                      For Each sOffice In {sShared, sOwn}
-                                          edit.JigyosyoNo.Text = sOffice
-                                          edit.cmdJigyosyoAdd.PerformClick()
-                                      Next
-                                      d.BeginInvoke(New Action(AddressOf edit.cmdOK.PerformClick))
-                                  End Sub)
+            AnswerAddUser(ui, Sub(edit)
+                                  edit.txtUserId_i.Text = sAgent
+                                  ProgramUi.Invoke(edit, "txtUserId_i_KeyUp", edit.txtUserId_i, New KeyEventArgs(Keys.D4))
+                                  ' the shared office first: the office added last is the selected one
+                                  For Each sOffice In {sShared, sOwn}
+                                      edit.JigyosyoNo.Text = sOffice
+                                      edit.cmdJigyosyoAdd.PerformClick()
+                                  Next
+                              End Sub)
             Dim f = ui.Main()
             Try
                 ui.Click(f, "mnuUserSetting")
