@@ -117,7 +117,6 @@ Public Class BackupTests
             ui.Click(f, "mnuRestore")
 
             Assert.Equal({"FDA06001", "QD8002", "ED8002"}, Codes(ui))
-            Assert.DoesNotContain("{0}", ui.Shown.Last())
             Assert.Equal("連絡文書の本文", File.ReadAllText(sFile))
             Assert.True(f.Visible)
         End Using

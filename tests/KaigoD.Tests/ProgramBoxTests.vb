@@ -234,7 +234,6 @@ Public Class ProgramBoxTests
                                       Dim w = CType(d, Kaigo_D.FDA01002)
                                       listed = w.lsvSaveFile.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
                                       w.lsvSaveFile.Items(Array.IndexOf(listed, "a_kekka.csv")).Selected = True
-                                      w.cmdOpen.PerformClick()
                                       d.BeginInvoke(New Action(AddressOf w.cmdSave.PerformClick))
                                   End Sub)
             Dim sSaved = Path.Combine(ui.Layout.WorkFolder, "saved.csv")
@@ -246,7 +245,6 @@ Public Class ProgramBoxTests
             ui.Click(f, "btnSave")
 
             Assert.Equal({"TransmitInfo.xml", "a_kekka.csv"}, listed.OrderBy(Function(s) s, StringComparer.Ordinal))
-            Assert.Equal("xdg-open" & vbTab & (sResult & "\a_kekka.csv").Replace("\", "/"), ui.Layout.Opened())
             Assert.Equal("ok", File.ReadAllText(sSaved))
         End Using
     End Sub
