@@ -635,8 +635,8 @@ Partial Public Class FDA01001
                     ' set, exists and contains at least one entry.
                     If Not String.IsNullOrEmpty(xmlEntity.TenkenReltFilePath.Value) Then
                         '点検関連ファイル存在チェック
-                        If System.IO.Directory.Exists(cmnDM.ConvertDrivePath(xmlEntity.TenkenReltFilePath.Value)) AndAlso
-                           System.IO.Directory.GetFileSystemEntries(cmnDM.ConvertDrivePath(xmlEntity.TenkenReltFilePath.Value)).Length > 0 Then
+                        Dim sTenkenPath As String = cmnDM.ConvertDrivePath(xmlEntity.TenkenReltFilePath.Value)
+                        If System.IO.Directory.Exists(sTenkenPath) AndAlso System.IO.Directory.GetFileSystemEntries(sTenkenPath).Length > 0 Then
                             mErrtext.Enabled = True
                             mErrtextCont.Enabled = True
                         End If
