@@ -46,7 +46,7 @@ Public Module MDZ88888
         ' 既定ブラウザ設定からカレントユーザーのブラウザ取得
         '**********************************************************************************************************************************************************************************************
 
-        'ファイルの存在チェック(GARTEDOR_Browser.ini)
+        'ファイルの存在チェック(KDS_Browser.ini)
         strFileName = Path.GetFullPath(Path.Combine(Application.StartupPath, "..\..\"))
         ' Both ini files are looked up in the Common folder two levels above the executable's
         ' folder.
@@ -66,7 +66,7 @@ Public Module MDZ88888
         ' The call returns the number of characters copied, so 0 means the key is missing or
         ' its value is empty. The capacity of 64 leaves room for at most 63 characters, and
         ' longer values come back cut short. The same buffer is reused for the second read.
-        If MDZ88888.GetPrivateProfileString(MDZ88888.SCTION_BROWSERSET, MDZ88888.KEY_BROWSER, "", strBuf, strBuf.Capacity, strFileName.Clone) > 0 Then
+        If MDZ88888.GetPrivateProfileString(MDZ88888.SCTION_BROWSERSET, MDZ88888.KEY_BROWSER, "", strBuf, strBuf.Capacity, strFileName) > 0 Then
             strBrowser = strBuf.ToString
             '取得文字列から終端文字を取り除く
             If InStr(1, strBrowser, vbNullChar, vbBinaryCompare) = 0 Then
@@ -81,7 +81,7 @@ Public Module MDZ88888
         '**********************************************************************************************************************************************************************************************
         ' ブラウザの名称、パス、コマンド、バージョン情報をレジストリから取得する
         '**********************************************************************************************************************************************************************************************
-        'ファイルの存在チェック(GARTEDOR_BrowserConfig.ini)
+        'ファイルの存在チェック(KDS_BrowserConfig.ini)
         strFileName = Path.GetFullPath(Path.Combine(Application.StartupPath, "..\..\"))
         strFileName = System.IO.Path.Combine(strFileName, FILE_COMMON)
         strFileName = System.IO.Path.Combine(strFileName, FILE_BROWSERCONFIG_INI_NAME)
@@ -93,7 +93,7 @@ Public Module MDZ88888
 
         'コードネームのブラウザを取得
         Dim strBrowserName As String
-        If MDZ88888.GetPrivateProfileString(MDZ88888.SCTION_CODENAME, strBrowser, "", strBuf, strBuf.Capacity, strFileName.Clone) > 0 Then
+        If MDZ88888.GetPrivateProfileString(MDZ88888.SCTION_CODENAME, strBrowser, "", strBuf, strBuf.Capacity, strFileName) > 0 Then
             strBrowserName = strBuf.ToString
             '取得文字列から終端文字を取り除く
             If InStr(1, strBrowserName, vbNullChar, vbBinaryCompare) = 0 Then

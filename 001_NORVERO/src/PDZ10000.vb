@@ -588,7 +588,7 @@ Public Module PDZ10000
     Public Const SWP_NOMOVE As Integer = &H2
 
     '' IE
-    Public Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd_ As Integer) As Integer
+    Public Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
     ''' <summary>
     ''' Blocks the calling thread for the given number of milliseconds. On the UI thread the form
     ''' stops painting and responding for that time.
