@@ -80,7 +80,7 @@ Public Class SupportDao
         Dim KeyName As String
         Dim Software As String
         Dim RegKey As RegistryKey
-        Dim ValueValue As Integer
+        Dim VersionValue As Integer
         Dim VersionHex As String
         Dim Version() As String
         '20230602 ADD end
@@ -175,8 +175,8 @@ Public Class SupportDao
             If Not RegKey Is Nothing Then
                 ' The Version value is read as a packed integer. A missing value gives
                 ' CInt(Nothing) = 0, which becomes "0.0.0".
-                ValueValue = CInt(RegKey.GetValue(KeyName))
-                VersionHex = ValueValue.ToString("X")
+                VersionValue = CInt(RegKey.GetValue(KeyName))
+                VersionHex = VersionValue.ToString("X")
                 ' Left-pads to the 8 digits the converter needs. For example, &H1020003 becomes
                 ' "1020003" and then "01020003", which gives "1.2.3".
                 VersionHex = "00000000" & VersionHex
@@ -191,8 +191,8 @@ Public Class SupportDao
             If RegKey Is Nothing Then
                 rtnEntity.Kaigo_L_Version = ""
             Else
-                ValueValue = CInt(RegKey.GetValue(KeyName))
-                VersionHex = ValueValue.ToString("X")
+                VersionValue = CInt(RegKey.GetValue(KeyName))
+                VersionHex = VersionValue.ToString("X")
                 VersionHex = "00000000" & VersionHex
                 VersionHex = VersionHex.Substring(VersionHex.Length - 8)
                 rtnEntity.Kaigo_L_Version = LFnc_Convert_HexToDec_Version(VersionHex)
