@@ -32,7 +32,7 @@ Public Class ManualDao
             ''開始ページ補正
             If iPageNo < 1 Then iPageNo = 1
 
-            ''Adove Readerプログラム設定
+            ''Adobe Readerプログラム設定
             Dim sReaderPath As String = ""
             Dim rRegistryKey As Microsoft.Win32.RegistryKey =
                                Microsoft.Win32.Registry.LocalMachine.OpenSubKey(
