@@ -165,10 +165,10 @@ Public Class FDA01001Manager
             Dim Str_filename As String = String.Join(",", Me.dlgSelFile_i.FileNames) & ","
 
             '自事業所の設定情報を取得する（ユーザID、事業所番号を元に取得）
-            Dim ensetting As New GARTEDOR_DL_USERINFO.UserInfoEntity
+            Dim ensetting As New KDS_DL_USERINFO.UserInfoEntity
             ' Finds the settings entry matching both user ID and office number. With no match,
             ' ensetting keeps the new blank entity, never another user's or office's settings.
-            For Each entry As GARTEDOR_DL_USERINFO.UserInfoEntity In MDZ00000.Gl_UserInfo
+            For Each entry As KDS_DL_USERINFO.UserInfoEntity In MDZ00000.Gl_UserInfo
                 If entry.UserID = struserguid AndAlso entry.JigyosyoNo = strJigyosyoNo Then
                     ensetting = entry
                     Exit For
@@ -176,7 +176,7 @@ Public Class FDA01001Manager
             Next
 
             ' サポート情報を取得）
-            Dim supdao As New GARTEDOR_DL_SUPPORT.SupportDao
+            Dim supdao As New KDS_DL_SUPPORT.SupportDao
             Dim ensupport As New SupportInfoEntity
             ' Supplies Kaigo_D_Version_API, which is passed to DataSend.
             ensupport = supdao.SupportInfoGet()
@@ -334,11 +334,11 @@ Public Class FDA01001Manager
 
         ' Collects every Gl_UserInfo entry with this user ID, across all office numbers, and
         ' passes them to DataRecieve as one list.
-        Dim ens_setting As New List(Of GARTEDOR_DL_USERINFO.UserInfoEntity)
+        Dim ens_setting As New List(Of KDS_DL_USERINFO.UserInfoEntity)
 
         Try
             '受信
-            Dim ensettingOnlyUserId As New GARTEDOR_DL_USERINFO.UserInfoEntity
+            Dim ensettingOnlyUserId As New KDS_DL_USERINFO.UserInfoEntity
             For Each ensettingOnlyUserId In MDZ00000.Gl_UserInfo
                 If ensettingOnlyUserId.UserID = strUserId Then
                     ens_setting.Add(ensettingOnlyUserId)
@@ -391,8 +391,8 @@ Public Class FDA01001Manager
             End If
 
             '自事業所の設定情報を取得する（ユーザID、事業所番号を元に取得）
-            Dim ensetting As New GARTEDOR_DL_USERINFO.UserInfoEntity
-            For Each entry As GARTEDOR_DL_USERINFO.UserInfoEntity In MDZ00000.Gl_UserInfo
+            Dim ensetting As New KDS_DL_USERINFO.UserInfoEntity
+            For Each entry As KDS_DL_USERINFO.UserInfoEntity In MDZ00000.Gl_UserInfo
                 If entry.UserID = struserguid AndAlso entry.JigyosyoNo = strJigyosyoNo Then
                     ensetting = entry
                     Exit For
@@ -462,8 +462,8 @@ Public Class FDA01001Manager
             '選択ファイル名称バッファ 
             Dim Str_filename As String = Path.Combine(Application.StartupPath, "KE99TEST.csv")
             '自事業所の設定情報を取得する（ユーザID、事業所番号を元に取得）
-            Dim ensetting As New GARTEDOR_DL_USERINFO.UserInfoEntity
-            For Each entry As GARTEDOR_DL_USERINFO.UserInfoEntity In MDZ00000.Gl_UserInfo
+            Dim ensetting As New KDS_DL_USERINFO.UserInfoEntity
+            For Each entry As KDS_DL_USERINFO.UserInfoEntity In MDZ00000.Gl_UserInfo
                 If entry.UserID = struserguid AndAlso entry.JigyosyoNo = strJigyosyoNo Then
                     ensetting = entry
                     Exit For
