@@ -86,7 +86,7 @@ Partial Public Class FDA01001
 
         'メールボックス（利用者ID、代理人は自分のIDか事業所番号）
         CommonGlobalObject.Gs_UserID = root.Name
-        If cmnDM.UserKindGet(cmbJigyosyo.Text) = CommonManager.UserKind.Agent AndAlso root.Name <> cmbJigyosyo.Text Then
+        If cmnDM.UserKindGet(cmbJigyosyo.Text) = CommonManager.UserKind.DAIRININUSER AndAlso root.Name <> cmbJigyosyo.Text Then
             CommonGlobalObject.Gs_SeletedJigyosyoNo = root.Name
         Else
             CommonGlobalObject.Gs_SeletedJigyosyoNo = String.Empty
@@ -105,7 +105,7 @@ Partial Public Class FDA01001
 
         'メールボックスの一覧（代理人は自分と事業所ごと）
         Dim folders As New List(Of String)
-        If cmnDM.UserKindGet(sUser) = CommonManager.UserKind.Agent Then
+        If cmnDM.UserKindGet(sUser) = CommonManager.UserKind.DAIRININUSER Then
             folders.Add(sUser)
             For Each user As KDS_DL_USERINFO.UserInfoEntity In MDZ00000.Gl_UserInfo
                 If user.UserID = sUser AndAlso Not folders.Contains(user.JigyosyoNo) Then folders.Add(user.JigyosyoNo)
@@ -131,7 +131,7 @@ Partial Public Class FDA01001
         End If
 
         '未読件数
-        If cmnDM.UserKindGet(sUser) = CommonManager.UserKind.Riyosya Then Exit Sub
+        If cmnDM.UserKindGet(sUser) = CommonManager.UserKind.ISDNJIGYOSYOUSER Then Exit Sub
         Dim unread As New Dictionary(Of String, String) From {{"未読フラグ", "1"}}
         For Each root As TreeNode In sstInfo.Nodes
             Dim counts As Integer() = {
@@ -239,7 +239,7 @@ Partial Public Class FDA01001
     ''' </summary>
     Private Sub Lsub_Set_lsvInfo()
         Dim cmnDM As New CommonManager
-        Dim bDkn As Boolean = cmnDM.UserKindGet(cmbJigyosyo.Text) = CommonManager.UserKind.Riyosya
+        Dim bDkn As Boolean = cmnDM.UserKindGet(cmbJigyosyo.Text) = CommonManager.UserKind.ISDNJIGYOSYOUSER
 
         If sstInfo.SelectedNode Is Nothing Then Exit Sub
         Dim sNode As String = sstInfo.SelectedNode.Text

@@ -29,7 +29,7 @@ Partial Public Class FDA01001
                 strFileName = strFile
 
                 ' ユーザ区分判定
-                If clsComFnc.UserKindGet(strFileName) = CommonManager.UserKind.Daijiko_D Then
+                If clsComFnc.UserKindGet(strFileName) = CommonManager.UserKind.IJIGYOSYOUSER Then
                     udtUserInfoEntity = New UserInfoEntity
                     udtUserInfoEntity.UserID = strFileName
                     udtUserInfoEntity.JigyosyoNo = strFileName.Substring(strFileName.Length - intBtnSum)
@@ -65,7 +65,7 @@ Partial Public Class FDA01001
                         udtUserInfoEntity.AutoRcv = False
                     End If
                     MDZ00000.Gl_UserInfo.Add(udtUserInfoEntity)
-                ElseIf clsComFnc.UserKindGet(strFileName) = CommonManager.UserKind.Agent_D Then
+                ElseIf clsComFnc.UserKindGet(strFileName) = CommonManager.UserKind.DAIRININUSER Then
                     Dim AgentJigyosyoXml As New KDS_DL_DENSOKANRIXML.AgentJigyosyoXml
                     Dim agentJigyosyoNoList As New List(Of String)
 

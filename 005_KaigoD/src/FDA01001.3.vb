@@ -32,9 +32,9 @@ Partial Public Class FDA01001
                         ' ID is assigned only for these two user kinds. For any other kind it
                         ' keeps the value from the previous user, or stays empty for the first
                         ' one.
-                        If CommonManager.UserKind.Ichiban = cmnDM.UserKindGet(userInfo.UserID) Then
+                        If CommonManager.UserKind.IJIGYOSYOUSER = cmnDM.UserKindGet(userInfo.UserID) Then
                             ID = userInfo.UserID
-                        ElseIf CommonManager.UserKind.Jigyosyo = cmnDM.UserKindGet(userInfo.UserID) Then
+                        ElseIf CommonManager.UserKind.DAIRININUSER = cmnDM.UserKindGet(userInfo.UserID) Then
                             '事業所
                             ID = userInfo.JigyosyoNo
                         End If
@@ -348,7 +348,7 @@ Partial Public Class FDA01001
 
                 ' The office number is stored only for the office kind. Any other kind stores an
                 ' empty number.
-                If CommonManager.UserKind.Jigyosyo <> cmnDM.UserKindGet(cmbJigyosyo.Text) Then
+                If CommonManager.UserKind.DAIRININUSER <> cmnDM.UserKindGet(cmbJigyosyo.Text) Then
                     '一番管理者の場合
                     cmnDM.ProfileSet("LAST", "JIGYOSHO_BAN", "", PDZ10000.Gs_InitialININame)
                 Else
@@ -404,7 +404,7 @@ Partial Public Class FDA01001
         If InStr(1, sstInfo.SelectedNode.Text, "送信結果", CompareMethod.Binary) Then
             Dim tag As Object = lsvInfo.SelectedItems(0).Tag
 
-            If CommonManager.UserKind.Riyosya = cmnDM.UserKindGet(cmbJigyosyo.Text) Then
+            If CommonManager.UserKind.ISDNJIGYOSYOUSER = cmnDM.UserKindGet(cmbJigyosyo.Text) Then
                 Lsub_Set_Result_Detail()
 
             ElseIf Equals(tag.Cancel.Value, "－") Or Equals(tag.Cancel.Value, "") Then
@@ -418,7 +418,7 @@ Partial Public Class FDA01001
 
         If InStr(1, sstInfo.SelectedNode.Text, "連絡文書", CompareMethod.Binary) Then
 
-            If CommonManager.UserKind.Riyosya = cmnDM.UserKindGet(cmbJigyosyo.Text) Then
+            If CommonManager.UserKind.ISDNJIGYOSYOUSER = cmnDM.UserKindGet(cmbJigyosyo.Text) Then
                 Call Lsub_Set_Renraku_Detail()
             Else
                 '連絡文書と印刷物で分岐する
@@ -433,7 +433,7 @@ Partial Public Class FDA01001
 
         If InStr(1, sstInfo.SelectedNode.Text, "審査・支払", CompareMethod.Binary) Then
 
-            If CommonManager.UserKind.Riyosya = cmnDM.UserKindGet(cmbJigyosyo.Text) Then
+            If CommonManager.UserKind.ISDNJIGYOSYOUSER = cmnDM.UserKindGet(cmbJigyosyo.Text) Then
                 Call Lsub_Set_Sinsa_Detail()
             Else
                 Call Lsub_Set_Sinsa_Detail_i()
@@ -455,7 +455,7 @@ Partial Public Class FDA01001
         Dim tmpJigyosyo As String = String.Empty
         tmpJigyosyo = cmbJigyosyo.Text
 
-        If cmnDM.UserKindGet(tmpJigyosyo) = CommonManager.UserKind.Jigyosyo OrElse cmnDM.UserKindGet(tmpJigyosyo) = CommonManager.UserKind.Ichiban Then
+        If cmnDM.UserKindGet(tmpJigyosyo) = CommonManager.UserKind.DAIRININUSER OrElse cmnDM.UserKindGet(tmpJigyosyo) = CommonManager.UserKind.IJIGYOSYOUSER Then
             '事業所・一番管理者のときはデータベースから(データが存在しない場合は保存しない)
 
             If InStr(1, sstInfo.SelectedNode.Text, "送信結果") <> 0 OrElse
@@ -581,7 +581,7 @@ Partial Public Class FDA01001
 
         End If
 
-        If CommonManager.UserKind.Riyosya = cmnDM.UserKindGet(tmpJigyosyo) Then
+        If CommonManager.UserKind.ISDNJIGYOSYOUSER = cmnDM.UserKindGet(tmpJigyosyo) Then
             ' For users, a row with an empty first column clears the menu and ends here. Otherwise
             ' the previously assigned menu stays.
             If lsvInfo.SelectedItems(0).Text = "" Then
@@ -602,8 +602,8 @@ Partial Public Class FDA01001
             mResultDelete.Enabled = True
             mResultDeleteCont.Enabled = True
 
-            If cmnDM.UserKindGet(tmpJigyosyo) = CommonManager.UserKind.Ichiban _
-               OrElse cmnDM.UserKindGet(tmpJigyosyo) = CommonManager.UserKind.Jigyosyo Then
+            If cmnDM.UserKindGet(tmpJigyosyo) = CommonManager.UserKind.IJIGYOSYOUSER _
+               OrElse cmnDM.UserKindGet(tmpJigyosyo) = CommonManager.UserKind.DAIRININUSER Then
 
                 ' Make-delete is disabled for rows already completed, in error, cancelled or being
                 ' cancelled, going by columns 3, 4, 5 and 7.
@@ -674,8 +674,8 @@ Partial Public Class FDA01001
 
         If e.Button = System.Windows.Forms.MouseButtons.Right And InStr(1, sstInfo.SelectedNode.Text, "連絡文書") Then
 
-            If cmnDM.UserKindGet(tmpJigyosyo) = CommonManager.UserKind.Ichiban OrElse
-                cmnDM.UserKindGet(tmpJigyosyo) = CommonManager.UserKind.Jigyosyo Then
+            If cmnDM.UserKindGet(tmpJigyosyo) = CommonManager.UserKind.IJIGYOSYOUSER OrElse
+                cmnDM.UserKindGet(tmpJigyosyo) = CommonManager.UserKind.DAIRININUSER Then
 
                 ' The attachment flag sits in column 2 for office and top-administrator lists and
                 ' in column 3 for user lists.

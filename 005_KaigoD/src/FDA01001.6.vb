@@ -29,8 +29,8 @@ Partial Public Class FDA01001
         Dim cDKM As New CommonManager
 
         '事業所選択状態で保存が行われた場合、事業所選択ありとする
-        If CommonManager.UserKind.User = cDKM.UserKindGet(Ls_Jgsy) OrElse
-            CommonManager.UserKind.Passer = cDKM.UserKindGet(Ls_Jgsy) Then
+        If CommonManager.UserKind.IJIGYOSYOUSER = cDKM.UserKindGet(Ls_Jgsy) OrElse
+            CommonManager.UserKind.DAIRININUSER = cDKM.UserKindGet(Ls_Jgsy) Then
             If Not bDetailDisp Then
                 bDetailDisp = True
                 lsvInfo.Focus()
@@ -61,10 +61,10 @@ Partial Public Class FDA01001
         Dim cDKM As New CommonManager
         Dim Ls_Jgsy As String = cmbJigyosyo.Text     '事業所
 
-        If CommonManager.UserKind.Admin = cDKM.UserKindGet(Ls_Jgsy) Then
+        If CommonManager.UserKind.ISDNJIGYOSYOUSER = cDKM.UserKindGet(Ls_Jgsy) Then
             Lsub_Print_Process()
-        ElseIf CommonManager.UserKind.Passer = cDKM.UserKindGet(Ls_Jgsy) Or _
-               CommonManager.UserKind.User = cDKM.UserKindGet(Ls_Jgsy) Then
+        ElseIf CommonManager.UserKind.DAIRININUSER = cDKM.UserKindGet(Ls_Jgsy) Or _
+               CommonManager.UserKind.IJIGYOSYOUSER = cDKM.UserKindGet(Ls_Jgsy) Then
 
             If Not bDetailDisp Then
                 bDetailDisp = True
@@ -438,8 +438,8 @@ Partial Public Class FDA01001
 
             Dim Ls_Jgsy As String = cmbJigyosyo.Text     '事業所
 
-            If CommonManager.UserKind.User = cDKM.UserKindGet(Ls_Jgsy) OrElse
-                CommonManager.UserKind.Passer = cDKM.UserKindGet(Ls_Jgsy) Then
+            If CommonManager.UserKind.IJIGYOSYOUSER = cDKM.UserKindGet(Ls_Jgsy) OrElse
+                CommonManager.UserKind.DAIRININUSER = cDKM.UserKindGet(Ls_Jgsy) Then
 
                 Lsub_Attach_Save_i(False)
                 Exit Sub
@@ -452,10 +452,10 @@ Partial Public Class FDA01001
 
             Dim Ls_Jgsy As String = cmbJigyosyo.Text     '事業所
 
-            If CommonManager.UserKind.Admin = cDKM.UserKindGet(Ls_Jgsy) Then
+            If CommonManager.UserKind.ISDNJIGYOSYOUSER = cDKM.UserKindGet(Ls_Jgsy) Then
                 Lsub_Print_Process()
-            ElseIf CommonManager.UserKind.Passer = cDKM.UserKindGet(Ls_Jgsy) Or
-                   CommonManager.UserKind.User = cDKM.UserKindGet(Ls_Jgsy) Then
+            ElseIf CommonManager.UserKind.DAIRININUSER = cDKM.UserKindGet(Ls_Jgsy) Or
+                   CommonManager.UserKind.IJIGYOSYOUSER = cDKM.UserKindGet(Ls_Jgsy) Then
 
                 If CheckTempFile() = ".xcp" Then
                     Lsub_Print_Process_i()
@@ -633,8 +633,8 @@ Partial Public Class FDA01001
         lsvInfo.Enabled = True
         '事業所選択状態で保存が行われた場合、事業所選択ありとする
 
-        If CommonManager.UserKind.User = cDKM.UserKindGet(Ls_Jgsy) OrElse
-            CommonManager.UserKind.Passer = cDKM.UserKindGet(Ls_Jgsy) Then
+        If CommonManager.UserKind.IJIGYOSYOUSER = cDKM.UserKindGet(Ls_Jgsy) OrElse
+            CommonManager.UserKind.DAIRININUSER = cDKM.UserKindGet(Ls_Jgsy) Then
             Lsub_Attach_Save_i(False)
             Exit Sub
         End If
@@ -655,8 +655,8 @@ Partial Public Class FDA01001
         lsvInfo.Enabled = False
         lsvInfo.Enabled = True
 
-        If CommonManager.UserKind.Passer = cDKM.UserKindGet(Ls_Jgsy) OrElse
-            CommonManager.UserKind.User = cDKM.UserKindGet(Ls_Jgsy) Then
+        If CommonManager.UserKind.DAIRININUSER = cDKM.UserKindGet(Ls_Jgsy) OrElse
+            CommonManager.UserKind.IJIGYOSYOUSER = cDKM.UserKindGet(Ls_Jgsy) Then
 
             Lsub_Btn_Disable()
             '送信データ取消
@@ -690,8 +690,8 @@ Partial Public Class FDA01001
         lsvInfo.Enabled = False
         lsvInfo.Enabled = True
 
-        If CommonManager.UserKind.User = cDKM.UserKindGet(Ls_Jgsy) OrElse
-            CommonManager.UserKind.Passer = cDKM.UserKindGet(Ls_Jgsy) Then
+        If CommonManager.UserKind.IJIGYOSYOUSER = cDKM.UserKindGet(Ls_Jgsy) OrElse
+            CommonManager.UserKind.DAIRININUSER = cDKM.UserKindGet(Ls_Jgsy) Then
 
             Lsub_Attach_Save_i(False)
             Exit Sub
@@ -716,9 +716,9 @@ Partial Public Class FDA01001
 
         '事業所選択状態で印刷が行われた場合、事業所選択ありとする
 
-        If CommonManager.UserKind.Admin = cDKM.UserKindGet(Ls_Jgsy) Then
+        If CommonManager.UserKind.ISDNJIGYOSYOUSER = cDKM.UserKindGet(Ls_Jgsy) Then
             Lsub_Print_Process()
-        ElseIf CommonManager.UserKind.Passer = cDKM.UserKindGet(Ls_Jgsy) Or CommonManager.UserKind.User = cDKM.UserKindGet(Ls_Jgsy) Then
+        ElseIf CommonManager.UserKind.DAIRININUSER = cDKM.UserKindGet(Ls_Jgsy) Or CommonManager.UserKind.IJIGYOSYOUSER = cDKM.UserKindGet(Ls_Jgsy) Then
             If CheckTempFile() = ".xcp" Then
                 Lsub_Print_Process_i()
             End If
@@ -737,8 +737,8 @@ Partial Public Class FDA01001
         Dim cDKM As New CommonManager
         Dim Ls_Jgsy As String = cmbJigyosyo.Text     '事業所
 
-        If CommonManager.UserKind.User = cDKM.UserKindGet(Ls_Jgsy) OrElse
-            CommonManager.UserKind.Passer = cDKM.UserKindGet(Ls_Jgsy) Then
+        If CommonManager.UserKind.IJIGYOSYOUSER = cDKM.UserKindGet(Ls_Jgsy) OrElse
+            CommonManager.UserKind.DAIRININUSER = cDKM.UserKindGet(Ls_Jgsy) Then
             Lsub_Set_lsvInfo_Trash_i()
         Else
             Lsub_Set_lsvInfo_Trash()
@@ -759,7 +759,7 @@ Partial Public Class FDA01001
                              "ゴミ箱から削除します。よろしいですか？")
         If li_An <> vbCancel Then
             Dim cDKM As New CommonManager
-            If CommonManager.UserKind.Admin = cDKM.UserKindGet(cmbJigyosyo.Text) Then
+            If CommonManager.UserKind.ISDNJIGYOSYOUSER = cDKM.UserKindGet(cmbJigyosyo.Text) Then
                 Lsub_Delete_DKNFILE(Ls_Tbl_OrignalPath(lsvInfo.SelectedItems(0).Index))
                 Lsub_Set_lsvInfo_Trash()
 
@@ -790,7 +790,7 @@ Partial Public Class FDA01001
         Lsub_Trash_Clean()
         Dim cDKM As New CommonManager
         '連絡帳一覧更新
-        If CommonManager.UserKind.Admin = cDKM.UserKindGet(cmbJigyosyo.Text) Then
+        If CommonManager.UserKind.ISDNJIGYOSYOUSER = cDKM.UserKindGet(cmbJigyosyo.Text) Then
             Lsub_Set_lsvInfo_Trash()
         Else
             Lsub_Set_lsvInfo_Trash_i()

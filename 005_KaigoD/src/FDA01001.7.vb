@@ -154,7 +154,7 @@ Err1:
         ' 介護の事業所を取得する関数内容
         Dim sJigyosyo As String = String.Empty
         Dim objCmnMng As New CommonManager
-        If CommonManager.UserKind.UserHoumon = objCmnMng.UserKindGet(cmbJigyosyo.Text) Then
+        If CommonManager.UserKind.DAIRININUSER = objCmnMng.UserKindGet(cmbJigyosyo.Text) Then
             If Not String.IsNullOrEmpty(CommonGlobalObject.Gs_SeletedJigyosyoNo) Then
                 sJigyosyo = CommonGlobalObject.Gs_SeletedJigyosyoNo
             End If
@@ -460,7 +460,7 @@ Err1:
         Dim Ls_Filepath_NAME As String = ""
 
         Dim objCmnMng As New CommonManager
-        If CommonManager.UserKind.UserHoumon = objCmnMng.UserKindGet(cmbJigyosyo.Text) Then
+        If CommonManager.UserKind.DAIRININUSER = objCmnMng.UserKindGet(cmbJigyosyo.Text) Then
             If Not String.IsNullOrEmpty(CommonGlobalObject.Gs_SeletedJigyosyoNo) Then
                 Ls_Filepath_NAME = CommonGlobalObject.Gs_SeletedJigyosyoNo
             End If
@@ -531,7 +531,7 @@ Err1:
 
         ' For Tsusho and Houmon users, the trash handling goes through Lsub_Trash_Delete_Resert_i
         ' with the row's Tag. The file move below applies only to other user kinds.
-        If CommonManager.UserKind.UserTsusho = objCmnMng.UserKindGet(cmbJigyosyo.Text) OrElse CommonManager.UserKind.UserHoumon = objCmnMng.UserKindGet(cmbJigyosyo.Text) Then
+        If CommonManager.UserKind.IJIGYOSYOUSER = objCmnMng.UserKindGet(cmbJigyosyo.Text) OrElse CommonManager.UserKind.DAIRININUSER = objCmnMng.UserKindGet(cmbJigyosyo.Text) Then
             Lsub_Trash_Delete_Resert_i(lsvInfo.SelectedItems(0).Tag, True)
             Exit Sub
         End If

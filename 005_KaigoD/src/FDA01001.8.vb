@@ -192,8 +192,8 @@ Partial Public Class FDA01001
 
         strFrom_Path = ""
 
-        If (KDS_DL_COMMON.CommonManager.UserKind.I = typCmnMg.UserKindGet(cmbJigyosyo.Text) OrElse
-           KDS_DL_COMMON.CommonManager.UserKind.I_Group = typCmnMg.UserKindGet(cmbJigyosyo.Text)) Then
+        If (KDS_DL_COMMON.CommonManager.UserKind.IJIGYOSYOUSER = typCmnMg.UserKindGet(cmbJigyosyo.Text) OrElse
+           KDS_DL_COMMON.CommonManager.UserKind.DAIRININUSER = typCmnMg.UserKindGet(cmbJigyosyo.Text)) Then
             Lsub_Trash_Delete_Resert_i(lsvInfo.SelectedItems(0).Tag, False)
             Exit Sub
         End If
@@ -457,7 +457,7 @@ Partial Public Class FDA01001
 
         ' W users clear the trash by deleting every listed dkn file. Every other kind clears it
         ' through the database.
-        If KDS_DL_COMMON.CommonManager.UserKind.W = typCmnMg.UserKindGet(cmbJigyosyo.Text) Then
+        If KDS_DL_COMMON.CommonManager.UserKind.ISDNJIGYOSYOUSER = typCmnMg.UserKindGet(cmbJigyosyo.Text) Then
             For cnt As Short = 0 To UBound(Ls_Tbl_OrignalPath) Step 1
                 Lsub_Delete_DKNFILE(Ls_Tbl_OrignalPath(cnt))
             Next cnt
@@ -635,7 +635,7 @@ Partial Public Class FDA01001
 
         ' W users read guides from the html folder and all others from html_i. The guide name is a
         ' file name under that folder.
-        If KDS_DL_COMMON.CommonManager.UserKind.W = typCmnMg.UserKindGet(strUserKind) Then
+        If KDS_DL_COMMON.CommonManager.UserKind.ISDNJIGYOSYOUSER = typCmnMg.UserKindGet(strUserKind) Then
             strPath = System.IO.Path.Combine(CommonGlobalObject.PATH_GUIDE, "html", CStr(s_Guide))
         Else
             strPath = System.IO.Path.Combine(CommonGlobalObject.PATH_GUIDE, "html_i", CStr(s_Guide))

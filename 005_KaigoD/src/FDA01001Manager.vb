@@ -73,7 +73,7 @@ Public Class FDA01001Manager
             ' For an office user, the office number is the last 10 characters of the user ID.
             ' An ID shorter than 10 characters makes Substring throw, which is reported as
             ' ED9991.
-            If CommonManager.UserKind.Daily = clsCOM_MGR.UserKindGet(struserguid) Then
+            If CommonManager.UserKind.IJIGYOSYOUSER = clsCOM_MGR.UserKindGet(struserguid) Then
                 '事業所ユーザ
                 strJigyosyoNo = struserguid.Substring(struserguid.Length - 10)
                 strGyoumushaId = struserguid
@@ -98,7 +98,7 @@ Public Class FDA01001Manager
                     End If
                 End If
 
-            ElseIf CommonManager.UserKind.Agent = clsCOM_MGR.UserKindGet(struserguid) Then
+            ElseIf CommonManager.UserKind.DAIRININUSER = clsCOM_MGR.UserKindGet(struserguid) Then
                 '代理人ユーザ
                 strJigyosyoNo = Gs_SeletedJigyosyoNo
                 ' An agent must have selected an office first. With no selection the method
@@ -382,10 +382,10 @@ Public Class FDA01001Manager
 
         Try
             ' For other user kinds, strJigyosyoNo stays empty during the lookup below.
-            If CommonManager.UserKind.Daily = clsCOM_MGR.UserKindGet(struserguid) Then
+            If CommonManager.UserKind.IJIGYOSYOUSER = clsCOM_MGR.UserKindGet(struserguid) Then
                 '事業所ユーザ
                 strJigyosyoNo = struserguid.Substring(struserguid.Length - 10)
-            ElseIf CommonManager.UserKind.Agent = clsCOM_MGR.UserKindGet(struserguid) Then
+            ElseIf CommonManager.UserKind.DAIRININUSER = clsCOM_MGR.UserKindGet(struserguid) Then
                 '代理人ユーザ
                 strJigyosyoNo = Gs_SeletedJigyosyoNo
             End If
@@ -440,10 +440,10 @@ Public Class FDA01001Manager
         Dim clsCOM_MGR As New CommonManager
 
         Try
-            If CommonManager.UserKind.Daily = clsCOM_MGR.UserKindGet(struserguid) Then
+            If CommonManager.UserKind.IJIGYOSYOUSER = clsCOM_MGR.UserKindGet(struserguid) Then
                 '事業所ユーザ
                 strJigyosyoNo = struserguid.Substring(struserguid.Length - 10)
-            ElseIf CommonManager.UserKind.Agent = clsCOM_MGR.UserKindGet(struserguid) Then
+            ElseIf CommonManager.UserKind.DAIRININUSER = clsCOM_MGR.UserKindGet(struserguid) Then
                 '代理人ユーザ
                 strJigyosyoNo = Gs_SeletedJigyosyoNo
                 If String.IsNullOrEmpty(strJigyosyoNo) Then

@@ -11,7 +11,7 @@ Partial Public Class FDA02003
         Dim sys As New KDS_DL_COMMON.CommonManager
         Dim pr_LogWriteClassClass As New KDS_DL_COMMONLOG.CommonLogManager
         Dim sUserId As String = txtUserId_i.Text
-        Dim bAgent As Boolean = sys.UserKindGet(sUserId) = KDS_DL_COMMON.CommonManager.UserKind.USERKIND_C
+        Dim bAgent As Boolean = sys.UserKindGet(sUserId) = KDS_DL_COMMON.CommonManager.UserKind.DAIRININUSER
 
         If Not Lfnc_Item_Check_i(CShort(PDZ10000.Gi_Edit_Parm + 1)) Then Exit Sub
 

@@ -26,7 +26,7 @@ Public Class FDA02003
         Call Lsub_Init_Item()
 
         ''通常の追加と代理追加では条件が異なる
-        If (PDZ10000.Gi_Edit_Parm = 0) OrElse (Not (dbcom.UserKindGet(PDZ10000.Gs_Edit_User) = KDS_DL_COMMON.CommonManager.UserKind.USERKIND_B) AndAlso Not (dbcom.UserKindGet(PDZ10000.Gs_Edit_User) = KDS_DL_COMMON.CommonManager.UserKind.USERKIND_C)) Then
+        If (PDZ10000.Gi_Edit_Parm = 0) OrElse (Not (dbcom.UserKindGet(PDZ10000.Gs_Edit_User) = KDS_DL_COMMON.CommonManager.UserKind.IJIGYOSYOUSER) AndAlso Not (dbcom.UserKindGet(PDZ10000.Gs_Edit_User) = KDS_DL_COMMON.CommonManager.UserKind.DAIRININUSER)) Then
 
             ''その他の処理は変更と共通
             If PDZ10000.Gi_Edit_Parm <> 0 Then
@@ -39,7 +39,7 @@ Public Class FDA02003
         If PDZ10000.Gi_Edit_Parm = 0 Then
             txtUserId_i.Select()
         ElseIf (PDZ10000.Gi_Edit_Parm = 1) Then
-            If (dbcom.UserKindGet(PDZ10000.Gs_Edit_User) = KDS_DL_COMMON.CommonManager.UserKind.USERKIND_C) Then
+            If (dbcom.UserKindGet(PDZ10000.Gs_Edit_User) = KDS_DL_COMMON.CommonManager.UserKind.DAIRININUSER) Then
                 JigyosyoNo.Select()
             End If
         End If
@@ -122,7 +122,7 @@ Public Class FDA02003
         Else
             Dim db_com As New KDS_DL_COMMON.CommonManager        'CommonManagerクラスをインスタンス化
 
-            If db_com.UserKindGet(PDZ10000.Gs_Edit_User) = KDS_DL_COMMON.CommonManager.UserKind.USERKIND_B Then
+            If db_com.UserKindGet(PDZ10000.Gs_Edit_User) = KDS_DL_COMMON.CommonManager.UserKind.IJIGYOSYOUSER Then
                 ''ユーザID
                 txtUserId_i.Text = PDZ10000.Gs_Edit_User
                 txtUserId_i.Enabled = False
@@ -133,7 +133,7 @@ Public Class FDA02003
                 'パスワードの取得
                 Call Lsub_Get_Password_i()
 
-            ElseIf db_com.UserKindGet(PDZ10000.Gs_Edit_User) = KDS_DL_COMMON.CommonManager.UserKind.USERKIND_C Then
+            ElseIf db_com.UserKindGet(PDZ10000.Gs_Edit_User) = KDS_DL_COMMON.CommonManager.UserKind.DAIRININUSER Then
                 ''ユーザID
                 txtUserId_i.Text = PDZ10000.Gs_Edit_User
                 txtUserId_i.Enabled = False
@@ -392,7 +392,7 @@ Public Class FDA02003
     Private Sub txtUserId_i_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtUserId_i.KeyUp
         Dim pr_MngClassClass As New KDS_DL_COMMON.CommonManager
 
-        If Not pr_MngClassClass.UserKindGet(txtUserId_i.Text) = KDS_DL_COMMON.CommonManager.UserKind.USERKIND_C Then
+        If Not pr_MngClassClass.UserKindGet(txtUserId_i.Text) = KDS_DL_COMMON.CommonManager.UserKind.DAIRININUSER Then
             JigyosyoNo.Text = String.Empty
             frmJigyosyoSet.Visible = False
         Else
