@@ -8,7 +8,7 @@ Public Class Enums
     ''' </summary>
     Public Enum DlKind
         ''' <summary>
-        ''' 介護伝送ソフト。起動時のプログラム更新チェック（MDZ00000）は同じ値を 8 と書いて渡す。
+        ''' 介護伝送ソフト。
         ''' </summary>
         Kds = 8
     End Enum

@@ -93,7 +93,7 @@ Partial Public Class FDA01001
                 ' without refocusing the list.
                 If objCmnMng.FileExistCheck(Gs_Save_File_NEW) = True Then                    '同じファイル名のファイルが存在する場合
 
-                    If MDZ99999.GFnc_Message("QD4001", "同名のファイルが存在します。上書きしますか？", MessageBoxDefaultButton.Button1) = 1 Then
+                    If MDZ99999.GFnc_Message("QD4001", "同名のファイルが存在します。上書きしますか？", MessageBoxDefaultButton.Button1) = DialogResult.OK Then
                         Kill(Gs_Save_File_NEW)
                     Else                    '上書きを拒否した場合は処理を抜ける
                         GoTo Exit_Proc

@@ -60,14 +60,14 @@ Partial Public Class FDA01001
                         lsvInfo.SelectedItems.Item(0).SubItems(4).Text = "受付完了" OrElse
                         lsvInfo.SelectedItems.Item(0).SubItems(4).Text = "様式エラー有" OrElse
                         lsvInfo.SelectedItems.Item(0).SubItems(4).Text = "受付中" Then
-                        ' A return of 2 cancels the move and nothing is written.
+                        ' Cancel stops the move and nothing is written.
                         If MDZ99999.GFnc_Message("QD5003", "ゴミ箱へ移動しようとしているデータは" & vbCrLf &
                                                  "まだ審査処理の対象として確定していないため、" & vbCrLf &
                                                  "ゴミ箱へ移動した場合は[送信結果]フォルダに再表示される" & vbCrLf &
                                                  "可能性があります。" & vbCrLf &
                                                  "なお、送信済みのデータを取り消す場合はゴミ箱へ移動せず" & vbCrLf &
                                                  "送信データ取消をしてください。" & vbCrLf & vbCrLf &
-                                                 "ゴミ箱へ移動してもよろしいですか？", MessageBoxDefaultButton.Button1) = 2 Then
+                                                 "ゴミ箱へ移動してもよろしいですか？", MessageBoxDefaultButton.Button1) = DialogResult.Cancel Then
                             Exit Sub
                         End If
                     End If
@@ -84,7 +84,7 @@ Partial Public Class FDA01001
                         If MDZ99999.GFnc_Message("QD5004", "ゴミ箱へ移動しようとしているデータは取消処理中のため、" & vbCrLf &
                                                  "ゴミ箱へ移動した場合は[送信結果]フォルダに再表示される" & vbCrLf &
                                                  "可能性があります。" & vbCrLf & vbCrLf &
-                                                 "ゴミ箱へ移動してもよろしいですか？", MessageBoxDefaultButton.Button1) = 2 Then
+                                                 "ゴミ箱へ移動してもよろしいですか？", MessageBoxDefaultButton.Button1) = DialogResult.Cancel Then
                             Exit Sub
                         End If
                     End If

@@ -79,13 +79,13 @@ Partial Public Class FDA01001
                 ' The stylesheet line goes in after the first line has been copied, so the first
                 ' line stays at the top. A one-line file gets no stylesheet line. The relative
                 ' href is resolved from the folder of the written TransmitInfo.xml.
-                strEx3_OldErr = strEx3_OldErr & "<?xml-stylesheet type=""text/xsl"" href=""..\..\..\..\..\Application\Denso.xsl""?>" & Chr(13) & vbLf
+                strEx3_OldErr = strEx3_OldErr & "<?xml-stylesheet type=""text/xsl"" href=""..\..\..\..\..\Application\Denso.xsl""?>" & vbCrLf
                 sysLine = sysLine + 1
             End If
 
             strbuff = LineInput(lngFreeFile)
 
-            strEx3_OldErr = strEx3_OldErr & strbuff & Chr(13) & vbLf
+            strEx3_OldErr = strEx3_OldErr & strbuff & vbCrLf
 
             ''行のカウントアップ
             sysLine = sysLine + 1
@@ -188,7 +188,7 @@ Function_Error:
 
         FileOpen(1, strFileName, OpenMode.Input)
 
-        Lfnc_Get_Ex3_ErrCode = "ファイル名   | 行数  | 項目  |コード| エラー内容   " & Chr(13) & vbLf & "-------------+-------+-------+------+-------------------------------" & Chr(13) & vbLf
+        Lfnc_Get_Ex3_ErrCode = "ファイル名   | 行数  | 項目  |コード| エラー内容   " & vbCrLf & "-------------+-------+-------+------+-------------------------------" & vbCrLf
 
         '//////' 項目名行の読み込み ''/////
         Do Until EOF(1)
@@ -378,7 +378,7 @@ Function_Error:
                            Dim man_dl As New KDS_BL_MANUALDOWNLOAD.ManualDownloadManager
                            Dim intResult As Integer = -1
                            Try
-                               intResult = man_dl.ManualDownload(1, 1)
+                               intResult = man_dl.ManualDownload(KDS_BL_MANUALDOWNLOAD.Enums.BlKind.Knz, 1)
                            Catch ex As Exception
                            Finally
                                ' Reset in Finally, as the startup receive does, so a failed download

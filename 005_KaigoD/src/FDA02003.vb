@@ -523,7 +523,7 @@ Public Class FDA02003
 
     Private Sub cmdJigyosyoDel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdJigyosyoDel.Click
 
-        If MDZ99999.GFnc_Message("QD1003", "選択した事業所を削除します。よろしいですか？", MessageBoxDefaultButton.Button1) = 2 Then Exit Sub
+        If MDZ99999.GFnc_Message("QD1003", "選択した事業所を削除します。よろしいですか？", MessageBoxDefaultButton.Button1) = DialogResult.Cancel Then Exit Sub
         JigyosyoNo.Text = lsvJigyosyo.SelectedItems(0).Text
         LstJigyosyoNo.Remove(JigyosyoNo.Text)
 
@@ -636,7 +636,7 @@ Public Class FDA02003
             Return False
         Else
             If "HD" = Microsoft.VisualBasic.Left(txtUserId_i.Text, 2) AndAlso lsvJigyosyo.Items.Cast(Of ListViewItem)().Any(Function(item) New KDS_DL_DENSOKANRIXML.AgentJigyosyoXml().SubChkJigyosyoNoExist(txtUserId_i.Text, item.Text)) Then
-                If MDZ99999.GFnc_Message("QD1002", "他の代理人ユーザで同じ事業所番号が使用されています。" & vbCrLf & vbCrLf & "このまま登録してよろしいですか？" & vbCrLf & vbCrLf & "登録した場合は他の代理人ユーザから重複する事業所番号を" & vbCrLf & "削除してください。", MessageBoxDefaultButton.Button1) = 1 Then
+                If MDZ99999.GFnc_Message("QD1002", "他の代理人ユーザで同じ事業所番号が使用されています。" & vbCrLf & vbCrLf & "このまま登録してよろしいですか？" & vbCrLf & vbCrLf & "登録した場合は他の代理人ユーザから重複する事業所番号を" & vbCrLf & "削除してください。", MessageBoxDefaultButton.Button1) = DialogResult.OK Then
                     Return True
                 End If
                 Return False

@@ -25,8 +25,7 @@ Public Class FDA06001
     ''' </summary>
     Dim resFiles As New ArrayList
     ''' <summary>
-    ''' Every retry loop below detects its last attempt with the literal 3, so that literal must
-    ''' stay equal to this constant.
+    ''' Every retry loop below makes this many attempts and gives up after the last.
     ''' </summary>
     Public Const RETRY_COUNT = 3
     Public Const SLEEP_TIME = 1000
@@ -59,7 +58,7 @@ Public Class FDA06001
                     'フォルダ作成
                     Directory.CreateDirectory(sDefPath)
                 Catch ex As Exception
-                    If nCnt >= 3 Then
+                    If nCnt >= RETRY_COUNT Then
                         MDZ99999.GFnc_Message("ED9911", "フォルダの作成に失敗しました。" & vbCrLf & "伝送通信ソフトを終了し、再度実施してください。", MessageBoxDefaultButton.Button1)
                         Me.Close()
                         Exit Sub
@@ -443,7 +442,7 @@ Public Class FDA06001
 
 
             'メッセージ表示　「QD8001 = バックアップを開始します。よろしいですか？」
-            If MDZ99999.GFnc_Message("QD8001", "バックアップを開始します。よろしいですか？", MessageBoxDefaultButton.Button1) = 1 Then
+            If MDZ99999.GFnc_Message("QD8001", "バックアップを開始します。よろしいですか？", MessageBoxDefaultButton.Button1) = DialogResult.OK Then
                 'バックアップファイル名
                 Dim sBupFileName As String = Date.Now.ToString("yyyyMMddHHmmss") & "-" & Kaigo_D_Version & "-D.kaigo"
                 ' The first 8 characters are the yyyyMMdd part of the stamp; after a successful
@@ -484,7 +483,7 @@ Public Class FDA06001
             Me.Cursor = Cursors.WaitCursor
 
             'クック先の確認　→　上書きするか？（よろしいですか？）
-            If MDZ99999.GFnc_Message("QD8002", "リストアを開始します。よろしいですか？", MessageBoxDefaultButton.Button1) = 1 Then
+            If MDZ99999.GFnc_Message("QD8002", "リストアを開始します。よろしいですか？", MessageBoxDefaultButton.Button1) = DialogResult.OK Then
                 If DoRestore() Then
                     MDZ99999.GFnc_Message("ID8002", "リストアが完了しました。" & vbCrLf & vbCrLf & "伝送通信ソフトを終了しますので、再度起動してください。", MessageBoxDefaultButton.Button1)
                     ' Restore has replaced the settings files in use, so the program exits after
@@ -672,7 +671,7 @@ Public Class FDA06001
                     Directory.CreateDirectory(workDirKaigoD)
                     Exit For
                 Catch ex As Exception
-                    If nCnt >= 3 Then
+                    If nCnt >= RETRY_COUNT Then
                         Throw ex
                     End If
                     Thread.Sleep(SLEEP_TIME)
@@ -695,7 +694,7 @@ Public Class FDA06001
                             My.Computer.FileSystem.CopyDirectory(srcPath, dstPath, True)
                             Exit For
                         Catch ex As Exception
-                            If nCnt2 >= 3 Then
+                            If nCnt2 >= RETRY_COUNT Then
                                 Throw ex
                             End If
                             Thread.Sleep(SLEEP_TIME)
@@ -711,7 +710,7 @@ Public Class FDA06001
                                 Directory.CreateDirectory(dstPath.Substring(0, dstPath.LastIndexOf("\")))
                                 Exit For
                             Catch ex As Exception
-                                If nCnt2 >= 3 Then
+                                If nCnt2 >= RETRY_COUNT Then
                                     Throw ex
                                 End If
                                 Thread.Sleep(SLEEP_TIME)
@@ -726,7 +725,7 @@ Public Class FDA06001
                             File.Copy(srcPath, dstPath, True)
                             Exit For
                         Catch ex As Exception
-                            If nCnt2 >= 3 Then
+                            If nCnt2 >= RETRY_COUNT Then
                                 Throw ex
                             End If
                             Thread.Sleep(SLEEP_TIME)
@@ -745,7 +744,7 @@ Public Class FDA06001
                             Directory.CreateDirectory(backupDir)
                             Exit For
                         Catch ex As Exception
-                            If nCnt1 >= 3 Then
+                            If nCnt1 >= RETRY_COUNT Then
                                 Throw ex
                             End If
                             Thread.Sleep(SLEEP_TIME)
@@ -770,7 +769,7 @@ Public Class FDA06001
                         File.Copy(srcPath, dstPath, True)
                         Exit For
                     Catch ex As Exception
-                        If nCnt2 >= 3 Then
+                        If nCnt2 >= RETRY_COUNT Then
                             Throw ex
                         End If
                         Thread.Sleep(SLEEP_TIME)
@@ -791,7 +790,7 @@ Public Class FDA06001
                                 File.Copy(srcPath, dstPath, True)
                                 Exit For
                             Catch ex As Exception
-                                If nCnt2 >= 3 Then
+                                If nCnt2 >= RETRY_COUNT Then
                                     Throw ex
                                 End If
                                 Thread.Sleep(SLEEP_TIME)
@@ -848,7 +847,7 @@ Public Class FDA06001
                         IO.File.Delete(arStrFilePath(i))
                         Exit For
                     Catch ex As Exception
-                        If nCnt >= 3 Then
+                        If nCnt >= RETRY_COUNT Then
                             Throw ex
                         End If
                         Thread.Sleep(SLEEP_TIME)
@@ -876,7 +875,7 @@ Public Class FDA06001
                         IO.Directory.Delete(dirName, True)
                         Exit For
                     Catch ex As Exception
-                        If nCnt >= 3 Then
+                        If nCnt >= RETRY_COUNT Then
                             Throw ex
                         End If
                         Thread.Sleep(SLEEP_TIME)
@@ -1042,7 +1041,7 @@ Public Class FDA06001
                                 My.Computer.FileSystem.MoveDirectory(srcPath, dstPath, True)
                                 Exit For
                             Catch ex As Exception
-                                If nCnt2 >= 3 Then
+                                If nCnt2 >= RETRY_COUNT Then
                                     Throw ex
                                 End If
                                 Thread.Sleep(SLEEP_TIME)
@@ -1059,7 +1058,7 @@ Public Class FDA06001
                                 Directory.CreateDirectory(dstPath.Substring(0, dstPath.LastIndexOf("\")))
                                 Exit For
                             Catch ex As Exception
-                                If nCnt2 >= 3 Then
+                                If nCnt2 >= RETRY_COUNT Then
                                     Throw ex
                                 End If
                                 Thread.Sleep(SLEEP_TIME)
@@ -1077,7 +1076,7 @@ Public Class FDA06001
                                 File.Move(srcPath, dstPath)
                                 Exit For
                             Catch ex As Exception
-                                If nCnt2 >= 3 Then
+                                If nCnt2 >= RETRY_COUNT Then
                                     Throw ex
                                 End If
                                 Thread.Sleep(SLEEP_TIME)
@@ -1099,7 +1098,7 @@ Public Class FDA06001
                     My.Computer.FileSystem.MoveDirectory(srcPath, dstPath, True)
                     Exit For
                 Catch ex As Exception
-                    If nCnt2 >= 3 Then
+                    If nCnt2 >= RETRY_COUNT Then
                         Throw ex
                     End If
                     Thread.Sleep(SLEEP_TIME)
@@ -1192,7 +1191,7 @@ Public Class FDA06001
                 ' folder are pruned, never those on external media.
                 If MDZ99999.GFnc_Message("QD8003", "伝送通信ソフトのバックアップフォルダに保存している" & vbCrLf & _
                                                "古いバックアップデータを削除します。" & vbCrLf & vbCrLf & _
-                                               "よろしいですか？", MessageBoxDefaultButton.Button1) = 1 Then
+                                               "よろしいですか？", MessageBoxDefaultButton.Button1) = DialogResult.OK Then
 
                     'ファイル削除（第2引数　保存件数）（第3引数　エラー内容を返す）
                     If BackupFileDelete(kaigoFileList, bupGyoInt, res) = False Then
@@ -1229,7 +1228,7 @@ Public Class FDA06001
                         File.Delete(kaigoFileList(i))
                         Exit For
                     Catch ex As Exception
-                        If nCnt >= 3 Then
+                        If nCnt >= RETRY_COUNT Then
                             Throw ex
                         End If
                         Thread.Sleep(SLEEP_TIME)

@@ -198,7 +198,7 @@ Module MDZ00000
 
         Dim clsUpdateFileDownload As New KDS_BL_UPDATEFILEDOWNLOAD.UpdateFileDownloadManager
 
-        updateB = clsUpdateFileDownload.UpdateFileDownload(1, 8)
+        updateB = clsUpdateFileDownload.UpdateFileDownload(KDS_BL_UPDATEFILEDOWNLOAD.Enums.BlKind.Knz, KDS_DL_MANUAL.Enums.DlKind.Kds)
 
         If updateB = 1 Then
             Dim obj_CommonManager As New KDS_DL_COMMON.CommonManager
@@ -544,7 +544,7 @@ L0:
             'エラーチェック実施
             If ReturnCode <> 0 Then
                 strMsg = ErrString
-                intType = 48
+                intType = MsgBoxStyle.Exclamation
                 OutPut = strMsg
 
                 ArchivePackFolder = -1

@@ -8,7 +8,7 @@ Public Class Enums
     ''' </summary>
     Public Enum BlKind
         ''' <summary>
-        ''' 介護伝送ソフト（Kaigo_D）が渡す種別（MDZ00000 は同じ値を 1 と書いて渡す）
+        ''' 介護伝送ソフト（Kaigo_D）が渡す種別
         ''' </summary>
         Knz = 1
     End Enum
