@@ -343,7 +343,7 @@ Partial Public Class FDA01001
 
         For Each notice As DataResultXmlSinsaShiharaiEntity In New DataResultXmlSinsaShiharai(CommonGlobalObject.Gs_UserID).SearchList(Nothing, Nothing, False, "受信日時")
             If Not Lfnc_In_Period(notice.ReceDate.Value) Then Continue For
-            Lfnc_Add_Row(notice, cmnDM.FormatYM(notice.Attr_YearMon.Value), notice.ReceCount.Value & CStr(PDZ10000.GCNS_KENSU),
+            Lfnc_Add_Row(notice, cmnDM.FormatYM(notice.Attr_YearMon.Value), notice.ReceCount.Value & PDZ10000.GCNS_KENSU,
                          cmnDM.FormatDate(notice.ReceDate.Value), notice.Attr_No.Value)
         Next
 
@@ -501,7 +501,7 @@ Partial Public Class FDA01001
         End If
 
         If cancel Is Nothing OrElse cancel.KaritoutatuNo.Value = "" Then
-            tab_Web_Txt.Text = CStr(PDZ10000.GCNS_GUIDE_NOMESSAGE)
+            tab_Web_Txt.Text = PDZ10000.GCNS_GUIDE_NOMESSAGE
         Else
             tab_Web_Txt.Text = "取消対象の到達番号：" & cancel.CancelObjToutatuNo.Value & vbCrLf &
                                "状態　　　：" & cancel.CStatus.Value & vbCrLf &
@@ -520,7 +520,7 @@ Partial Public Class FDA01001
         txt_Guide.Visible = True
         web_Guide.Visible = False
         TabControl1.Visible = False
-        txt_Guide.Text = CStr(PDZ10000.GCNS_GUIDE_NOMESSAGE)
+        txt_Guide.Text = PDZ10000.GCNS_GUIDE_NOMESSAGE
 
         objDknXml.DknFile = Ls_Tbl_OrignalPath(lsvInfo.SelectedItems(0).Index)
         If objDknXml.Contact_Body <> "" AndAlso File.Exists(objDknXml.Contact_Body) Then

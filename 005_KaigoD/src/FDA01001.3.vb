@@ -236,9 +236,7 @@ Partial Public Class FDA01001
 
         End If
 
-        Dim flg As Boolean
-        flg = BackupDateCheck()
-        If flg = True Then
+        If BackupDateCheck() = True Then
             iRetc = -1
             Dim fds As FDS09003
             fds = New FDS09003
@@ -361,18 +359,18 @@ Partial Public Class FDA01001
             If Me.WindowState = FormWindowState.Minimized Then
                 ' While minimized, TOP and LEFT are stored multiplied by 1000. WIDTH and HEIGHT
                 ' are stored as they are in every state.
-                cmnDM.ProfileSet("POSITION", "TOP", CStr(CInt(Me.Top) * 1000), PDZ10000.Gs_InitialININame)
+                cmnDM.ProfileSet("POSITION", "TOP", CStr(Me.Top * 1000), PDZ10000.Gs_InitialININame)
             Else
-                cmnDM.ProfileSet("POSITION", "TOP", CStr(CInt(Me.Top)), PDZ10000.Gs_InitialININame)
+                cmnDM.ProfileSet("POSITION", "TOP", CStr(Me.Top), PDZ10000.Gs_InitialININame)
             End If
 
-            cmnDM.ProfileSet("POSITION", "WIDTH", CStr(CInt(Me.Width)), PDZ10000.Gs_InitialININame)
-            cmnDM.ProfileSet("POSITION", "HEIGHT", CStr(CInt(Me.Height)), PDZ10000.Gs_InitialININame)
+            cmnDM.ProfileSet("POSITION", "WIDTH", CStr(Me.Width), PDZ10000.Gs_InitialININame)
+            cmnDM.ProfileSet("POSITION", "HEIGHT", CStr(Me.Height), PDZ10000.Gs_InitialININame)
 
             If Me.WindowState = FormWindowState.Minimized Then
-                cmnDM.ProfileSet("POSITION", "LEFT", CStr(CInt(Me.Left) * 1000), PDZ10000.Gs_InitialININame)
+                cmnDM.ProfileSet("POSITION", "LEFT", CStr(Me.Left * 1000), PDZ10000.Gs_InitialININame)
             Else
-                cmnDM.ProfileSet("POSITION", "LEFT", CStr(CInt(Me.Left)), PDZ10000.Gs_InitialININame)
+                cmnDM.ProfileSet("POSITION", "LEFT", CStr(Me.Left), PDZ10000.Gs_InitialININame)
             End If
 
         Catch ex As Exception

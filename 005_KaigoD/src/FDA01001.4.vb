@@ -257,27 +257,24 @@ Partial Public Class FDA01001
 
         ' Clears the list and shows the guide page chosen by the VENDOR option of Kaigo_D.ini in
         ' the startup folder.
-        Dim cboBelow As KDS_DL_COMMON.CommonManager
-        Dim section As String = "OPTION"
-        Dim defaultValue As String = ""
-        Dim key As String = "VENDOR"
-        Dim blVendor As String
+        Dim objCmn As KDS_DL_COMMON.CommonManager
+        Dim strVendor As String
 
         ' 画面クリア
         lsvInfo.Items.Clear()
         lsvInfo.Columns.Clear()
 
-        cboBelow = New KDS_DL_COMMON.CommonManager
+        objCmn = New KDS_DL_COMMON.CommonManager
 
         '起動パス取得し、設定ファイルパスを設定
         Dim iniFilePath As String = System.IO.Path.Combine(Application.StartupPath, "Kaigo_D.ini")
 
         ' Only the text TRUE, in any letter case, selects the vendor guide; any other value,
         ' including the empty default, selects the normal one.
-        blVendor = cboBelow.ProfileGet(section, key, defaultValue, iniFilePath)
+        strVendor = objCmn.ProfileGet("OPTION", "VENDOR", "", iniFilePath)
 
         'メンテナンスベンダーフラグがTRUEのときはベンダー向けのお知らせを表示
-        If String.Equals(blVendor.ToUpper, "TRUE") Then
+        If String.Equals(strVendor.ToUpper, "TRUE") Then
             ' お知らせ情報
             Call Lsub_Display_Guide("GDA00000V.htm")
         Else

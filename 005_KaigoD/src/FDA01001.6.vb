@@ -992,10 +992,7 @@ Partial Public Class FDA01001
                         'lzh解凍
                         'アーカイブファイル内の全てのファイルを保存先フォルダへ一括解凍する
 
-                        Dim LI_ptr As Integer
-                        LI_ptr = Handle.ToInt32()
-
-                        If Not subUnlha(LI_ptr, Gs_File_Path_OLD, Gs_Save_Path_LZH) Then
+                        If Not subUnlha(Handle.ToInt32(), Gs_File_Path_OLD, Gs_Save_Path_LZH) Then
                             GFnc_Message("ED9915", "ファイルの解凍に失敗しました。" + vbCrLf +
                                             "伝送通信ソフトを終了し、再度実施してください。")
                         End If

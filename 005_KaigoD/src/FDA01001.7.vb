@@ -24,7 +24,7 @@ Partial Public Class FDA01001
         Cls_denso3 = New clsDenso3()
         ' Ls_Tbl_OrignalPath is indexed by list row, so it must stay in the same order as lsvInfo.
         ' A row must be selected.
-        Cls_denso3.DknFile = Ls_Tbl_OrignalPath(CInt(lsvInfo.SelectedItems(0).Index))
+        Cls_denso3.DknFile = Ls_Tbl_OrignalPath(lsvInfo.SelectedItems(0).Index)
         If Cls_denso3.Contact_Attach = True Then                        '添付ファイルがある場合
             Ls_Filepath_SendData = Cls_denso3.Contact_FilePath & "\"
 
@@ -292,7 +292,7 @@ Err1:
 
         Try
             Cls_denso3 = New clsDenso3()
-            Cls_denso3.DknFile = Ls_Tbl_OrignalPath(CInt(lsvInfo.SelectedItems(0).Index))
+            Cls_denso3.DknFile = Ls_Tbl_OrignalPath(lsvInfo.SelectedItems(0).Index)
 
             If Cls_denso3.Contact_Attach = True Then                        '添付ファイルがある場合
                 Ls_Filepath_SendData = Cls_denso3.Contact_FilePath & "\"

@@ -271,11 +271,11 @@ Function_Error:
 
         ' Items 2 and 3 of the status strip hold the date and the time; the date is rewritten only
         ' when the day changes.
-        If CDate(Now).ToString("yyyy/MM/dd") <> StatusBar.Items.Item(2).Text Then
-            StatusBar.Items.Item(2).Text = CDate(Now).ToString("yyyy/MM/dd")
+        If Now.ToString("yyyy/MM/dd") <> StatusBar.Items.Item(2).Text Then
+            StatusBar.Items.Item(2).Text = Now.ToString("yyyy/MM/dd")
         End If
 
-        StatusBar.Items.Item(3).Text = CDate(Now).ToString("HH:mm")
+        StatusBar.Items.Item(3).Text = Now.ToString("HH:mm")
 
     End Sub
     Private Sub Lsub_ToolMenu_Disable()

@@ -62,7 +62,6 @@ Public Class FDA01001Manager
         ' Picks the send folder from the user kind, lets the user choose CSV files, then hands
         ' them to DataSendManager as one comma-joined string. Any exception in these steps
         ' ends in the ED9991 message below.
-        Dim struserguid As String = strUserId
         Dim strGyoumushaId As String = String.Empty
         Dim strPATH_SEND As String = String.Empty
         Dim strJigyosyoNo As String = String.Empty
@@ -73,10 +72,10 @@ Public Class FDA01001Manager
             ' For an office user, the office number is the last 10 characters of the user ID.
             ' An ID shorter than 10 characters makes Substring throw, which is reported as
             ' ED9991.
-            If CommonManager.UserKind.IJIGYOSYOUSER = clsCOM_MGR.UserKindGet(struserguid) Then
+            If CommonManager.UserKind.IJIGYOSYOUSER = clsCOM_MGR.UserKindGet(strUserId) Then
                 '事業所ユーザ
-                strJigyosyoNo = struserguid.Substring(struserguid.Length - 10)
-                strGyoumushaId = struserguid
+                strJigyosyoNo = strUserId.Substring(strUserId.Length - 10)
+                strGyoumushaId = strUserId
 
                 '送信フォルダの決定
                 strPATH_SEND = Path.Combine(PATH_DATASEND, strGyoumushaId)
@@ -86,7 +85,7 @@ Public Class FDA01001Manager
                 ' "KJ121234567890".
                 If Not Directory.Exists(strPATH_SEND) Then
                     '事業所フォルダ
-                    If String.Equals(struserguid.Substring(2, 2), struserguid.Substring(4, 2)) Then
+                    If String.Equals(strUserId.Substring(2, 2), strUserId.Substring(4, 2)) Then
                         ' When characters 3-4 of the ID equal characters 5-6, the KJ folder is
                         ' not tried and the root is used directly.
                         strPATH_SEND = PATH_DATASEND
@@ -98,7 +97,7 @@ Public Class FDA01001Manager
                     End If
                 End If
 
-            ElseIf CommonManager.UserKind.DAIRININUSER = clsCOM_MGR.UserKindGet(struserguid) Then
+            ElseIf CommonManager.UserKind.DAIRININUSER = clsCOM_MGR.UserKindGet(strUserId) Then
                 '代理人ユーザ
                 strJigyosyoNo = Gs_SeletedJigyosyoNo
                 ' An agent must have selected an office first. With no selection the method
@@ -169,7 +168,7 @@ Public Class FDA01001Manager
             ' Finds the settings entry matching both user ID and office number. With no match,
             ' ensetting keeps the new blank entity, never another user's or office's settings.
             For Each entry As KDS_DL_USERINFO.UserInfoEntity In MDZ00000.Gl_UserInfo
-                If entry.UserID = struserguid AndAlso entry.JigyosyoNo = strJigyosyoNo Then
+                If entry.UserID = strUserId AndAlso entry.JigyosyoNo = strJigyosyoNo Then
                     ensetting = entry
                     Exit For
                 End If
@@ -375,17 +374,16 @@ Public Class FDA01001Manager
 
         ' Cancels a send identified by strSendCancelTotatuNo, using the settings entry for
         ' this user and office.
-        Dim struserguid As String = strUserId
         Dim strJigyosyoNo As String = String.Empty
 
         Dim clsCOM_MGR As New CommonManager
 
         Try
             ' For other user kinds, strJigyosyoNo stays empty during the lookup below.
-            If CommonManager.UserKind.IJIGYOSYOUSER = clsCOM_MGR.UserKindGet(struserguid) Then
+            If CommonManager.UserKind.IJIGYOSYOUSER = clsCOM_MGR.UserKindGet(strUserId) Then
                 '事業所ユーザ
-                strJigyosyoNo = struserguid.Substring(struserguid.Length - 10)
-            ElseIf CommonManager.UserKind.DAIRININUSER = clsCOM_MGR.UserKindGet(struserguid) Then
+                strJigyosyoNo = strUserId.Substring(strUserId.Length - 10)
+            ElseIf CommonManager.UserKind.DAIRININUSER = clsCOM_MGR.UserKindGet(strUserId) Then
                 '代理人ユーザ
                 strJigyosyoNo = Gs_SeletedJigyosyoNo
             End If
@@ -393,7 +391,7 @@ Public Class FDA01001Manager
             '自事業所の設定情報を取得する（ユーザID、事業所番号を元に取得）
             Dim ensetting As New KDS_DL_USERINFO.UserInfoEntity
             For Each entry As KDS_DL_USERINFO.UserInfoEntity In MDZ00000.Gl_UserInfo
-                If entry.UserID = struserguid AndAlso entry.JigyosyoNo = strJigyosyoNo Then
+                If entry.UserID = strUserId AndAlso entry.JigyosyoNo = strJigyosyoNo Then
                     ensetting = entry
                     Exit For
                 End If
@@ -432,7 +430,6 @@ Public Class FDA01001Manager
 
         ' Sends the bundled KE99TEST.csv from the application folder after a confirmation,
         ' without a file dialog.
-        Dim struserguid As String = strUserId
         Dim strGyoumushaId As String = String.Empty
         Dim strPATH_SEND As String = String.Empty
         Dim strJigyosyoNo As String = String.Empty
@@ -440,10 +437,10 @@ Public Class FDA01001Manager
         Dim clsCOM_MGR As New CommonManager
 
         Try
-            If CommonManager.UserKind.IJIGYOSYOUSER = clsCOM_MGR.UserKindGet(struserguid) Then
+            If CommonManager.UserKind.IJIGYOSYOUSER = clsCOM_MGR.UserKindGet(strUserId) Then
                 '事業所ユーザ
-                strJigyosyoNo = struserguid.Substring(struserguid.Length - 10)
-            ElseIf CommonManager.UserKind.DAIRININUSER = clsCOM_MGR.UserKindGet(struserguid) Then
+                strJigyosyoNo = strUserId.Substring(strUserId.Length - 10)
+            ElseIf CommonManager.UserKind.DAIRININUSER = clsCOM_MGR.UserKindGet(strUserId) Then
                 '代理人ユーザ
                 strJigyosyoNo = Gs_SeletedJigyosyoNo
                 If String.IsNullOrEmpty(strJigyosyoNo) Then
@@ -464,7 +461,7 @@ Public Class FDA01001Manager
             '自事業所の設定情報を取得する（ユーザID、事業所番号を元に取得）
             Dim ensetting As New KDS_DL_USERINFO.UserInfoEntity
             For Each entry As KDS_DL_USERINFO.UserInfoEntity In MDZ00000.Gl_UserInfo
-                If entry.UserID = struserguid AndAlso entry.JigyosyoNo = strJigyosyoNo Then
+                If entry.UserID = strUserId AndAlso entry.JigyosyoNo = strJigyosyoNo Then
                     ensetting = entry
                     Exit For
                 End If

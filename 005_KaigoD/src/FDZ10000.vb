@@ -360,7 +360,7 @@ Public Class FDZ10000
         Catch ex As Exception
             'キャッチした例外の処理
             MDZ99999.GFnc_Message("ED9991", "アプリケーションでエラーが発生しました。" &
-                                    vbNewLine & "伝送通信ソフトを終了し、再度実施してください。" & vbNewLine & vbNewLine & ex.Message.ToString, MessageBoxDefaultButton.Button1)
+                                    vbNewLine & "伝送通信ソフトを終了し、再度実施してください。" & vbNewLine & vbNewLine & ex.Message, MessageBoxDefaultButton.Button1)
         End Try
 
     End Sub

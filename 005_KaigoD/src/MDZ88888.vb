@@ -99,11 +99,10 @@ Module MDZ88888
 
         strBrowsers = ""
 
-        If GetPrivateProfileString(SCTION_BROWSERSET, KEY_BROWSER, "", p_Buffer, p_Buffer.Capacity, CStr(strUserBrowserInitFile.Clone())) > 0 Then
+        If GetPrivateProfileString(SCTION_BROWSERSET, KEY_BROWSER, "", p_Buffer, p_Buffer.Capacity, strUserBrowserInitFile) > 0 Then
             strBrowsers = p_Buffer.ToString()
 
             If InStr(1, strBrowsers, vbNullChar) = 0 Then
-                strBrowsers = strBrowsers
             Else
                 strBrowsers = strBrowsers.Substring(1, InStr(1, strBrowsers, vbNullChar) - 1)
             End If
@@ -112,13 +111,13 @@ Module MDZ88888
         End If
 
         'ブラウザコード名称設定ファイル
-        Dim strBrowserConfxInitFile As String
-        strBrowserConfxInitFile = Path.GetFullPath(Path.Combine(Application.StartupPath(), "..\..\"))
-        strBrowserConfxInitFile = Path.Combine(strBrowserConfxInitFile, FILE_COMMON)
-        strBrowserConfxInitFile = Path.Combine(strBrowserConfxInitFile, FILE_BROWSERCONFIG_INI_NAME)
+        Dim strBrowserConfigInitFile As String
+        strBrowserConfigInitFile = Path.GetFullPath(Path.Combine(Application.StartupPath(), "..\..\"))
+        strBrowserConfigInitFile = Path.Combine(strBrowserConfigInitFile, FILE_COMMON)
+        strBrowserConfigInitFile = Path.Combine(strBrowserConfigInitFile, FILE_BROWSERCONFIG_INI_NAME)
 
         ' ブラウザコード設定ファイルのチェック
-        If File.Exists(strBrowserConfxInitFile) = False Then
+        If File.Exists(strBrowserConfigInitFile) = False Then
             Return "0006"
         End If
 
@@ -126,12 +125,11 @@ Module MDZ88888
 
         ' The browser value from KDS_Browser.ini is used as the key name in the CodeName section
         ' of KDS_BrowserConfig.ini. It is not used as a value there.
-        If GetPrivateProfileString(SCTION_CODENAME, strBrowsers, "", p_Buffer, p_Buffer.Capacity, CStr(strBrowserConfxInitFile.Clone())) > 0 Then
+        If GetPrivateProfileString(SCTION_CODENAME, strBrowsers, "", p_Buffer, p_Buffer.Capacity, strBrowserConfigInitFile) > 0 Then
 
             strResult = p_Buffer.ToString()
 
             If InStr(1, strResult, vbNullChar) = 0 Then
-                strResult = strResult
             Else
                 strResult = strResult.Substring(1, InStr(1, strResult, vbNullChar) - 1)
             End If
@@ -258,8 +256,8 @@ Module MDZ88888
                                  .OpenSubKey("SOFTWARE\Clients\StartMenuInternet")
             End If
 
-            For Each remoteArg In regkey.GetSubKeyNames
-                Dim newKey = regkey.OpenSubKey(remoteArg)
+            For Each subKeyName In regkey.GetSubKeyNames
+                Dim newKey = regkey.OpenSubKey(subKeyName)
                 ' The default value of each subkey (the display name) must equal browserName
                 ' exactly, and case counts. The loop does not stop at a match, so a later matching
                 ' subkey overwrites an earlier one.

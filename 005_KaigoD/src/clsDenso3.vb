@@ -2286,7 +2286,7 @@ Friend Class clsDenso3
         Ls_KeyData = New String(Chr(0), 1024)
 
         '   INIファイル読込 
-        Ls_ReturnCode = GetPrivateProfileString(sp_SectionName, sp_KeyName, sp_DefaultData, Ls_KeyData, Len(Ls_KeyData), sp_IniFilename.Clone)
+        Ls_ReturnCode = GetPrivateProfileString(sp_SectionName, sp_KeyName, sp_DefaultData, Ls_KeyData, Len(Ls_KeyData), sp_IniFilename)
 
         '   データ取得 
         If Ls_ReturnCode > 0 Then
@@ -2322,7 +2322,7 @@ Friend Class clsDenso3
     ''' </summary>
     Private Sub subSetProfile(ByRef sp_SectionName As String, ByRef sp_KeyName As String, ByRef sp_AddString As String, ByVal sp_IniFilename As String)
         '   後書き 
-        WritePrivateProfileString(sp_SectionName, sp_KeyName, sp_AddString, sp_IniFilename.Clone)
+        WritePrivateProfileString(sp_SectionName, sp_KeyName, sp_AddString, sp_IniFilename)
     End Sub
 
     '******************************************************************************
