@@ -32,7 +32,7 @@ Partial Public Class FDA01001
                 If clsComFnc.UserKindGet(strFileName) = CommonManager.UserKind.IJIGYOSYOUSER Then
                     udtUserInfoEntity = New UserInfoEntity
                     udtUserInfoEntity.UserID = strFileName
-                    udtUserInfoEntity.JigyosyoNo = strFileName.Substring(strFileName.Length - intBtnSum)
+                    udtUserInfoEntity.JigyosyoNo = strFileName.Substring(strFileName.Length - 10)
                     udtUserInfoEntity.TodofukenNo = strFileName.Substring(2, 2)
                     strProfile = Application.StartupPath & "\config\" & strFileName
                     ' 「PASS」のキーが存在しない場合は空白を設定

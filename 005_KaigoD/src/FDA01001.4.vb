@@ -25,7 +25,7 @@ Partial Public Class FDA01001
         ' attachment count, one line per kind in the order of denbunkb.
         Dim ls_attachCount As String
         Dim sb_filedetail As System.Text.StringBuilder
-        Dim var As KDS_DL_DENSOKANRIXML.DataResultXmlSinsaShiharaiEntity
+        Dim objSinsa As KDS_DL_DENSOKANRIXML.DataResultXmlSinsaShiharaiEntity
 
         txt_Guide.Text = "表示項目はありません｡"
 
@@ -39,7 +39,7 @@ Partial Public Class FDA01001
 
         ' Requires a selected row whose Tag holds a review result entity; otherwise the index or
         ' the cast throws.
-        var = CType(lsvInfo.SelectedItems(0).Tag, KDS_DL_DENSOKANRIXML.DataResultXmlSinsaShiharaiEntity)
+        objSinsa = CType(lsvInfo.SelectedItems(0).Tag, KDS_DL_DENSOKANRIXML.DataResultXmlSinsaShiharaiEntity)
 
         ls_attachCount = "0"
         sb_filedetail = New System.Text.StringBuilder()
@@ -79,7 +79,7 @@ Partial Public Class FDA01001
 
         Dim Attachfilelist As Dictionary(Of String, KDS_DL_DENSOKANRIXML.DataResultXmlAttachFileEntity) = New Dictionary(Of String, KDS_DL_DENSOKANRIXML.DataResultXmlAttachFileEntity)()
 
-        For Each AttachFile As KDS_DL_DENSOKANRIXML.DataResultXmlAttachFileEntity In var.AttachFileList
+        For Each AttachFile As KDS_DL_DENSOKANRIXML.DataResultXmlAttachFileEntity In objSinsa.AttachFileList
 
             ' Add throws on a repeated DataKind, so one review result must carry each kind at most
             ' once; kinds not listed in denbunkb are kept here but never shown.

@@ -215,7 +215,7 @@ Partial Public Class FDA01001
     '結果画面表示
     Private Sub Lsub_Set_Result_Detail()
         Dim objDknXml As clsDenso3
-        Dim typeInt As Short
+        Dim li_Row As Short
         Dim sDir_Path As String
 
         txt_Guide.Visible = True
@@ -224,18 +224,18 @@ Partial Public Class FDA01001
         txt_Guide.Text = "表示項目はありません｡"
 
         '前にある連絡文書を捜す
-        typeInt = lsvInfo.SelectedItems(0).Index
+        li_Row = lsvInfo.SelectedItems(0).Index
         ' Walks back to the nearest row whose first column is not empty, which is read as the
         ' document row for the selected line. It stops at row 0 even if that row is empty too.
-        Do While typeInt > 0 And lsvInfo.Items(typeInt).Text = ""
-            typeInt = typeInt - 1
+        Do While li_Row > 0 And lsvInfo.Items(li_Row).Text = ""
+            li_Row = li_Row - 1
         Loop
 
         sDir_Path = Lfnc_Get_Dir_SendData((cmbJigyosyo.Text), "After")
 
         objDknXml = New clsDenso3
         ' The result file is the document row's text plus ".dkn" in the After folder.
-        objDknXml.DknFile = sDir_Path & lsvInfo.Items(typeInt).Text & ".dkn"
+        objDknXml.DknFile = sDir_Path & lsvInfo.Items(li_Row).Text & ".dkn"
 
         ' For "待ち" or "取消完了", the text stays "表示項目はありません｡".
         If lsvInfo.SelectedItems(0).SubItems(2).Text <> "待ち" And lsvInfo.SelectedItems(0).SubItems(2).Text <> "取消完了" Then
@@ -275,7 +275,7 @@ Partial Public Class FDA01001
                 sDir_Path = Lfnc_Get_Dir_SendData((cmbJigyosyo.Text), "Delete")
 
                 objDknXml = New clsDenso3
-                objDknXml.DknFile = sDir_Path & lsvInfo.Items(typeInt).Text & ".dkn"
+                objDknXml.DknFile = sDir_Path & lsvInfo.Items(li_Row).Text & ".dkn"
                 txt_Guide.Text = objDknXml.DeleteRegist_X_Ex1_IFArea & " >> " & ObjCmn.ProfileGet("ERRCODE", objDknXml.DeleteRegist_X_Ex1_IFArea, "", Application.StartupPath & "\errcode.dat")
 
                 objDknXml = Nothing

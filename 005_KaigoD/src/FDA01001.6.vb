@@ -221,11 +221,11 @@ Partial Public Class FDA01001
             If updateFileManager.UpdateFileDownload(KDS_BL_UPDATEFILEDOWNLOAD.Enums.BlKind.Knz,
                                                     KDS_DL_MANUAL.Enums.DlKind.Kds) = 1 Then
 
-                Dim frm As New CommonManager
+                Dim objCmn As New CommonManager
                 Dim downloadPath As String = Application.StartupPath + "\..\Download"
 
                 Dim fileName As String =
-                        frm.ProfileGet("Version", "FILE", "", System.IO.Path.Combine(downloadPath, "skaigo100_d_v.ini"))
+                        objCmn.ProfileGet("Version", "FILE", "", System.IO.Path.Combine(downloadPath, "skaigo100_d_v.ini"))
 
                 Dim updatePath As String = downloadPath + "\" + fileName
 
@@ -305,9 +305,9 @@ Partial Public Class FDA01001
                                                                                                         mnuManualOpen5.Click
         Try
 
-            Dim itemNum As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
+            Dim mnuItem As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
 
-            Lsub_ManualOpen(itemNum.Tag.ToString)
+            Lsub_ManualOpen(mnuItem.Tag.ToString)
 
         Catch ex As Exception
 
@@ -1007,8 +1007,6 @@ Partial Public Class FDA01001
         lsvInfo.Enabled = True
         lsvInfo.Focus()
 
-L0:
-        On Error Resume Next
     End Sub
 
 

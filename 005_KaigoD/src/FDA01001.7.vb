@@ -457,12 +457,12 @@ Err1:
     Private Function GetTempFile() As String
 
         Dim Ls_Filepath_SendData As String = ""
-        Dim Ls_Filepath_NAME As String = ""
+        Dim sJigyosyo As String = ""
 
         Dim objCmnMng As New CommonManager
         If CommonManager.UserKind.DAIRININUSER = objCmnMng.UserKindGet(cmbJigyosyo.Text) Then
             If Not String.IsNullOrEmpty(CommonGlobalObject.Gs_SeletedJigyosyoNo) Then
-                Ls_Filepath_NAME = CommonGlobalObject.Gs_SeletedJigyosyoNo
+                sJigyosyo = CommonGlobalObject.Gs_SeletedJigyosyoNo
             End If
 
         End If

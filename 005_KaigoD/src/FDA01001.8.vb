@@ -146,22 +146,22 @@ Partial Public Class FDA01001
 
                 SinsaShiharai.Update(inEntity)
             ElseIf (TypeOf entity Is DataContactPXmlRenrakuEntity) Then
-                Dim rgbrZm63Send As DataContactPXmlRenraku
-                rgbrZm63Send = New DataContactPXmlRenraku(CommonGlobalObject.Gs_UserID)
-                Dim rgbrZm63SendEntity As DataContactPXmlRenrakuEntity = New DataContactPXmlRenrakuEntity()
-                rgbrZm63SendEntity.Attr_No.Value = CType(entity, DataContactPXmlRenrakuEntity).Attr_No.Value
-                rgbrZm63SendEntity.DeleteFlag.Value = strDeleteFlag
-                rgbrZm63SendEntity.DeleteDate.Value = strDeleteDate
+                Dim ZP32 As DataContactPXmlRenraku
+                ZP32 = New DataContactPXmlRenraku(CommonGlobalObject.Gs_UserID)
+                Dim inEntity As DataContactPXmlRenrakuEntity = New DataContactPXmlRenrakuEntity()
+                inEntity.Attr_No.Value = CType(entity, DataContactPXmlRenrakuEntity).Attr_No.Value
+                inEntity.DeleteFlag.Value = strDeleteFlag
+                inEntity.DeleteDate.Value = strDeleteDate
 
-                rgbrZm63Send.Update(rgbrZm63SendEntity)
+                ZP32.Update(inEntity)
             ElseIf (TypeOf entity Is DataContactXmlRenrakuEntity) Then
-                Dim rgbrZm63Recieved As DataContactXmlRenraku
-                rgbrZm63Recieved = New DataContactXmlRenraku(CommonGlobalObject.Gs_UserID)
-                Dim rgbrZm63RecievedEntity As DataContactXmlRenrakuEntity = New DataContactXmlRenrakuEntity()
-                rgbrZm63RecievedEntity.Attr_No.Value = CType(entity, DataContactXmlRenrakuEntity).Attr_No.Value
-                rgbrZm63RecievedEntity.DeleteFlag.Value = strDeleteFlag
-                rgbrZm63RecievedEntity.DeleteDate.Value = strDeleteDate
-                rgbrZm63Recieved.Update(rgbrZm63RecievedEntity)
+                Dim ZM63 As DataContactXmlRenraku
+                ZM63 = New DataContactXmlRenraku(CommonGlobalObject.Gs_UserID)
+                Dim inEntity As DataContactXmlRenrakuEntity = New DataContactXmlRenrakuEntity()
+                inEntity.Attr_No.Value = CType(entity, DataContactXmlRenrakuEntity).Attr_No.Value
+                inEntity.DeleteFlag.Value = strDeleteFlag
+                inEntity.DeleteDate.Value = strDeleteDate
+                ZM63.Update(inEntity)
             End If
 
         Catch ex As Exception
@@ -184,7 +184,7 @@ Partial Public Class FDA01001
     '''     ゴミ箱から移動（元に戻す）を実行</summary>
     Private Sub Lsub_Return_To_Origin()
         Dim typCmnMg As New KDS_DL_COMMON.CommonManager
-        Dim rgbrPrg1 As clsDenso3
+        Dim dknPrg As clsDenso3
 
         Dim strTo_Path As String = ""
         Dim strFrom_Path As String
@@ -201,17 +201,17 @@ Partial Public Class FDA01001
         ' An empty original path means there is nothing to restore for this row.
         If Ls_Tbl_OrignalPath(lsvInfo.SelectedItems(0).Index) = "" Then
         Else
-            rgbrPrg1 = New clsDenso3
-            rgbrPrg1.DknFile = Ls_Tbl_OrignalPath(lsvInfo.SelectedItems(0).Index)
+            dknPrg = New clsDenso3
+            dknPrg.DknFile = Ls_Tbl_OrignalPath(lsvInfo.SelectedItems(0).Index)
 
             ' A cancel dkn can be restored only while its original exists. Restoring it clears the
             ' original's trash marker.
-            If rgbrPrg1.Create_Type = "Delete" Then
-                If Dir(rgbrPrg1.Create_Original, FileAttribute.Normal) <> "" Then
-                    Dim rgbrPrg2 As clsDenso3
-                    rgbrPrg2 = New clsDenso3
-                    rgbrPrg2.DknFile = rgbrPrg1.Create_Original
-                    rgbrPrg2.Create_Delete_Trash = ""
+            If dknPrg.Create_Type = "Delete" Then
+                If Dir(dknPrg.Create_Original, FileAttribute.Normal) <> "" Then
+                    Dim dknPrgWrk As clsDenso3
+                    dknPrgWrk = New clsDenso3
+                    dknPrgWrk.DknFile = dknPrg.Create_Original
+                    dknPrgWrk.Create_Delete_Trash = ""
                 Else
                     '取消元の伝送データが存在しないため、このデータを元に戻す事はできません。取消元のデータを先にゴミ箱から戻してください。
                     MDZ99999.GFnc_Message("WD5001", "取消元の伝送データが存在しないため、" & vbCrLf &
@@ -221,15 +221,15 @@ Partial Public Class FDA01001
                 End If
             End If
             '移動後パスへ
-            typCmnMg.FilePathNameGet(rgbrPrg1.DknFile, strFrom_Path, strFileName)
+            typCmnMg.FilePathNameGet(dknPrg.DknFile, strFrom_Path, strFileName)
             ' strFileName is set again by this call, so the moved file name comes from
             ' Trash_ORIGINAL_PATH.
-            typCmnMg.FilePathNameGet(rgbrPrg1.Trash_ORIGINAL_PATH, strTo_Path, strFileName)
+            typCmnMg.FilePathNameGet(dknPrg.Trash_ORIGINAL_PATH, strTo_Path, strFileName)
 
             If typCmnMg.FileMove(strFrom_Path & "\", strTo_Path & "\", strFileName) Then
             End If
 
-            rgbrPrg1 = Nothing
+            dknPrg = Nothing
         End If
     End Sub
 
@@ -455,8 +455,8 @@ Partial Public Class FDA01001
     Private Sub Lsub_Trash_Clean()
         Dim typCmnMg As New KDS_DL_COMMON.CommonManager
 
-        ' W users clear the trash by deleting every listed dkn file. Every other kind clears it
-        ' through the database.
+        ' ISDN office users clear the trash by deleting every listed dkn file. Every other kind
+        ' clears it through the database.
         If KDS_DL_COMMON.CommonManager.UserKind.ISDNJIGYOSYOUSER = typCmnMg.UserKindGet(cmbJigyosyo.Text) Then
             For cnt As Short = 0 To UBound(Ls_Tbl_OrignalPath) Step 1
                 Lsub_Delete_DKNFILE(Ls_Tbl_OrignalPath(cnt))
@@ -629,13 +629,13 @@ Partial Public Class FDA01001
         web_Guide.Visible = True
         TabControl1.Visible = False
 
-        Dim strUserKind As String = cmbJigyosyo.Text
+        Dim Ls_Jgsy As String = cmbJigyosyo.Text
         Dim typCmnMg As New KDS_DL_COMMON.CommonManager
         Dim strPath As String
 
-        ' W users read guides from the html folder and all others from html_i. The guide name is a
-        ' file name under that folder.
-        If KDS_DL_COMMON.CommonManager.UserKind.ISDNJIGYOSYOUSER = typCmnMg.UserKindGet(strUserKind) Then
+        ' ISDN office users read guides from the html folder and all others from html_i. The guide
+        ' name is a file name under that folder.
+        If KDS_DL_COMMON.CommonManager.UserKind.ISDNJIGYOSYOUSER = typCmnMg.UserKindGet(Ls_Jgsy) Then
             strPath = System.IO.Path.Combine(CommonGlobalObject.PATH_GUIDE, "html", CStr(s_Guide))
         Else
             strPath = System.IO.Path.Combine(CommonGlobalObject.PATH_GUIDE, "html_i", CStr(s_Guide))

@@ -145,7 +145,7 @@ Function_Error:
     Private Function Lfnc_Get_Ex3_Xml(ByRef s_ErrFilePath As String, ByRef s_ErrFile As Object) As String
 
         'ＸＭＬの存在チェック
-        Dim cMessage As New KDS_DL_COMMON.CommonManager
+        Dim cmnMg As New KDS_DL_COMMON.CommonManager
         Dim strEx3_XmlPath As String
 
         Const Gc_EX3_XML_NM As String = "TransmitInfo.xml"
@@ -157,8 +157,8 @@ Function_Error:
 
         ' The path is returned only when Denso.xsl is also in the startup folder, otherwise an
         ' empty string. After an error the result is Nothing.
-        If cMessage.FileExistCheck(strEx3_XmlPath) Then
-            If cMessage.FileExistCheck(Application.StartupPath & "\Denso.xsl") Then
+        If cmnMg.FileExistCheck(strEx3_XmlPath) Then
+            If cmnMg.FileExistCheck(Application.StartupPath & "\Denso.xsl") Then
                 Lfnc_Get_Ex3_Xml = strEx3_XmlPath
             Else
                 Lfnc_Get_Ex3_Xml = ""

@@ -303,8 +303,8 @@ Partial Public Class FDA01002
 
         ' ファイルオープン
         ' 作成先パスを渡す
-        Dim vMDZ66666 As New Kaigo_D.FDA01002Manager
-        With vMDZ66666
+        Dim vFDA01002Manager As New Kaigo_D.FDA01002Manager
+        With vFDA01002Manager
             ' The selected row's text is opened within the folder of the first attachment,
             ' Gary_AttachFile(0).
             .Gsub_ShellExecute(lsvSaveFile.SelectedItems(0).Text, lpFilePath)

@@ -9,7 +9,7 @@ Partial Public Class FDA02003
     ''' </summary>
     Private Sub Lsub_Commit_Press_i()
         Dim sys As New KDS_DL_COMMON.CommonManager
-        Dim pr_LogWriteClassClass As New KDS_DL_COMMONLOG.CommonLogManager
+        Dim pr_LogWriteClass As New KDS_DL_COMMONLOG.CommonLogManager
         Dim sUserId As String = txtUserId_i.Text
         Dim bAgent As Boolean = sys.UserKindGet(sUserId) = KDS_DL_COMMON.CommonManager.UserKind.DAIRININUSER
 
@@ -55,7 +55,7 @@ Partial Public Class FDA02003
             Me.Close()
 
         Catch ex As Exception
-            pr_LogWriteClassClass.OutputLog(1, ex, "")
+            pr_LogWriteClass.OutputLog(1, ex, "")
             MDZ99999.GFnc_Message("ED9991", "アプリケーションでエラーが発生しました。" & vbCrLf & "伝送通信ソフトを終了し、再度実施してください。" & vbCrLf & vbCrLf & ex.ToString, MessageBoxDefaultButton.Button1)
         End Try
     End Sub

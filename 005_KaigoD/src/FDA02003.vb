@@ -390,9 +390,9 @@ Public Class FDA02003
 
 #Region "キーイベント"
     Private Sub txtUserId_i_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtUserId_i.KeyUp
-        Dim pr_MngClassClass As New KDS_DL_COMMON.CommonManager
+        Dim pr_MngClass As New KDS_DL_COMMON.CommonManager
 
-        If Not pr_MngClassClass.UserKindGet(txtUserId_i.Text) = KDS_DL_COMMON.CommonManager.UserKind.DAIRININUSER Then
+        If Not pr_MngClass.UserKindGet(txtUserId_i.Text) = KDS_DL_COMMON.CommonManager.UserKind.DAIRININUSER Then
             JigyosyoNo.Text = String.Empty
             frmJigyosyoSet.Visible = False
         Else
@@ -651,7 +651,7 @@ Public Class FDA02003
 #Region "ユーザフォルダの作成処理（追加分）"
     Private Function Lsub_Set_UsrDir_i(ByVal s_FolderName As String) As Boolean
 
-        Dim pr_LogWriteClassClass As New KDS_DL_COMMONLOG.CommonLogManager '@0602
+        Dim pr_LogWriteClass As New KDS_DL_COMMONLOG.CommonLogManager '@0602
 
         ''******************************************************************
         ''  フォルダ構成は以下の通り
@@ -686,7 +686,7 @@ Public Class FDA02003
                 Try
                     MkDir(dirPath)
                 Catch ex As Exception
-                    pr_LogWriteClassClass.OutputLog(1, ex, "")
+                    pr_LogWriteClass.OutputLog(1, ex, "")
                     Return False
                 End Try
             End If
@@ -696,7 +696,7 @@ Public Class FDA02003
 
     Private Function Lsub_CreateDataXml(ByVal sUserId As String) As Boolean
 
-        Dim pr_LogWriteClassClass As New KDS_DL_COMMONLOG.CommonLogManager '@0602
+        Dim pr_LogWriteClass As New KDS_DL_COMMONLOG.CommonLogManager '@0602
 
         Try
             ''DataSendXml.xml作成
@@ -725,7 +725,7 @@ Public Class FDA02003
 
             Return True
         Catch ex As Exception
-            pr_LogWriteClassClass.OutputLog(1, ex, "")
+            pr_LogWriteClass.OutputLog(1, ex, "")
             Return False
         End Try
 

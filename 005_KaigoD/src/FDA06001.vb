@@ -40,8 +40,7 @@ Public Class FDA06001
     Private Shared iCount As String = sAppPath.LastIndexOf(Path.DirectorySeparatorChar)
     Private Shared sCurPath As String = sAppPath.Substring(0, iCount)
     ''' <summary>
-    ''' The trailing "\" matters: file names are appended straight onto this path, and
-    ''' GetTargetFiles strips its length to leave a bare file name.
+    ''' The trailing "\" matters: file names are appended straight onto this path.
     ''' </summary>
     Private Shared sDefPath As String = sCurPath & "\Backup\"
     Private Shared workDir As String = sCurPath & "\Save\Lzh"
@@ -148,8 +147,7 @@ Public Class FDA06001
             Dim i As Integer
             ' Entries come in the reverse of the order GetFiles returns them.
             For i = ary.Length - 1 To 0 Step -1
-                ' Both branches strip the folder prefix to leave the file name, so dir must end
-                ' with a separator, as sDefPath and drive roots such as "D:\" do.
+                ' Both branches keep only the file name.
                 If rdoSelDef.Checked = True Then
                     ' 既定フォルダのバックアップの時
                     retList.Add(Path.GetFileName(ary(i))) ' ファイル名のみ
@@ -447,7 +445,7 @@ Public Class FDA06001
                 Dim sBupFileName As String = Date.Now.ToString("yyyyMMddHHmmss") & "-" & Kaigo_D_Version & "-D.kaigo"
                 ' The first 8 characters are the yyyyMMdd part of the stamp; after a successful
                 ' backup they are written to [BACKUP]BACKUPDATE.
-                Dim sBupFileNameFoot8 As String = sBupFileName.Substring(0, 8)
+                Dim sBupFileNameHead8 As String = sBupFileName.Substring(0, 8)
                 If DoBackup(sBupFileName) Then
                     'バックアップが成功した場合、kaigo_d_s.iniの[BACKUP]BACKUPDATEにバックアップファイル名の先頭８桁を設定
                     Dim CommonM As New KDS_DL_COMMON.CommonManager
@@ -457,7 +455,7 @@ Public Class FDA06001
                     Dim iniPath As String = Application.StartupPath + "\" + "kaigo_d_s.ini"
 
 
-                    CommonM.ProfileSet("BACKUP", "BACKUPDATE", sBupFileNameFoot8, iniPath)
+                    CommonM.ProfileSet("BACKUP", "BACKUPDATE", sBupFileNameHead8, iniPath)
 
                     MDZ99999.GFnc_Message("ID8001", "バックアップが完了しました。", MessageBoxDefaultButton.Button1)
                 End If

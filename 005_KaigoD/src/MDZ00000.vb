@@ -340,7 +340,7 @@ Module MDZ00000
     Function subUnlha(ByRef lp_hWnd As Integer, _
                       ByRef sp_LzhFile As String, _
                       ByRef sp_lzhPath As String) As Boolean
-        On Error GoTo L0
+        On Error GoTo subUnlhaErrors
 
         '** ローカル変数宣言 *****************************************************************
         Dim Unlha_Dll_Result As Integer
@@ -354,7 +354,7 @@ Module MDZ00000
         Unlha_Dll_Result = Nothing
 
         Processing_Option = "e"
-        Dim Xfr_Option_quox As String = "-a1 -c0 -m1 -n1 -x1  -n1 -c1 -jse2"
+        Dim Switch_Option As String = "-a1 -c0 -m1 -n1 -x1  -n1 -c1 -jse2"
 
         'lha関数実行用の文字列
         Dim lhaCmdLine As String
@@ -390,7 +390,7 @@ Module MDZ00000
 
         'unlha32.dllに渡す文字列を生成
         lhaCmdLine = Processing_Option & " " & _
-                     Xfr_Option_quox & " " & _
+                     Switch_Option & " " & _
                      Lzh_Filename_Path & "   " & _
                      Out_File_Path & " "
 
@@ -402,7 +402,7 @@ Module MDZ00000
             subUnlha = False
         End If
 
-L0:
+subUnlhaErrors:
         OutPut = "Code=" & Err.Number & vbCrLf & " Reason=" & Err.Description
     End Function
 

@@ -18,15 +18,15 @@ Module PCPP01
         Dim lngBufferSize As Integer = 50
         Dim strNameBuffer As String = New String(Chr(0), lngBufferSize)   '確保するバッファの塊
 
-        Dim strStartPos As Short
+        Dim intStartPos As Short
         Dim strAppName, strKeyName, strDefault As String
         strAppName = "windows"
         strKeyName = "device"
         strDefault = "未定義"
 
         GetProfileString(strAppName, strKeyName, strDefault, strNameBuffer, lngBufferSize)
-        strStartPos = InStr(strNameBuffer, ",")
-        PCPP01_GetPrinter = Left(strNameBuffer, strStartPos - 1)
+        intStartPos = InStr(strNameBuffer, ",")
+        PCPP01_GetPrinter = Left(strNameBuffer, intStartPos - 1)
         lngErrCD = 0
         strErrMsg = ""
         Exit Function

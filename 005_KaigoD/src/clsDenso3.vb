@@ -2199,33 +2199,33 @@ Friend Class clsDenso3
             ' first word found in this order wins, and a path with none of them gets the last
             ' fallback label.
             Dim Ls_Directory As String
-            Dim stp As String
+            Dim Ls_Kind As String
             Ls_Directory = subGetProfile(LS_SEC_TRASH, LS_KEY_ORIGINAL_PATH, "", Ls_DknFile)
 
             ' Order matters: contactp is tested before contact because every path containing
             ' contactp also contains contact. A path holding two of these words gets the earlier
             ' one.
             If InStr(1, Ls_Directory, "before", CompareMethod.Text) Then
-                stp = "送信待ち"
+                Ls_Kind = "送信待ち"
             ElseIf InStr(1, Ls_Directory, "after", CompareMethod.Text) Then
-                stp = "送信結果"
+                Ls_Kind = "送信結果"
             ElseIf InStr(1, Ls_Directory, "delete", CompareMethod.Text) Then
-                stp = "送信結果（取消）"
+                Ls_Kind = "送信結果（取消）"
             ElseIf InStr(1, Ls_Directory, "result", CompareMethod.Text) Then
-                stp = "審査・支払"
+                Ls_Kind = "審査・支払"
             ElseIf InStr(1, Ls_Directory, "contactp", CompareMethod.Text) Then
-                stp = "印刷"
+                Ls_Kind = "印刷"
             ElseIf InStr(1, Ls_Directory, "contact", CompareMethod.Text) Then
-                stp = "連絡文書"
+                Ls_Kind = "連絡文書"
             ElseIf InStr(1, Ls_Directory, "Download", CompareMethod.Text) Then
-                stp = "プログラム"
+                Ls_Kind = "プログラム"
             ElseIf InStr(1, Ls_Directory, "exchange", CompareMethod.Text) Then
-                stp = "保険者台帳"
+                Ls_Kind = "保険者台帳"
             Else
-                stp = "不明"
+                Ls_Kind = "不明"
             End If
 
-            Trash_Kind = stp
+            Trash_Kind = Ls_Kind
         End Get
     End Property
 
