@@ -7,7 +7,7 @@ Imports System.IO.Compression
 
 Public Class FDZ10000
     '
-    ' ローカル変数Definition
+    ' ローカル変数定義
     '
     Private blVendor As Boolean
     ''' <summary>

@@ -218,10 +218,10 @@ Friend Class clsDenso3
     ''' </summary>
     Private Li_AttachNo As Short
 
-    '★疎通確認受付系variable★
+    '★疎通確認受付系変数★
     Private Lb_TestAccept_Success As Boolean
 
-    '★疎通確認登録系variable★
+    '★疎通確認登録系変数★
     Private Lb_TestRegist_Success As Boolean
     ''' <summary>
     ''' Filled by TestRegist_Result alongside Ls_TestRegistCode; entry n of each list comes from the
@@ -235,10 +235,10 @@ Friend Class clsDenso3
     ''' </summary>
     Private Ls_TestRegist_Ex2_FileName As String
 
-    '★受付依頼系variable★
+    '★受付依頼系変数★
     Private Lb_Accept_Success As Boolean
 
-    '★登録・照会依頼系variable★
+    '★登録・照会依頼系変数★
     Private Lb_Regist_Success As Boolean
     ''' <summary>
     ''' Filled by Regist_Result alongside Ls_RegistCode; entry n of each list comes from the same
@@ -252,7 +252,7 @@ Friend Class clsDenso3
     ''' </summary>
     Private Ls_Regist_Ex2_FileName As String
 
-    '★一括削除依頼系variable★
+    '★一括削除依頼系変数★
     Private Lb_DeleteRegist_Success As Boolean
 
     '   *******************************
