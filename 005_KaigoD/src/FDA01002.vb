@@ -77,7 +77,7 @@ Partial Public Class FDA01002
 
                 ' フォルダ名にContactpAttachを含んでいる場合
 
-                ' ラジオアイソトープは.zip解凍後、表示。
+                ' 印刷物は.zip解凍後、表示。
                 If String.Compare(Path.GetExtension(lpFileName), ".zip", True) = 0 Then
                     '解凍前ファイルに対してZIPファイルチェック
 
@@ -110,7 +110,7 @@ Partial Public Class FDA01002
                 End If
 
             Else
-                ' ラジオアイソトープ以外は従来の処理
+                ' 印刷物以外は従来の処理
 
                 lsvSaveFile.Items.Add(lpFileName)
                 lsvSaveFile.Items(wk_Long).SubItems.Add("")
@@ -144,7 +144,7 @@ Partial Public Class FDA01002
         ' This checks only the last attachment's folder. Lsub_Set_cmdPdf below may enable the
         ' button again for a print result.
         If lpFilePath.IndexOf("ContactpAttach") <> -1 Then
-            'ラジオアイソトープの場合、ファイル開くボタンは非活性
+            '印刷物の場合、ファイル開くボタンは非活性
             cmdOpen.Enabled = False
 
         End If
