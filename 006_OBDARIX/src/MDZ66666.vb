@@ -12,7 +12,6 @@ Public Module MDZ66666
     Public Function ZipCheck(get_AttachFile As String, ByVal set_ziplist As List(Of String), ByRef set_zipExt As String) As Boolean
 
         Dim dao As New DALVERO.ArchiveDao
-        Dim base As New GARTEDOR_DL_RESULTINFO.DataSourceResultInfoEntity
 
         'zipファイルの解凍（チェック用）
         Dim EndResult As Boolean = dao.UnzipList(get_AttachFile, set_ziplist).Result
@@ -49,10 +48,6 @@ Public Module MDZ66666
     ''' <remarks></remarks>
     Public Function ZipUnzip(ByVal s_AttachFile As String, ByVal s_AttachPath As String) As Boolean
         Dim dao As New DALVERO.ArchiveDao
-        Dim base As New GARTEDOR_DL_RESULTINFO.DataSourceResultInfoEntity
-
-        ' Files unpack into the given folder.
-        Dim TargetPath As String = s_AttachPath
 
         ' A missing archive counts as success, so a repeated call does not fail.
         If System.IO.File.Exists(s_AttachFile) = False Then
@@ -61,7 +56,7 @@ Public Module MDZ66666
         End If
 
         'ファイル解凍
-        Dim EndResult As Boolean = dao.Unzip(s_AttachFile, TargetPath).Result
+        Dim EndResult As Boolean = dao.Unzip(s_AttachFile, s_AttachPath).Result
         If EndResult = False Then
             ZipUnzip = False
             Exit Function
