@@ -76,7 +76,7 @@ Public Class DataReceiveManager
             TtbsSyoriYm.Clear()
 
             Dim Jigyosyo As String = String.Empty
-            Dim JigyosyoPath As String = String.Empty
+            Dim sIniPath As String = String.Empty
             Dim Result As CommonGlobalObject.Result = CommonGlobalObject.Result.Error
 
             ' The first user's password controls silent mode and error display for all users
@@ -84,37 +84,37 @@ Public Class DataReceiveManager
             API_Password = l_UserInfo(0).Password
             API_ContinueFlg = False
 
-            JigyosyoPath = Path.Combine(Application.StartupPath, "Kaigo_D.ini")
+            sIniPath = Path.Combine(Application.StartupPath, "Kaigo_D.ini")
 
             ' When ON, each silent-mode switch is written to the debug log.
-            If String.Equals("ON", ComMan.ProfileGet("LAST", "SILENTMODELOG", "", JigyosyoPath).ToUpper) Then
+            If String.Equals("ON", ComMan.ProfileGet("LAST", "SILENTMODELOG", "", sIniPath).ToUpper) Then
                 SilentModeLog = True
             Else
                 SilentModeLog = False
 
             End If
 
-            ComMan.ProfileSet("LAST", "JIGYOSHO", l_UserInfo(0).UserID, JigyosyoPath)
+            ComMan.ProfileSet("LAST", "JIGYOSHO", l_UserInfo(0).UserID, sIniPath)
 
             For Each UserInfo As UserInfoEntity In l_UserInfo
                 ' Each user is processed under the auto-receive mutex. The Finally releases it
                 ' on every exit, including the early Returns.
-                Dim syohoMutex As Mutex = WaitForAutoReceiveMutex()
+                Dim autoRcvMutex As Mutex = WaitForAutoReceiveMutex()
 
                 Try
                     API_Err_Flg = False
 
-                    If CommonManager.UserKind.Jigyosha = ComMan.UserKindGet(UserInfo.UserID) Then
+                    If CommonManager.UserKind.IJIGYOSYOUSER = ComMan.UserKindGet(UserInfo.UserID) Then
 
                         Jigyosyo = UserInfo.UserID
-                        ' A Jigyosha user's mailbox folder is its user ID. A Kanrisya user's
+                        ' An internet office user's mailbox folder is its user ID. An agent's
                         ' is the office number, which is also recorded as JIGYOSHO_BAN.
-                        ComMan.ProfileSet("LAST", "JIGYOSHO_BAN", "", JigyosyoPath)
+                        ComMan.ProfileSet("LAST", "JIGYOSHO_BAN", "", sIniPath)
 
-                    ElseIf CommonManager.UserKind.Kanrisya = ComMan.UserKindGet(UserInfo.UserID) Then
+                    ElseIf CommonManager.UserKind.DAIRININUSER = ComMan.UserKindGet(UserInfo.UserID) Then
 
                         Jigyosyo = UserInfo.JigyosyoNo
-                        ComMan.ProfileSet("LAST", "JIGYOSHO_BAN", UserInfo.JigyosyoNo, JigyosyoPath)
+                        ComMan.ProfileSet("LAST", "JIGYOSHO_BAN", UserInfo.JigyosyoNo, sIniPath)
 
                     End If
 
@@ -170,13 +170,13 @@ Public Class DataReceiveManager
 
                 Finally
                     '同期処理終了
-                    syohoMutex.ReleaseMutex()
-                    syohoMutex.Close()
+                    autoRcvMutex.ReleaseMutex()
+                    autoRcvMutex.Close()
                 End Try
             Next
 
             'お知らせ一覧取得
-            ComMan.ProfileSet("LAST", "JIGYOSHO_BAN", "", JigyosyoPath)
+            ComMan.ProfileSet("LAST", "JIGYOSHO_BAN", "", sIniPath)
             ' Announcements are fetched once, for the first user only, after every user's
             ' claims. JIGYOSHO_BAN is cleared first.
             If Lsub_Get_Osrs_Detail(l_UserInfo(0).UserID) = False Then
@@ -249,7 +249,7 @@ Public Class DataReceiveManager
         '伝達管理データ
         Try
             Dim ShomeiLogic As New KokuhoChuokai.DensoSeikyuAPILibrary.LogicClass.ShomeiLogic
-            Dim AtrmtRt As New KokuhoChuokai.DensoSeikyuAPILibrary.ResultClass.ShomeiStatusResult
+            Dim ShomeiStatusRt As New KokuhoChuokai.DensoSeikyuAPILibrary.ResultClass.ShomeiStatusResult
 
             ' On a warning, the loop asks the user. Yes sets API_ContinueFlg, and the next
             ' pass switches silent mode with continue on and calls again. No leaves the result
@@ -258,7 +258,7 @@ Public Class DataReceiveManager
                 Lsub_Set_SilentMode(API_ContinueFlg)
 
                 Try
-                    AtrmtRt = ShomeiLogic.GetShomeiStatus(UserInfo.JigyosyoNo, UserInfo.TodofukenNo,
+                    ShomeiStatusRt = ShomeiLogic.GetShomeiStatus(UserInfo.JigyosyoNo, UserInfo.TodofukenNo,
                                                       Nothing, Nothing, UserInfo.UserID, True)
                 Catch ex As TypeInitializationException
                     ComLogMan.OutputLog(1, ex, "")
@@ -276,15 +276,15 @@ Public Class DataReceiveManager
                 ' as text.
                 str_Msg = {UserInfo.JigyosyoNo, UserInfo.TodofukenNo, "Nothing", "Nothing", UserInfo.UserID, "True"}
 
-                If AtrmtRt.result = KokuhoChuokai.DensoSeikyuAPILibrary.Enum.Result.FatalError Then
-                    ComLogMan.OutputAPILog(AtrmtRt.message, AtrmtRt.messageId, str_Msg, "")
+                If ShomeiStatusRt.result = KokuhoChuokai.DensoSeikyuAPILibrary.Enum.Result.FatalError Then
+                    ComLogMan.OutputAPILog(ShomeiStatusRt.message, ShomeiStatusRt.messageId, str_Msg, "")
 
-                    Lsub_Show_API_Message(AtrmtRt.messageId, AtrmtRt.message)
+                    Lsub_Show_API_Message(ShomeiStatusRt.messageId, ShomeiStatusRt.message)
                     API_Err_Flg = True
 
                     Return CommonGlobalObject.Result.Error
 
-                ElseIf AtrmtRt.result = KokuhoChuokai.DensoSeikyuAPILibrary.Enum.Result.Warning Then
+                ElseIf ShomeiStatusRt.result = KokuhoChuokai.DensoSeikyuAPILibrary.Enum.Result.Warning Then
 
                     ' Without a password (silent mode off), every warning leaves the loop
                     ' unprompted and ends as Cancel.
@@ -292,10 +292,10 @@ Public Class DataReceiveManager
                         Exit Do
                     End If
 
-                    Select Case AtrmtRt.messageId
+                    Select Case ShomeiStatusRt.messageId
                         Case "S1MNM4C74W", "S1MNM5C29W", "S1MNM5C30W"
                             '警告処理はメッセージ表示後は処理継続
-                            ComLogMan.OutputAPILog(AtrmtRt.message, AtrmtRt.messageId, str_Msg, "")
+                            ComLogMan.OutputAPILog(ShomeiStatusRt.message, ShomeiStatusRt.messageId, str_Msg, "")
                         ' Exit Do leaves before the loop condition, so other warning IDs are
                         ' never shown to the user.
                         Case Else
@@ -306,21 +306,21 @@ Public Class DataReceiveManager
                 Else
                     Exit Do
                 End If
-            Loop While Lfnc_Show_API_Warning(AtrmtRt.messageId, AtrmtRt.message)
+            Loop While Lfnc_Show_API_Warning(ShomeiStatusRt.messageId, ShomeiStatusRt.message)
 
-            If AtrmtRt.result = KokuhoChuokai.DensoSeikyuAPILibrary.Enum.Result.Warning Then
+            If ShomeiStatusRt.result = KokuhoChuokai.DensoSeikyuAPILibrary.Enum.Result.Warning Then
                 Return CommonGlobalObject.Result.Cancel
             End If
 
-            If AtrmtRt.result = KokuhoChuokai.DensoSeikyuAPILibrary.Enum.Result.Success Then
+            If ShomeiStatusRt.result = KokuhoChuokai.DensoSeikyuAPILibrary.Enum.Result.Success Then
 
-                ComLogMan.OutputDebugLog("署名送信ステータス取得API", str_Msg, AtrmtRt)
+                ComLogMan.OutputDebugLog("署名送信ステータス取得API", str_Msg, ShomeiStatusRt)
 
-                If AtrmtRt.seikyuInfoList Is Nothing OrElse AtrmtRt.seikyuInfoList.Count = 0 Then
+                If ShomeiStatusRt.seikyuInfoList Is Nothing OrElse ShomeiStatusRt.seikyuInfoList.Count = 0 Then
                     Return CommonGlobalObject.Result.Success
                 End If
 
-                For Each SkInfo As KokuhoChuokai.DensoSeikyuAPILibrary.ResultClass.SeikyuInfo In AtrmtRt.seikyuInfoList
+                For Each SkInfo As KokuhoChuokai.DensoSeikyuAPILibrary.ResultClass.SeikyuInfo In ShomeiStatusRt.seikyuInfoList
 
                     ' The month's status record is updated for every claim, even one later
                     ' skipped.
@@ -391,9 +391,8 @@ Public Class DataReceiveManager
                         'ステータス
                         xmlStatusMap = New StatusMapXml
                         Dim sOldStatus As String = entSendData.Status.Value
-                        ' Column 0 of the status map is used for the basic status. The record
-                        ' is marked unread only when the status text changes.
-                        entSendData.Status.Value = xmlStatusMap.SubGetStatusName(SkInfo.kihonStatusCode, 0)
+                        ' The record is marked unread only when the status text changes.
+                        entSendData.Status.Value = xmlStatusMap.SubGetStatusName(SkInfo.kihonStatusCode, CommonGlobalObject.StatusKind.KIHONSTATUS)
                         If Not String.Equals(sOldStatus, entSendData.Status.Value) Then
                             entSendData.MidokuFlg.Value = "1"
                         End If
@@ -571,9 +570,8 @@ Public Class DataReceiveManager
                             entCancelData.CToutatu.Value = "－"
 
                             Dim sOldCStatus As String = entCancelData.CStatus.Value
-                            ' Column 1 of the status map is used for the sub-status. Unread is
-                            ' set only when the text changes.
-                            entCancelData.CStatus.Value = xmlStatusMap.SubGetStatusName(SkInfo.subStatusCode, 1)
+                            ' Unread is set only when the text changes.
+                            entCancelData.CStatus.Value = xmlStatusMap.SubGetStatusName(SkInfo.subStatusCode, CommonGlobalObject.StatusKind.SUBSTATUS)
                             If Not String.Equals(sOldCStatus, entCancelData.CStatus.Value) Then
                                 entCancelData.CMidokuFlg.Value = "1"
                             End If
@@ -1216,13 +1214,13 @@ Public Class DataReceiveManager
 
             ' Every file in ResultAttach is listed, but only names whose base name is one of
             ' this run's notice numbers are processed. Files from earlier runs are left alone.
-            For Each sSsMailFolder As String In Directory.GetFiles(sSsMailPath)
+            For Each sSsMailFile As String In Directory.GetFiles(sSsMailPath)
 
-                sFileId = Path.GetFileNameWithoutExtension(sSsMailFolder)
+                sFileId = Path.GetFileNameWithoutExtension(sSsMailFile)
 
                 If lst_TtbsNo.Contains(sFileId) = True Then
 
-                    sFileName = Path.GetFileName(sSsMailFolder)
+                    sFileName = Path.GetFileName(sSsMailFile)
 
                     '解凍
 
@@ -1280,7 +1278,7 @@ Public Class DataReceiveManager
 
                             xmlTtbnFile.DataKind.Value = IO.Path.GetFileName(sFolder)
                             xmlTtbnFile.AttachFileCount.Value = Directory.GetFiles(sFolder).Length.ToString
-                            iFileCnt = iFileCnt + Directory.GetFiles(sFolder).Length.ToString
+                            iFileCnt = iFileCnt + Directory.GetFiles(sFolder).Length
 
                             xmlTtbn.AttachFileList.Add(xmlTtbnFile)
                         Next
@@ -1409,8 +1407,8 @@ Public Class DataReceiveManager
             End If
 
             '事業所登録情報
-            If CommonManager.UserKind.Kanrisya = ComMan.UserKindGet(sUserId) Then
-                ' Only a Kanrisya user has a list of registered offices. Announcements for
+            If CommonManager.UserKind.DAIRININUSER = ComMan.UserKindGet(sUserId) Then
+                ' Only an agent has a list of registered offices. Announcements for
                 ' other offices are gathered for the warning below.
                 lstYusenJigyosyoBan = New AgentJigyosyoXml().SubGetAgentJigyosyoNo(sUserId)
             End If
@@ -1422,7 +1420,7 @@ Public Class DataReceiveManager
                 ' early Return.
                 Dim MailBoxWaitMutex As Mutex = WaitForAutoReceiveMutex()
                 Try
-                    If CommonManager.UserKind.Kanrisya = ComMan.UserKindGet(sUserId) AndAlso
+                    If CommonManager.UserKind.DAIRININUSER = ComMan.UserKindGet(sUserId) AndAlso
                         (Not String.IsNullOrEmpty(OsrsiInfo.soshinSakiJigyoshoNo)) Then
 
                         '事業所番号指定のものはそれ以外の事業所が含まれないか
@@ -1436,7 +1434,7 @@ Public Class DataReceiveManager
                             sJigyosyoAtenaBan = OsrsiInfo.soshinSakiJigyoshoNo
                         End If
                     Else
-                        ' Announcements with no target office, or for a non-Kanrisya user, go
+                        ' Announcements with no target office, or for a user who is no agent, go
                         ' to the user's own mailbox.
                         sJigyosyoAtenaBan = sUserId
 
@@ -2043,9 +2041,7 @@ Public Class DataReceiveManager
             End If
         End If
 
-        Dim lstResult As List(Of String) = New List(Of String) From {notiResult, syoruiResult}
-
-        Return lstResult
+        Return New List(Of String) From {notiResult, syoruiResult}
     End Function
 
     ''' <summary>
@@ -2127,13 +2123,13 @@ Public Class DataReceiveManager
     ''' Silent mode is switched only when a password is set. Without one, the API runs in its
     ''' normal mode.
     ''' </summary>
-    Private Sub Lsub_Set_SilentMode(ByVal sContinue As Boolean)
+    Private Sub Lsub_Set_SilentMode(ByVal bContinue As Boolean)
 
         If Not String.IsNullOrEmpty(API_Password) Then
             Dim silentMode As New KokuhoChuokai.DensoSeikyuAPILibrary.SilentModeManager
-            silentMode.EnableSilentMode(API_Password, sContinue, Nothing, Nothing)
+            silentMode.EnableSilentMode(API_Password, bContinue, Nothing, Nothing)
             If SilentModeLog Then
-                ComLogMan.OutputDebugLog(String.Format("〔サイレントモード切替処理API〕　{0},{1},Nothing,Nothing", "********", sContinue))
+                ComLogMan.OutputDebugLog(String.Format("〔サイレントモード切替処理API〕　{0},{1},Nothing,Nothing", "********", bContinue))
             End If
         End If
 
@@ -2176,7 +2172,7 @@ Public Class DataReceiveManager
         Else
             ' Without a password, an ID set to "1" under [ERRCODE] in errcode_api.dat, next to
             ' the calling assembly, is not shown.
-            Dim errCodeAPI As String = Path.Combine(Path.GetDirectoryName(System.Reflection.Assembly.GetCallingAssembly().[Location]), "errcode_api.dat")
+            Dim errCodeAPI As String = Path.Combine(Path.GetDirectoryName(System.Reflection.Assembly.GetCallingAssembly().Location), "errcode_api.dat")
             If Not String.Equals(ComMan.ProfileGet("ERRCODE", sMsgId, "", errCodeAPI), "1") Then
 
                 '-------------------------------------------------------------------------
@@ -2238,16 +2234,16 @@ Public Class DataReceiveManager
     ''' </summary>
     Public Function WaitForAutoReceiveMutex() As Mutex
 
-        Dim syohoMutex As Mutex = New Mutex(False, "TorneLixKaigoDensoSoftAutoReceive")
+        Dim autoRcvMutex As Mutex = New Mutex(False, "TorneLixKaigoDensoSoftAutoReceive")
         Dim getMutex As Boolean = False
 
         While getMutex = False
-            If (syohoMutex.WaitOne(1000, False) = True) Then
+            If (autoRcvMutex.WaitOne(1000, False) = True) Then
                 getMutex = True
             End If
         End While
 
-        Return syohoMutex
+        Return autoRcvMutex
 
     End Function
 End Class
