@@ -265,7 +265,7 @@ Public Class DataSendManager
     ''' メールボックスのフォルダ名（事業所利用者は利用者ID、代理人は事業所番号）
     ''' </summary>
     Private Function Lfnc_Get_UserFolder(ByVal UserInfo As UserInfoEntity) As String
-        If CommonManager.UserKind.Kanrisya = ComMan.UserKindGet(UserInfo.UserID) Then
+        If CommonManager.UserKind.DAIRININUSER = ComMan.UserKindGet(UserInfo.UserID) Then
             Return UserInfo.JigyosyoNo
         End If
         Return UserInfo.UserID

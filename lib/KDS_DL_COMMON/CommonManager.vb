@@ -9,36 +9,16 @@ Public Class CommonManager
 
     ''' <summary>
     ''' 利用者種別。利用者IDの先頭文字で決まる（CommonGlobalObject.UserKindと同じ値）。
-    ''' 呼出元ごとの別名は同じ種別を指す。
     ''' </summary>
     Public Enum UserKind
         ''' <summary>未設定・判定不可</summary>
         NONE = CommonGlobalObject.UserKind.NONE
         ''' <summary>ISDN事業所利用者（J）：データは.dknファイル</summary>
         ISDNJIGYOSYOUSER = CommonGlobalObject.UserKind.ISDNJIGYOSYOUSER
-        W = ISDNJIGYOSYOUSER
-        Admin = ISDNJIGYOSYOUSER
-        Riyosya = ISDNJIGYOSYOUSER
         ''' <summary>インターネット事業所利用者（KJ）：メールボックスは利用者ID</summary>
         IJIGYOSYOUSER = CommonGlobalObject.UserKind.IJIGYOSYOUSER
-        I = IJIGYOSYOUSER
-        User = IJIGYOSYOUSER
-        UserTsusho = IJIGYOSYOUSER
-        Daily = IJIGYOSYOUSER
-        Daijiko_D = IJIGYOSYOUSER
-        Ichiban = IJIGYOSYOUSER
-        Jigyosha = IJIGYOSYOUSER
-        USERKIND_B = IJIGYOSYOUSER
         ''' <summary>介護支援専門員利用者・代理人（HD）：メールボックスは事業所番号ごと</summary>
         DAIRININUSER = CommonGlobalObject.UserKind.DAIRININUSER
-        I_Group = DAIRININUSER
-        Passer = DAIRININUSER
-        UserHoumon = DAIRININUSER
-        Agent = DAIRININUSER
-        Agent_D = DAIRININUSER
-        Jigyosyo = DAIRININUSER
-        Kanrisya = DAIRININUSER
-        USERKIND_C = DAIRININUSER
     End Enum
 
     ''' <summary>

@@ -5,17 +5,13 @@ Imports Xunit
 Public Class CommonTests
 
     <Fact>
-    Public Sub UserKindGet_tells_the_kind_from_the_user_id_and_every_alias_names_one_kind()
+    Public Sub UserKindGet_tells_the_kind_from_the_user_id()
         Dim cm As New CommonManager
         Assert.Equal(CommonManager.UserKind.IJIGYOSYOUSER, cm.UserKindGet("KJ0112345678"))
         Assert.Equal(CommonManager.UserKind.DAIRININUSER, cm.UserKindGet("HD0112345678"))
         Assert.Equal(CommonManager.UserKind.ISDNJIGYOSYOUSER, cm.UserKindGet("J0112345678"))
         Assert.Equal(CommonManager.UserKind.NONE, cm.UserKindGet("K"))
         Assert.Equal(CommonManager.UserKind.NONE, cm.UserKindGet(""))
-        ' the callers' names for the office user and the agent
-        Assert.True(cm.UserKindGet("KJ0112345678") = CommonManager.UserKind.Ichiban AndAlso cm.UserKindGet("KJ0112345678") = CommonManager.UserKind.Jigyosha)
-        Assert.True(cm.UserKindGet("HD0112345678") = CommonManager.UserKind.Jigyosyo AndAlso cm.UserKindGet("HD0112345678") = CommonManager.UserKind.Kanrisya)
-        Assert.True(cm.UserKindGet("J0112345678") = CommonManager.UserKind.Riyosya)
     End Sub
 
     <Fact>
