@@ -14,18 +14,18 @@ Public Class ArchiveDao
     ''' <param name="sSrcPath">対象ディレクトリパス</param>
     ''' <param name="sDestPath">生成Zipファイルパス</param>
     ''' <returns>結果情報</returns>
-    Public Function Packzip(ByVal sSrcPath As String, ByVal sDestPath As String) As GARTEDOR_DL_RESULTINFO.DataSourceResultInfoEntity
+    Public Function Packzip(ByVal sSrcPath As String, ByVal sDestPath As String) As KDS_DL_RESULTINFO.DataSourceResultInfoEntity
 
         '結果情報クラス
-        Dim rsltEnt As New GARTEDOR_DL_RESULTINFO.DataSourceResultInfoEntity
+        Dim rsltEnt As New KDS_DL_RESULTINFO.DataSourceResultInfoEntity
         ' Result stays False unless every step succeeds, so any exception path returns False.
         rsltEnt.Result = False
 
         '共通クラス
-        Dim cmCmn As New GARTEDOR_DL_COMMON.CommonManager
+        Dim cmCmn As New KDS_DL_COMMON.CommonManager
 
         '共通ログ処理クラス
-        Dim comLogDao As New GARTEDOR_DL_COMMONLOG.CommonLogManager '2021/11/05 追加
+        Dim comLogDao As New KDS_DL_COMMONLOG.CommonLogManager '2021/11/05 追加
 
         ' Entry names are written in the system ANSI code page (Encoding.Default). Unzip and
         ' UnzipList read with the same setting, so names match only between machines using the
@@ -81,20 +81,20 @@ Public Class ArchiveDao
     ''' <param name="sSrcPath">Zipファイルパス</param>
     ''' <param name="sDestPath">解凍対象ディレクトリパス</param>
     ''' <returns>結果情報</returns>
-    Public Function Unzip(ByVal sSrcPath As String, ByVal sDestPath As String) As GARTEDOR_DL_RESULTINFO.DataSourceResultInfoEntity
+    Public Function Unzip(ByVal sSrcPath As String, ByVal sDestPath As String) As KDS_DL_RESULTINFO.DataSourceResultInfoEntity
 
         'ZipEntryリード用
         Dim readOpti As New ReadOptions
 
         '結果情報クラス
-        Dim rsltEnt As New GARTEDOR_DL_RESULTINFO.DataSourceResultInfoEntity
+        Dim rsltEnt As New KDS_DL_RESULTINFO.DataSourceResultInfoEntity
         rsltEnt.Result = False
 
         '共通クラス
-        Dim cmCmn As New GARTEDOR_DL_COMMON.CommonManager
+        Dim cmCmn As New KDS_DL_COMMON.CommonManager
 
         '共通ログ処理クラス
-        Dim comLogDao As New GARTEDOR_DL_COMMONLOG.CommonLogManager '2021/11/05 追加
+        Dim comLogDao As New KDS_DL_COMMONLOG.CommonLogManager '2021/11/05 追加
 
         Try
 
@@ -176,16 +176,16 @@ Public Class ArchiveDao
     ''' </summary>
     ''' <param name="sFileName">Zipファイルフルパス</param>
     ''' <returns>チェック結果</returns>
-    Public Function ZipArchiveCheck(ByVal sFileName As String) As GARTEDOR_DL_RESULTINFO.DataSourceResultInfoEntity
+    Public Function ZipArchiveCheck(ByVal sFileName As String) As KDS_DL_RESULTINFO.DataSourceResultInfoEntity
         '結果情報クラス
-        Dim rsltEnt As New GARTEDOR_DL_RESULTINFO.DataSourceResultInfoEntity
+        Dim rsltEnt As New KDS_DL_RESULTINFO.DataSourceResultInfoEntity
         rsltEnt.Result = False
 
         '共通クラス
-        Dim cmCmn As New GARTEDOR_DL_COMMON.CommonManager
+        Dim cmCmn As New KDS_DL_COMMON.CommonManager
 
         '共通ログ処理クラス
-        Dim comLogDao As New GARTEDOR_DL_COMMONLOG.CommonLogManager '2021/11/05 追加
+        Dim comLogDao As New KDS_DL_COMMONLOG.CommonLogManager '2021/11/05 追加
 
         Try
 
@@ -226,10 +226,10 @@ Public Class ArchiveDao
     ''' <param name="sSrcPath">Zipファイルパス</param>
     ''' <param name="sUnzipList">圧縮ファイル一覧</param>
     ''' <returns>結果情報</returns>
-    Public Function UnzipList(ByVal sSrcPath As String, ByVal sUnzipList As List(Of String)) As GARTEDOR_DL_RESULTINFO.DataSourceResultInfoEntity
+    Public Function UnzipList(ByVal sSrcPath As String, ByVal sUnzipList As List(Of String)) As KDS_DL_RESULTINFO.DataSourceResultInfoEntity
 
         '結果情報クラス
-        Dim rsltEnt As New GARTEDOR_DL_RESULTINFO.DataSourceResultInfoEntity
+        Dim rsltEnt As New KDS_DL_RESULTINFO.DataSourceResultInfoEntity
 
         'ZipEntryリード用
         Dim readOpti As New ReadOptions
@@ -238,10 +238,10 @@ Public Class ArchiveDao
         rsltEnt.Result = False
 
         '共通クラス
-        Dim cmCmn As New GARTEDOR_DL_COMMON.CommonManager
+        Dim cmCmn As New KDS_DL_COMMON.CommonManager
 
         '共通ログ処理クラス
-        Dim comLogDao As New GARTEDOR_DL_COMMONLOG.CommonLogManager '2021/11/05 追加
+        Dim comLogDao As New KDS_DL_COMMONLOG.CommonLogManager '2021/11/05 追加
 
         Try
 
