@@ -111,9 +111,9 @@ Partial Public Class FDA01001
         Else                                                            '添付ファイルがＬＺＨの１ファイルの場合
             ' An absolute attachment path passes through the Uri unchanged. LocalPath turns it
             ' back into a file system path.
-            Dim strCurrentDir As New Uri(Application.StartupPath)
-            Dim strFileURI As New Uri(strCurrentDir, Ls_Filepath_SendData & Gs_Save_File_LZH)
-            fileName = strFileURI.LocalPath
+            Dim uriCurrentDir As New Uri(Application.StartupPath)
+            Dim uriFile As New Uri(uriCurrentDir, Ls_Filepath_SendData & Gs_Save_File_LZH)
+            fileName = uriFile.LocalPath
 
             If MDZ00000.subUnlhaCheckArchive(fileName) = True Then
                 ' A trailing separator is added to the target folder before extraction.
@@ -314,9 +314,9 @@ Err1:
             ' then "lzh" below.
             Dim extDln As String = SendFileName.Substring(SendFileName.LastIndexOf(".") + 1)
 
-            Dim strCurrentDir As New Uri(Application.StartupPath)
-            Dim strFileURI As New Uri(strCurrentDir, SendFileName)
-            SendFileName = strFileURI.LocalPath
+            Dim uriCurrentDir As New Uri(Application.StartupPath)
+            Dim uriFile As New Uri(uriCurrentDir, SendFileName)
+            SendFileName = uriFile.LocalPath
 
             ' クリア
             Dim objCmnConst As New CommonInternetFunc

@@ -16,7 +16,7 @@ Module MDZ00000
         ' ' ユーザー定義例外イベントハンドラ
         AddHandler System.Windows.Forms.Application.ThreadException, New Threading.ThreadExceptionEventHandler(AddressOf ThreadExceptionHandler)
         ' ' 未処理の例外イベントハンドラ
-        AddHandler System.Threading.Thread.GetDomain.UnhandledException, New [UnhandledExceptionEventHandler](AddressOf UnhandledExceptionHandler)
+        AddHandler System.Threading.Thread.GetDomain.UnhandledException, New UnhandledExceptionEventHandler(AddressOf UnhandledExceptionHandler)
         ' ***** 共通クラス生成 *****
         Dim obj_Common As KDS_DL_COMMON.CommonManager = New KDS_DL_COMMON.CommonManager
         Dim all_Process() As System.Diagnostics.Process
